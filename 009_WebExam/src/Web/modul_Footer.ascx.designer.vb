@@ -1,0 +1,7 @@
+Option Strict On
+Option Explicit On
+
+Namespace Web
+Partial Public Class copyright
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Public Class framesPage
+    Inherits System.Web.UI.Page
+
+End Class

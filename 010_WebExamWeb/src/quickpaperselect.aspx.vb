@@ -1,0 +1,3 @@
+Partial Public Class quickpaperselect
+    Inherits PageBase
+End Class

@@ -1,0 +1,4 @@
+Partial Class exam_editpaper_addFromStore
+    Inherits PageBase
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class exam_editpaper_keypaper2
+    Inherits System.Web.UI.Page
+
+End Class

@@ -1,0 +1,86 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class cms_admin_checkupCMS
+
+    '''<summary>
+    '''GridView1控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents GridView1 As Global.System.Web.UI.WebControls.GridView
+
+    '''<summary>
+    '''PageNumbersPager1 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents PageNumbersPager1 As Global.WebExam.WebControls.Pagers.PageNumbersPager
+
+    '''<summary>
+    '''Btn_Delete 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents Btn_Delete As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''Btn_allow 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents Btn_allow As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''Btn_Deny 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents Btn_Deny As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''Profile 属性。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的属性。
+    '''</remarks>
+    Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
+        Get
+            Return CType(Me.Context.Profile,Global.System.Web.Profile.DefaultProfile)
+        End Get
+    End Property
+
+    '''<summary>
+    '''ApplicationInstance 属性。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的属性。
+    '''</remarks>
+    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+        Get
+            Return CType(Me.Context.ApplicationInstance,Global.ASP.global_asax)
+        End Get
+    End Property
+
+    '''<summary>
+    '''Master 属性。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的属性。
+    '''</remarks>
+    Public Shadows ReadOnly Property Master() As Global.WebExam.Web.Frame
+        Get
+            Return CType(MyBase.Master,Global.WebExam.Web.Frame)
+        End Get
+    End Property
+End Class

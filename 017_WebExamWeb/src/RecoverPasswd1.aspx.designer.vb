@@ -1,0 +1,89 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class RecoverPasswd1
+
+    '''<summary>
+    '''TB_userId 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TB_userId As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''L_question 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents L_question As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''TB_answer 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TB_answer As Global.System.Web.UI.HtmlControls.HtmlInputText
+
+    '''<summary>
+    '''RequiredFieldValidator5 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents RequiredFieldValidator5 As Global.System.Web.UI.WebControls.RequiredFieldValidator
+
+    '''<summary>
+    '''Btn_save 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents Btn_save As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''Profile 属性。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的属性。
+    '''若要进行修改，请将属性声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
+        Get
+            Return CType(Me.Context.Profile, Global.System.Web.Profile.DefaultProfile)
+        End Get
+    End Property
+
+    '''<summary>
+    '''ApplicationInstance 属性。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的属性。
+    '''若要进行修改，请将属性声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+        Get
+            Return CType(Me.Context.ApplicationInstance, Global.ASP.global_asax)
+        End Get
+    End Property
+
+    '''<summary>
+    '''Master 属性。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的属性。
+    '''若要进行修改，请将属性声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Public Shadows ReadOnly Property Master() As Global.WebExam.Web.Page
+        Get
+            Return CType(MyBase.Master, Global.WebExam.Web.Page)
+        End Get
+    End Property
+End Class

@@ -1,0 +1,79 @@
+Imports System.Collections.Generic
+Imports WebExam.BLL.Exam
+
+Partial Class grade
+    Inherits PageBase
+
+    ''' <summary>
+    ''' Removes this user's grade bands for the exam named by the query string id. A missing id or
+    ''' unknown exam ends the handler with no message.
+    ''' </summary>
+    Protected Sub LinkButton_del_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim id As String = Request.QueryString("id")
+        If id = "" Or id Is Nothing Then Return
+        Dim student As String = getUserId
+        Dim es As ExamSystem = ExamSystem.getExamSystem(id)
+        If es Is Nothing Then Return
+        Dim flag As Boolean = es.deleteGrade(student, "")
+        If flag Then
+            If Not Page.ClientScript.IsClientScriptBlockRegistered("a") Then
+                Dim sc As String = "alert('" & GetGlobalResourceObject("globalization", "success") & "')"
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "a", sc, True)
+            End If
+        Else
+            If Not Page.ClientScript.IsClientScriptBlockRegistered("b") Then
+                Dim sc As String = "alert('" & GetGlobalResourceObject("globalization", "fail") & "')"
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "a", sc, True)
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads up to five bands from the form fields grade1..grade5 and min1..min5. It stops at the
+    ''' first empty grade name, so grade1="A", grade2="", grade3="C" saves only A.
+    ''' </summary>
+    Protected Sub Butn_save_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Butn_save.Click
+        Dim id As String = Request.QueryString("id")
+        If id = "" Or id Is Nothing Then Return
+        Dim student As String = getUserId
+        Dim gradeValueList As Dictionary(Of String, Decimal) = New Dictionary(Of String, Decimal)
+        For i As Short = 1 To 5
+            Dim grade As String = ""
+            grade = Request.Form("grade" + CStr(i))
+            If grade = "" Or grade Is Nothing Then
+                Exit For
+            End If
+            ' The minimum goes through Short before widening to Decimal. Fractions are rounded, so
+            ' "59.5" becomes 60, and non-numeric text or values outside -32768..32767 throw.
+            Dim minValue As Decimal = CShort(Request.Form("min" + CStr(i)))
+            ' Dictionary.Add throws if the same grade name is posted twice.
+            gradeValueList.Add(grade, minValue)
+        Next
+        Dim es As ExamSystem = ExamSystem.getExamSystem(id)
+        If es Is Nothing Then Return
+        Dim flag As Boolean = es.insertGrade(gradeValueList, student, "")
+        If flag Then
+            ' Without a "from" parameter the page stays and shows an alert. Otherwise it returns
+            ' to kslist.aspx for the same exam.
+            If Request.QueryString("from") = "" Then
+                If Not Page.ClientScript.IsClientScriptBlockRegistered("a") Then
+                    Dim sc As String = "alert('" & GetGlobalResourceObject("globalization", "success") & "')"
+                    Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "a", sc, True)
+                End If
+            Else
+                Response.Redirect("kslist.aspx?id=" + Server.UrlEncode(id), True)
+            End If
+        Else
+            If Not Page.ClientScript.IsClientScriptBlockRegistered("b") Then
+                Dim sc As String = "alert('" & GetGlobalResourceObject("globalization", "fail") & "')"
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "a", sc, True)
+            End If
+        End If
+    End Sub
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' The id comes from the query string, so it is HTML-encoded before it is shown.
+        Me.L_name.Text = Server.HtmlEncode(Request.QueryString("id"))
+    End Sub
+
+End Class

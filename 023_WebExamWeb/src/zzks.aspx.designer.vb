@@ -1,0 +1,14 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class zzks
+
+    '''<summary>
+    '''DataGrid2 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DataGrid2 As Global.System.Web.UI.WebControls.DataGrid
+End Class
