@@ -20,7 +20,7 @@ Namespace NotePaperSystem
         ''' 返回批注总数
         ''' </summary>
         Public Function count() As Integer
-            Dim nodePath As String = String.Format("{0}", Note.p_name_note)
+            Dim nodePath As String = String.Format("{0}", Note.p_node_name)
             Return p_notesNode.SelectNodes(nodePath).Count
         End Function
 
@@ -41,7 +41,7 @@ Namespace NotePaperSystem
         ''' 根据ID返回批注
         ''' </summary>
         Public Function getNoteById(ByVal noteId As String) As Note
-            Dim nodePath As String = String.Format("{2}[@{0}='{1}']", Note.p_attr_id, noteId, Note.p_name_note)
+            Dim nodePath As String = String.Format("{2}[@{0}='{1}']", Note.p_node_attr_id, noteId, Note.p_node_name)
             Dim noteNode As XmlNode = p_notesNode.SelectSingleNode(nodePath)
             If Not noteNode Is Nothing Then
 
@@ -54,7 +54,7 @@ Namespace NotePaperSystem
         ''' 根据位置返回批注
         ''' </summary>
         Public Function getNoteByIndex(ByVal index As Integer) As Note
-            Dim nodePath As String = String.Format("{0}", Note.p_name_note)
+            Dim nodePath As String = String.Format("{0}", Note.p_node_name)
 
             Dim parents As XmlNodeList = p_notesNode.SelectNodes(nodePath)
 
@@ -93,7 +93,7 @@ Namespace NotePaperSystem
         ''' 移除便签
         ''' </summary>
         Public Function removeChild(ByVal noteId As String) As Boolean
-            Dim nodePath As String = String.Format("{2}[@{0}='{1}']", Note.p_attr_id, noteId, Note.p_name_note)
+            Dim nodePath As String = String.Format("{2}[@{0}='{1}']", Note.p_node_attr_id, noteId, Note.p_node_name)
             Dim pNode As XmlNode = p_notesNode.SelectSingleNode(nodePath)
             If Not pNode Is Nothing Then
                 pNode.ParentNode.RemoveChild(pNode)

@@ -1,0 +1,17 @@
+Imports System.Security.Principal
+
+Namespace Global.ASP
+    ''' <summary>
+    ''' 站点的应用程序类：每个请求的用户带上表单票据（UserData）中的角色。
+    ''' </summary>
+    Public Class global_asax
+        Inherits System.Web.HttpApplication
+
+        Protected Sub Application_AuthenticateRequest(ByVal sender As Object, ByVal e As EventArgs)
+            If Context.User Is Nothing OrElse Not Context.User.Identity.IsAuthenticated Then Return
+            Dim id As FormsIdentity = TryCast(Context.User.Identity, FormsIdentity)
+            If id Is Nothing Then Return
+            Context.User = New GenericPrincipal(id, id.Ticket.UserData.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries))
+        End Sub
+    End Class
+End Namespace
