@@ -77,7 +77,7 @@ Partial Class cms_admin_checkupCMS
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As Content = Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
                     If Not con Is Nothing Then
                         If con.delete(ser, errMsg) Then
                             ' The grid is rebound on the current page after every successful item,
@@ -116,7 +116,7 @@ Partial Class cms_admin_checkupCMS
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As Content = Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
                     If Not con Is Nothing Then
                         If con.setStatus(ser, WebExam.DAL.ContentTable.statusEnum.denied, errMsg) Then
                             bound(PageNumbersPager1.CurrentPageNumber)
@@ -154,7 +154,7 @@ Partial Class cms_admin_checkupCMS
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As Content = Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
                     If Not con Is Nothing Then
                         If con.setStatus(ser, WebExam.DAL.ContentTable.statusEnum.allowed, errMsg) Then
                             bound(PageNumbersPager1.CurrentPageNumber)

@@ -2,6 +2,12 @@ Imports System.Web.UI.WebControls
 Imports WebExam.BLL
 Partial Public Class cms_admin_myArticle
     Inherits System.Web.UI.Page
+
+    Public Shadows ReadOnly Property Master() As WebExam.Web.Page
+        Get
+            Return CType(MyBase.Master, WebExam.Web.Page)
+        End Get
+    End Property
     Implements System.Web.SessionState.IRequiresSessionState
 
     Protected WithEvents GridView1 As Global.System.Web.UI.WebControls.GridView

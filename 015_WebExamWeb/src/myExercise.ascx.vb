@@ -56,12 +56,12 @@ Partial Class cms_admin_myExercise
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As Content = Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
                     If Not con Is Nothing Then
                         If con.delete(ser, errMsg) Then
                             ' After each successful delete the grid is rebound to the current
                             ' page, restricted to myExercise content.
-                            bound(PageNumbersPager1.CurrentPageNumber, Content.contentEnum.myExercise)
+                            bound(PageNumbersPager1.CurrentPageNumber, BLL.Content.contentEnum.myExercise)
                         Else
                             Master.displayMsg(errMsg, Global.WebExam.Web.Page.iconType.error, Nothing, Global.WebExam.Web.Page.buttonType.ok)
                             Exit For
@@ -79,7 +79,7 @@ Partial Class cms_admin_myExercise
         If Not Page.IsPostBack Then '第一次加载页面时
             ' On first load only page 1 of myExercise content is shown. Postbacks rebind only
             ' through the delete handler.
-            bound(1, Content.contentEnum.myExercise)
+            bound(1, BLL.Content.contentEnum.myExercise)
             PageNumbersPager1.CurrentPageNumber = 1
         End If
     End Sub

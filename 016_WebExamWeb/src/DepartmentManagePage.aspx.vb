@@ -16,7 +16,7 @@ Partial Public Class DepartmentManagePage
         ' An empty department id, name or user id is treated as bad data before CLng runs on the
         ' id.
         If Len(sPartId) = 0 Or Len(newChildName) = 0 Or Len(userid) = 0 Then
-            Master.displayMsg(Resources.globalization.dataerror, Page.iconType.fail, Nothing, Page.buttonType.ok)
+            Master.displayMsg(Resources.globalization.dataerror, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         Else
             Dim partId As Long = CLng(sPartId)
             Dim msg As String = Nothing
@@ -31,7 +31,7 @@ Partial Public Class DepartmentManagePage
             Dim dpt As DepartmentSystem = DepartmentSystem.addChild(urs, partId, newChildName, False, False, msg)
             If dpt Is Nothing Then
                 '失败
-                Master.displayMsg(msg, Page.iconType.fail, Nothing, Page.buttonType.ok)
+                Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
             Else
 
                 ' Old children are cleared before repopulating, so the list is rebuilt from stored
@@ -203,10 +203,10 @@ Partial Public Class DepartmentManagePage
                 If ds.updateName(urs, TB_partName.Text, res) Then
                     selectedNode.Text = TB_partName.Text
                 Else
-                    Master.displayMsg(res, Page.iconType.fail, Nothing, Page.buttonType.ok)
+                    Master.displayMsg(res, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
                 End If
             Else
-                Me.Master.displayMsg(Resources.globalization.objnotexist, PageBase.iconType.fail, Nothing, Page.buttonType.ok)
+                Me.Master.displayMsg(Resources.globalization.objnotexist, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
             End If
 
         End If
@@ -256,10 +256,10 @@ Partial Public Class DepartmentManagePage
             If ds.updateSelfRegAndSelfModifyProfile(urs, aliasName, CB_selfReg.Checked, CB_selfModifyProfile.Checked, selfRegEx, msg) Then
 
             Else
-                Master.displayMsg(msg, Page.iconType.fail, Nothing, Page.buttonType.ok)
+                Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
             End If
         Else
-            Me.Master.displayMsg(Resources.globalization.objnotexist, PageBase.iconType.fail, Nothing, Page.buttonType.ok)
+            Me.Master.displayMsg(Resources.globalization.objnotexist, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 
@@ -299,10 +299,10 @@ Partial Public Class DepartmentManagePage
                     Next
                 End If
             Else
-                Master.displayMsg(msg, Page.iconType.fail, Nothing, Page.buttonType.ok)
+                Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
             End If
         Else
-            Me.Master.displayMsg(Resources.globalization.objnotexist, PageBase.iconType.fail, Nothing, Page.buttonType.ok)
+            Me.Master.displayMsg(Resources.globalization.objnotexist, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 
@@ -340,10 +340,10 @@ Partial Public Class DepartmentManagePage
                     Next
                 End If
             Else
-                Master.displayMsg(msg, Page.iconType.fail, Nothing, Page.buttonType.ok)
+                Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
             End If
         Else
-            Me.Master.displayMsg(Resources.globalization.objnotexist, PageBase.iconType.fail, Nothing, Page.buttonType.ok)
+            Me.Master.displayMsg(Resources.globalization.objnotexist, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 
@@ -381,10 +381,10 @@ Partial Public Class DepartmentManagePage
                     Next
                 End If
             Else
-                Master.displayMsg(msg, Page.iconType.fail, Nothing, Page.buttonType.ok)
+                Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
             End If
         Else
-            Me.Master.displayMsg(Resources.globalization.objnotexist, PageBase.iconType.fail, Nothing, Page.buttonType.ok)
+            Me.Master.displayMsg(Resources.globalization.objnotexist, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 
@@ -422,10 +422,10 @@ Partial Public Class DepartmentManagePage
                     Next
                 End If
             Else
-                Master.displayMsg(msg, Page.iconType.fail, Nothing, Page.buttonType.ok)
+                Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
             End If
         Else
-            Me.Master.displayMsg(Resources.globalization.objnotexist, PageBase.iconType.fail, Nothing, Page.buttonType.ok)
+            Me.Master.displayMsg(Resources.globalization.objnotexist, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 
@@ -446,7 +446,7 @@ Partial Public Class DepartmentManagePage
             selectedNode.Parent.Selected = True
             selectedNode.Parent.ChildNodes.Remove(selectedNode)
         Else
-            Master.displayMsg(msg, Page.iconType.fail, Nothing, Page.buttonType.ok)
+            Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 End Class

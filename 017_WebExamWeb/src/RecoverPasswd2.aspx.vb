@@ -70,9 +70,9 @@ Public Class secure_RecoverPasswd2
             ' On failure msg carries the text shown to the user; on success the message box leads
             ' on to logon.aspx.
             If Membership.findPasswordByEmail(userid, email, msg) Then
-                Me.Master.displayMsg(Resources.globalization.passwordSended, Page.iconType.Success, "logon.aspx")
+                Me.Master.displayMsg(Resources.globalization.passwordSended, WebExam.Web.Page.iconType.Success, "logon.aspx")
             Else
-                Me.Master.displayMsg(msg, Page.iconType.Error)
+                Me.Master.displayMsg(msg, WebExam.Web.Page.iconType.Error)
             End If
 
         End If

@@ -31,11 +31,17 @@ Partial Public Class Frame
     Public Enum buttonType
         OKonly = 0
         OKcancel = 1
+        ok = OKonly
+        none = OKonly
     End Enum
 
     Public Enum iconType
         warning = 0
         info = 1
         err = 2
+        alert = warning
+        ok = info
+        [error] = err
+        errorLog = err
     End Enum
 End Class

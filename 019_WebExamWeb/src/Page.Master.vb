@@ -43,11 +43,21 @@ Partial Public Class Page
     Public Enum buttonType
         OKonly = 0
         OKcancel = 1
+        ok = OKonly
+        none = OKonly
     End Enum
 
     Public Enum iconType
         warning = 0
         info = 1
         err = 2
+        alert = warning
+        inofrmation = info
+        success = info
+        [error] = err
+        error_ = err
+        errorLog = err
+        fail = err
+        IconError = err
     End Enum
 End Class

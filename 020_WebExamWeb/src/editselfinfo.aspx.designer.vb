@@ -186,9 +186,9 @@ Partial Public Class secure_editselfinfo
     '''<remarks>
     '''自动生成。
     '''</remarks>
-    Public Shadows ReadOnly Property Master() As Global.Page
+    Public Shadows ReadOnly Property Master() As Global.WebExam.Web.Page
         Get
-            Return CType(MyBase.Master, Global.Page)
+            Return CType(MyBase.Master, Global.WebExam.Web.Page)
         End Get
     End Property
 End Class

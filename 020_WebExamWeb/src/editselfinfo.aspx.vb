@@ -76,13 +76,13 @@ Partial Public Class secure_editselfinfo
                     Dim filetype As String = Path.GetExtension(filename)
                     ' The extension is compared case-insensitively, so ".JPG" also passes.
                     If Not filetype.ToLower.Equals(".jpg") Then
-                        Master.displayMsg(Resources.globalization.photoFormatMsg, Global.Page.iconType.warning, Nothing, Global.Page.buttonType.ok)
+                        Master.displayMsg(Resources.globalization.photoFormatMsg, WebExam.Web.Page.iconType.warning, Nothing, WebExam.Web.Page.buttonType.ok)
                         Exit Sub
                     End If
                     ' 51200 bytes is 50 × 1024, which is 50 KB. It shows the same message as a
                     ' wrong format.
                     If i > 51200 Then  '限定50KB 
-                        Master.displayMsg(Resources.globalization.photoFormatMsg, Global.Page.iconType.warning, Nothing, Global.Page.buttonType.ok)
+                        Master.displayMsg(Resources.globalization.photoFormatMsg, WebExam.Web.Page.iconType.warning, Nothing, WebExam.Web.Page.buttonType.ok)
                         Exit Sub
                     End If
                 End If

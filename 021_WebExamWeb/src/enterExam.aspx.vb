@@ -87,7 +87,7 @@ Partial Class enterExam
                 If (Not String.IsNullOrEmpty([try])) AndAlso [try].ToLower() = "true" Then
                     Dim titlename As String = e.Item.Cells(1).Text
                     Dim hellmark As String = e.Item.Cells(8).Text
-                    e.Item.Cells(8).Text = Grade.getLevel(titlename, hellmark)
+                    e.Item.Cells(8).Text = BLL.Exam.Grade.getLevel(titlename, hellmark)
                 End If
 
         End Select

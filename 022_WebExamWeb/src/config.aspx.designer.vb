@@ -196,9 +196,9 @@ Partial Public Class secure_onlysystem_config
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Public Shadows ReadOnly Property Master() As WebExam.Web.SysSite
+    Public Shadows ReadOnly Property Master() As WebExam.Web.Page
         Get
-            Return CType(MyBase.Master, WebExam.Web.SysSite)
+            Return CType(MyBase.Master, WebExam.Web.Page)
         End Get
     End Property
 End Class

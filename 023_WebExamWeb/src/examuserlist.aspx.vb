@@ -31,12 +31,12 @@ Partial Class examuserlist
             If Not ExamineeList Is Nothing Then
                 msg = Nothing
                 If lGroup > -1 AndAlso Not ExamineeList.addExamineesBySubDepart(getUserId, lGroup, msg) Then
-                    Master.displayMsg(msg, Page.iconType.IconError)
+                    Master.displayMsg(msg, WebExam.Web.Page.iconType.IconError)
                     Exit Sub
                 End If
                 If lPart > -1 Then
                     If Not ExamineeList.addExamineesByDepart(getUserId, lPart, msg) Then
-                        Master.displayMsg(msg, Page.iconType.IconError)
+                        Master.displayMsg(msg, WebExam.Web.Page.iconType.IconError)
                         Exit Sub
                     End If
                 Else
@@ -45,7 +45,7 @@ Partial Class examuserlist
                         Dim sUserID As String
                         For Each sUserID In arrUsersIDs
                             If Not ExamineeList.addExaminee(getUserId, sUserID, msg) Then
-                                Master.displayMsg(msg, Page.iconType.IconError)
+                                Master.displayMsg(msg, WebExam.Web.Page.iconType.IconError)
                                 Exit Sub
                             End If
                         Next
@@ -252,7 +252,7 @@ Partial Class examuserlist
                 If (exam.alignExameeIp(userId, ip1, ip2, examineeIds, msg)) Then
                     refreshPage()
                 Else
-                    Master.displayMsg(msg, Page.iconType.IconError)
+                    Master.displayMsg(msg, WebExam.Web.Page.iconType.IconError)
                 End If
         End Select
     End Sub
@@ -285,7 +285,7 @@ Partial Class examuserlist
             Response.Write("alert('" & GetGlobalResourceObject("globalization", "success") & "')")
             Response.Write("</script>")
         Else
-            Master.displayMsg(sTmp, Page.iconType.IconError)
+            Master.displayMsg(sTmp, WebExam.Web.Page.iconType.IconError)
         End If
     End Sub
 
@@ -312,7 +312,7 @@ Partial Class examuserlist
         If (exam.reEnterExam(getUserId, users, sTmp)) Then
             refreshPage()
         Else
-            Master.displayMsg(sTmp, Page.iconType.IconError)
+            Master.displayMsg(sTmp, WebExam.Web.Page.iconType.IconError)
         End If
     End Sub
 

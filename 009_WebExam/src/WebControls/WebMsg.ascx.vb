@@ -15,12 +15,18 @@ Public Class WebMsg
     Public Enum buttonType
         OKonly
         OKcancel
+        ok = OKonly
+        cancel = OKcancel
     End Enum
 
     Public Enum iconType
         warning
         info
         err
+        information = info
+        [error] = err
+        _error = err
+        critical = err
     End Enum
 #End Region
 
