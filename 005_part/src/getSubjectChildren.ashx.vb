@@ -1,7 +1,7 @@
 Imports System.Web
 Imports System.Web.Services
 Imports System
-Imports System.Data.SqlClient
+Imports MySqlConnector
 
 Imports WebExam
 

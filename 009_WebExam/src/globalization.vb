@@ -63,6 +63,8 @@ Namespace Global.Resources
         Public Shared ReadOnly Property userIdRegex As String = GetString("userIdRegex")
         Public Shared ReadOnly Property userIdUsed As String = GetString("userIdUsed")
         Public Shared ReadOnly Property userIsNotExsits As String = GetString("userIsNotExsits")
+        Public Shared ReadOnly Property passwordError As String = GetString("passwordError")
+        Public Shared ReadOnly Property userExpired As String = GetString("userExpired")
         Public Shared ReadOnly Property userPassworRestOk As String = GetString("userPassworRestOk")
     End Class
 End Namespace

@@ -1,7 +1,7 @@
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Configuration
-Imports System.Data.SqlClient
+Imports MySqlConnector
 
 Public Class ExamEndDatePage
     Inherits PageBase
@@ -10,19 +10,19 @@ Public Class ExamEndDatePage
     Protected WithEvents DataGrid2 As DataGrid
     Protected WithEvents BtnQ As Button
 
-    Protected WithEvents SqlContenet As SqlConnection
-    Protected WithEvents cmd As SqlCommand
+    Protected WithEvents SqlContenet As MySqlConnection
+    Protected WithEvents cmd As MySqlCommand
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        SqlContenet = New System.Data.SqlClient.SqlConnection()
+        SqlContenet = New MySqlConnection()
 
-        cmd = New System.Data.SqlClient.SqlCommand()
+        cmd = New MySqlCommand()
 
         'cmd
         cmd.CommandText = "sl_exam_finish"
         cmd.CommandType = System.Data.CommandType.StoredProcedure
         cmd.Connection = SqlContenet
-        cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@endTime", System.Data.SqlDbType.SmallDateTime))
+        cmd.Parameters.Add(New MySqlParameter("@endTime", MySqlDbType.DateTime))
 
     End Sub
 
@@ -34,9 +34,9 @@ Public Class ExamEndDatePage
     ''' DataBind reads every row from the open reader, so the reader and connection may be closed
     ''' only after binding.
     ''' </summary>
-    Private Sub FillGrid(ByVal currentSqlCommand As SqlCommand)
+    Private Sub FillGrid(ByVal currentSqlCommand As MySqlCommand)
 
-        Dim currentDataReader As SqlDataReader
+        Dim currentDataReader As MySqlDataReader
 
         SqlContenet.Open()
 

@@ -1,4 +1,4 @@
-Imports System.Data.SqlClient
+Imports MySqlConnector
 Imports WebExam.BLL.User
 
 Public Class assignment
@@ -36,7 +36,7 @@ Public Class assignment
         '//如果有已经开始的作业，就把检查作业情况的列表显示出来，否则隐藏起来
         Dim usys As UserSystem = UserSystem.getInstance(getUserId())
         If Not (usys Is Nothing) AndAlso Not usys.lockedExamState Then
-            Dim rs2 As SqlDataReader
+            Dim rs2 As MySqlDataReader
             rs2 = usys.myCheckTask()
             Repeater_check.DataSource = rs2
             Repeater_check.DataBind()

@@ -1,0 +1,37 @@
+-- 网络考试系统的数据库结构；BLL.Install.InstallApplication 在空库上执行（可重复执行）。
+CREATE TABLE IF NOT EXISTS department (
+    departId BIGINT AUTO_INCREMENT PRIMARY KEY,
+    parentId BIGINT NOT NULL DEFAULT 0,
+    departName VARCHAR(100) NOT NULL
+) DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE IF NOT EXISTS users (
+    userId VARCHAR(50) PRIMARY KEY,
+    password VARCHAR(50) NOT NULL,
+    userName VARCHAR(50) NULL,
+    departId BIGINT NOT NULL DEFAULT 0,
+    lifeToDate DATETIME NULL,
+    lockedExamState TINYINT(1) NOT NULL DEFAULT 0
+) DEFAULT CHARSET=utf8mb4;
+
+-- 用户的角色；rangeId 是角色的范围（部门或科目的编号，0 为全部）。
+CREATE TABLE IF NOT EXISTS user_roles (
+    userId VARCHAR(50) NOT NULL,
+    role INT NOT NULL,
+    rangeId BIGINT NOT NULL DEFAULT 0,
+    PRIMARY KEY (userId, role, rangeId)
+) DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE IF NOT EXISTS log (
+    logId BIGINT AUTO_INCREMENT PRIMARY KEY,
+    logTime DATETIME NOT NULL,
+    userId VARCHAR(50) NULL,
+    ip VARCHAR(50) NULL,
+    message TEXT NOT NULL
+) DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE IF NOT EXISTS online_users (
+    userId VARCHAR(50) PRIMARY KEY,
+    ip VARCHAR(50) NULL,
+    lastTime DATETIME NOT NULL
+) DEFAULT CHARSET=utf8mb4;
