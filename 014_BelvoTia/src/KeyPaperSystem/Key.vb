@@ -120,6 +120,7 @@ Namespace KeyPaperSystem
         Public Enum scoreModeEnum As Integer
             all = 0
             enumKey = 1
+            averaget = all
         End Enum
         ''' <summary>
         ''' Falls back to the nearest enclosing key that has an id. It returns Nothing once the walk

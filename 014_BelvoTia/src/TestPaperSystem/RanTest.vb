@@ -217,7 +217,7 @@ Namespace TestPaperSystem
             If all Then
                 p_testsNode = paperMain.SelectNodes(String.Format("//{0}", RanTest.p_name_test))
             Else
-                p_testsNode = paperMain.SelectNodes("test")
+                p_testsNode = paperMain.SelectNodes(RanTest.p_name_test)
             End If
         End Sub
 

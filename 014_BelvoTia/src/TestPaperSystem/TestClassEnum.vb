@@ -9,5 +9,13 @@ Public Enum TestClassEnum
     readTest = 8
     VRFlow = 10
     upload = 11
+    choice = singleTest
+    ckze = mulTest
+    ckxxk = fillTest
+    gczmc = judgeTest
+    kpkf = answer
+    sdghzskx = ChoiceTest
+    填空题 = fillTest
+    问答题 = answer
 End Enum
 End Namespace
