@@ -1,0 +1,17 @@
+<%@ Page Language="C#" Inherits="WebExam.Web.Toolbar" %>
+<!DOCTYPE html>
+<html>
+<head>
+    <meta http-equiv="Content-Type" content="text/html; charset=utf-8" />
+    <title>菜单</title>
+    <link href="/css/site.css" rel="stylesheet" type="text/css" />
+</head>
+<body>
+    <ul>
+        <li><a href="secure/assignment.aspx" target="main">我的工作</a></li>
+        <li><a href="Index.aspx" target="main">首页</a></li>
+        <li><a href="readme.htm" target="main">关于</a></li>
+        <li><a href="logout.aspx" target="_top">退出</a></li>
+    </ul>
+</body>
+</html>
