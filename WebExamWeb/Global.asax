@@ -1,0 +1,1 @@
+<%@ Application ClassName="WebExamApplication" Inherits="ASP.global_asax" Language="C#" %>
