@@ -1,6 +1,7 @@
 Namespace Global.Resources
     ''' <summary>
-    ''' 站点的文字资源（App_GlobalResources/globalization.resx，编进本程序集），供各项目以 Resources.globalization 读取。
+    ''' 站点的文字资源（globalization.resx，编进本程序集），供各项目以 Resources.globalization 读取。
+    ''' 不放在 App_GlobalResources：Mono 编译那里的资源时把引用程序集的警告当作错误。
     ''' </summary>
     Public Class globalization
         Private Shared ReadOnly manager As New System.Resources.ResourceManager("Resources.globalization", GetType(globalization).Assembly)

@@ -68,7 +68,7 @@ Partial Class logon
 
             Dim redirect As String = FormsAuthentication.GetRedirectUrl("*", True)
 
-            If redirect.ToLower = "/default.aspx" Then
+            If Request.QueryString("ReturnUrl") Is Nothing Then
                 redirect = ""
             End If
 
@@ -146,7 +146,7 @@ Partial Class logon
 
             Dim redirect As String = FormsAuthentication.GetRedirectUrl("*", True)
 
-            If redirect.ToLower = "/default.aspx" Then
+            If Request.QueryString("ReturnUrl") Is Nothing Then
                 redirect = ""
             End If
 
