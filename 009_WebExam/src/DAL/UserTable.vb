@@ -8,6 +8,11 @@ Namespace DAL
             Public lifeToDate As Date?
         End Class
 
+        ''' <summary>用户登录：记为在线。</summary>
+        Friend Shared Sub userLogin(ByVal userId As String, ByVal ip As String)
+            Db.Execute("REPLACE INTO online_users (userId, ip, lastTime) VALUES (@p0, @p1, NOW())", userId, ip)
+        End Sub
+
         ''' <summary>用户退出：从在线用户中去掉。</summary>
         Public Shared Sub userLogout(ByVal userId As String)
             Db.Execute("DELETE FROM online_users WHERE userId=@p0", userId)

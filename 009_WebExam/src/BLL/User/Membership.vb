@@ -22,7 +22,7 @@ Namespace BLL.User
                 msg = Resources.globalization.userExpired
                 Return False
             End If
-            Db.Execute("REPLACE INTO online_users (userId, ip, lastTime) VALUES (@p0, @p1, NOW())", userId, ip)
+            UserTable.userLogin(userId, ip)
             Return True
         End Function
 
