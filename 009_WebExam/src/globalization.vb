@@ -4,7 +4,7 @@ Namespace Global.Resources
     ''' 不放在 App_GlobalResources：Mono 编译那里的资源时把引用程序集的警告当作错误。
     ''' </summary>
     Public Class globalization
-        Private Shared ReadOnly manager As New System.Resources.ResourceManager("Resources.globalization", GetType(globalization).Assembly)
+        Friend Shared ReadOnly manager As New System.Resources.ResourceManager("Resources.globalization", GetType(globalization).Assembly)
 
         Private Shared Function GetString(ByVal key As String) As String
             Return manager.GetString(key)
@@ -67,5 +67,35 @@ Namespace Global.Resources
         Public Shared ReadOnly Property passwordError As String = GetString("passwordError")
         Public Shared ReadOnly Property userExpired As String = GetString("userExpired")
         Public Shared ReadOnly Property userPassworRestOk As String = GetString("userPassworRestOk")
+    End Class
+
+    ''' <summary>
+    ''' 让 GetGlobalResourceObject("globalization", 键) 读同一份资源（Web.config 的 globalization resourceProviderFactoryType）。
+    ''' </summary>
+    Public Class ResourceProviderFactory
+        Inherits System.Web.Compilation.ResourceProviderFactory
+
+        Public Overrides Function CreateGlobalResourceProvider(ByVal classKey As String) As System.Web.Compilation.IResourceProvider
+            If classKey.EndsWith("globalization") Then Return New Provider()
+            Return Nothing
+        End Function
+
+        Public Overrides Function CreateLocalResourceProvider(ByVal virtualPath As String) As System.Web.Compilation.IResourceProvider
+            Return Nothing
+        End Function
+
+        Private Class Provider
+            Implements System.Web.Compilation.IResourceProvider
+
+            Public Function GetObject(ByVal resourceKey As String, ByVal culture As System.Globalization.CultureInfo) As Object Implements System.Web.Compilation.IResourceProvider.GetObject
+                Return globalization.manager.GetObject(resourceKey, culture)
+            End Function
+
+            Public ReadOnly Property ResourceReader As System.Resources.IResourceReader Implements System.Web.Compilation.IResourceProvider.ResourceReader
+                Get
+                    Return Nothing
+                End Get
+            End Property
+        End Class
     End Class
 End Namespace
