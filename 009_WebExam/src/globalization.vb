@@ -67,6 +67,14 @@ Namespace Global.Resources
         Public Shared ReadOnly Property passwordError As String = GetString("passwordError")
         Public Shared ReadOnly Property userExpired As String = GetString("userExpired")
         Public Shared ReadOnly Property userPassworRestOk As String = GetString("userPassworRestOk")
+        Public Shared ReadOnly Property departNotEmpty As String = GetString("departNotEmpty")
+        Public Shared ReadOnly Property selfRegClosed As String = GetString("selfRegClosed")
+        Public Shared ReadOnly Property checkCodeError As String = GetString("checkCodeError")
+        Public Shared ReadOnly Property emailNotMatch As String = GetString("emailNotMatch")
+        Public Shared ReadOnly Property noPwdQuestion As String = GetString("noPwdQuestion")
+        Public Shared ReadOnly Property answerError As String = GetString("answerError")
+        Public Shared ReadOnly Property findPasswordMailSubject As String = GetString("findPasswordMailSubject")
+        Public Shared ReadOnly Property findPasswordMailBody As String = GetString("findPasswordMailBody")
     End Class
 
     ''' <summary>

@@ -35,6 +35,14 @@ Namespace DAL
             Return list
         End Function
 
+        Friend Shared Function getRoleUsers(ByVal role As RoleEnumData, ByVal rangeId As Long) As List(Of UserRoleData)
+            Dim list As New List(Of UserRoleData)
+            For Each r As DataRow In Db.Table("SELECT userId FROM user_roles WHERE role=@p0 AND rangeId=@p1 ORDER BY userId", CInt(role), rangeId).Rows
+                list.Add(New UserRoleData With {.userId = r("userId"), .role = role, .rangeId = rangeId})
+            Next
+            Return list
+        End Function
+
         Friend Shared Sub addRole(ByVal userId As String, ByVal role As RoleEnumData, ByVal rangeId As Long)
             Db.Execute("INSERT IGNORE INTO user_roles (userId, role, rangeId) VALUES (@p0, @p1, @p2)", userId, CInt(role), rangeId)
         End Sub

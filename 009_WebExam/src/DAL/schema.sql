@@ -2,7 +2,12 @@
 CREATE TABLE IF NOT EXISTS department (
     departId BIGINT AUTO_INCREMENT PRIMARY KEY,
     parentId BIGINT NOT NULL DEFAULT 0,
-    departName VARCHAR(100) NOT NULL
+    departName VARCHAR(100) NOT NULL,
+    aliasName VARCHAR(100) NULL,
+    orderNo INT NOT NULL DEFAULT 0,
+    selfReg TINYINT(1) NOT NULL DEFAULT 0,
+    selfRegEx INT NULL,
+    selfModifyProfile TINYINT(1) NOT NULL DEFAULT 0
 ) DEFAULT CHARSET=utf8mb4;
 
 CREATE TABLE IF NOT EXISTS users (
@@ -11,7 +16,13 @@ CREATE TABLE IF NOT EXISTS users (
     userName VARCHAR(50) NULL,
     departId BIGINT NOT NULL DEFAULT 0,
     lifeToDate DATETIME NULL,
-    lockedExamState TINYINT(1) NOT NULL DEFAULT 0
+    lockedExamState TINYINT(1) NOT NULL DEFAULT 0,
+    email VARCHAR(100) NULL,
+    question VARCHAR(100) NULL,
+    answer VARCHAR(100) NULL,
+    birthday DATETIME NULL,
+    isMan TINYINT(1) NOT NULL DEFAULT 1,
+    checkCode VARCHAR(50) NULL
 ) DEFAULT CHARSET=utf8mb4;
 
 -- 用户的角色；rangeId 是角色的范围（部门或科目的编号，0 为全部）。

@@ -67,7 +67,12 @@ Namespace BLL.User
             Return True
         End Function
 
-        Private ReadOnly Property isSystemAdmin As Boolean
+        ''' <summary>角色 role 在范围 rangeId 上的全部用户。</summary>
+        Public Shared Function getRoleUsers(ByVal role As RoleEnumData, ByVal rangeId As Long) As List(Of UserRoleData)
+            Return UserRolesTable.getRoleUsers(role, rangeId)
+        End Function
+
+        Friend ReadOnly Property isSystemAdmin As Boolean
             Get
                 Return roles.Any(Function(r) r.role = RoleEnumData.systemAdmin)
             End Get

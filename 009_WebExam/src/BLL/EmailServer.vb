@@ -1,0 +1,46 @@
+Imports System.Configuration
+Imports System.Net.Configuration
+Imports System.Net.Mail
+Imports System.Web
+Imports System.Web.Configuration
+
+Namespace BLL
+    ''' <summary>发送邮件；邮件服务器与发件人是 Web.config 的 system.net/mailSettings。</summary>
+    Public Class EmailServer
+        ''' <summary>发一封邮件；cc、bcc 为逗号分开的地址，attachments 为逗号分开的文件路径（可为空）。失败时 msg 为原因。</summary>
+        Public Shared Function SendMail(ByVal toAddress As String, ByVal subject As String, ByVal body As String, ByVal isHtml As Boolean, ByVal cc As String, ByVal bcc As String, ByVal attachments As String, ByRef msg As String) As Boolean
+            Try
+                Dim smtp As SmtpSection = ConfigurationManager.GetSection("system.net/mailSettings/smtp")
+                Using m As New MailMessage(smtp.From, toAddress, subject, body), client As New SmtpClient()
+                    m.IsBodyHtml = isHtml
+                    m.SubjectEncoding = Text.Encoding.UTF8
+                    m.BodyEncoding = Text.Encoding.UTF8
+                    If Not String.IsNullOrEmpty(cc) Then m.CC.Add(cc)
+                    If Not String.IsNullOrEmpty(bcc) Then m.Bcc.Add(bcc)
+                    If Not String.IsNullOrEmpty(attachments) Then
+                        For Each f As String In attachments.Split(","c)
+                            m.Attachments.Add(New Attachment(f))
+                        Next
+                    End If
+                    client.Send(m)
+                End Using
+                Return True
+            Catch ex As Exception
+                msg = ex.Message
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>把邮件服务器（地址、端口、账号、密码）与发件人写入 Web.config 的 system.net/mailSettings。</summary>
+        Public Shared Sub setMailServer(ByVal server As String, ByVal port As Integer, ByVal userId As String, ByVal password As String, ByVal sender As String)
+            Dim config As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration(HttpContext.Current.Request.ApplicationPath)
+            Dim smtp As SmtpSection = CType(config.GetSectionGroup("system.net/mailSettings"), MailSettingsSectionGroup).Smtp
+            smtp.From = sender
+            smtp.Network.Host = server
+            smtp.Network.Port = port
+            smtp.Network.UserName = userId
+            smtp.Network.Password = password
+            config.Save(ConfigurationSaveMode.Modified)
+        End Sub
+    End Class
+End Namespace
