@@ -15,4 +15,12 @@ Partial Public Class selfreg
         ' Rebinds at the pager's current page number.
         Call bound(Me.PageNumbersPager1.CurrentPageNumber)
     End Sub
+
+    ''' <summary>开放自助注册的部门的第 page 页。</summary>
+    Private Sub bound(ByVal page As Integer)
+        Dim pds As New PagedDataSource With {.DataSource = WebExam.BLL.DepartmentSystem.selfRegDeparts(), .AllowPaging = True, .PageSize = 15, .CurrentPageIndex = page - 1}
+        PageNumbersPager1.PageCount = pds.PageCount
+        R_departList.DataSource = pds
+        R_departList.DataBind()
+    End Sub
 End Class

@@ -219,4 +219,10 @@ Partial Public Class department_manage_D
         bound(id, role)
 
     End Sub
+
+    ''' <summary>在对象 id 上担任角色 role 的用户。</summary>
+    Private Sub bound(ByVal id As Long, ByVal role As Integer)
+        Repeater1.DataSource = BLL.User.UserRoleSystem.getRoleUsers(role, id)
+        Repeater1.DataBind()
+    End Sub
 End Class

@@ -292,4 +292,14 @@ Partial Public Class department_manage_userLIst
         End If
     End Sub
 
+    ''' <summary>部门（QueryString id）的用户的第 page 页。</summary>
+    Private Sub bound(ByVal page As Integer)
+        Dim depart As BLL.DepartmentSystem = BLL.DepartmentSystem.getInstance(Val(Request.QueryString("id")))
+        If depart Is Nothing Then Return
+        Dim pds As New PagedDataSource With {.DataSource = depart.users().DefaultView, .AllowPaging = True, .PageSize = pageSize, .CurrentPageIndex = page - 1}
+        PageNumbersPager1.PageCount = pds.PageCount
+        GV_userlist.DataSource = pds
+        GV_userlist.DataBind()
+    End Sub
+
 End Class
