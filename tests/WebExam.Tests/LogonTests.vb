@@ -2,6 +2,7 @@ Imports System.Net
 Imports System.Net.Http
 
 ''' <summary>安装、登录与退出（secure/logon.aspx、logout.aspx）。</summary>
+<Collection("site database")>
 Public Class LogonTests
     Shared Sub New()
         Site.NewClient().GetStringAsync("Install.aspx").Wait()

@@ -61,8 +61,8 @@ Namespace BLL.User
             Dim code As String = Guid.NewGuid().ToString("N")
             UserTable.update(userId, "checkCode=@p1", code)
             Dim r As HttpRequest = HttpContext.Current.Request
-            Dim link As String = r.Url.GetLeftPart(UriPartial.Authority) & VirtualPathUtility.AppendTrailingSlash(r.ApplicationPath) &
-                "secure/restNewPwd.aspx?loginId=" & HttpUtility.UrlEncode(userId) & "&checkcode=" & code
+            Dim link As String = r.Url.GetLeftPart(UriPartial.Authority) & VirtualPathUtility.ToAbsolute("~/secure/restNewPwd.aspx") &
+                "?loginId=" & HttpUtility.UrlEncode(userId) & "&checkcode=" & code
             Return EmailServer.SendMail(email, Resources.globalization.findPasswordMailSubject, String.Format(Resources.globalization.findPasswordMailBody, userId, link), False, Nothing, Nothing, Nothing, msg)
         End Function
 
