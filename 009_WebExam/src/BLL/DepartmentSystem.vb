@@ -92,6 +92,13 @@ Namespace BLL
             Return DepartTable.getSelfRegDeparts()
         End Function
 
+        ''' <summary>部门存在；不存在时 msg 为“部门不存在”。</summary>
+        Friend Shared Function exists(ByVal departId As Long, ByRef msg As String) As Boolean
+            If getInstance(departId) IsNot Nothing Then Return True
+            msg = Resources.globalization.departNotExsit
+            Return False
+        End Function
+
         ''' <summary>doer 能管理该部门：系统管理员，或部门管理员且范围为 0（全部）、该部门或其上级部门。不能时 msg 为“没有权限”。</summary>
         Friend Shared Function canManage(ByVal doer As UserRoleSystem, ByVal departId As Long, ByRef msg As String) As Boolean
             Dim range As List(Of Long) = doer.getRoleRange(UserRoleSystem.enumRole.admin)
@@ -103,11 +110,7 @@ Namespace BLL
 
         ''' <summary>在 parentId 下加一个部门（排在最后）；失败时返回 Nothing，msg 说明原因。</summary>
         Public Shared Function addChild(ByVal doer As UserRoleSystem, ByVal parentId As Long, ByVal name As String, ByVal selfReg As Boolean, ByVal selfModifyProfile As Boolean, ByRef msg As String) As DepartmentSystem
-            If parentId <> 0 AndAlso getInstance(parentId) Is Nothing Then
-                msg = Resources.globalization.departNotExsit
-                Return Nothing
-            End If
-            If Not canManage(doer, parentId, msg) Then Return Nothing
+            If (parentId <> 0 AndAlso Not exists(parentId, msg)) OrElse Not canManage(doer, parentId, msg) Then Return Nothing
             Dim id As Long = DepartTable.addDepart(parentId, name, selfReg, selfModifyProfile)
             clearCache()
             Return getInstance(id)
@@ -162,13 +165,8 @@ Namespace BLL
 
         ''' <summary>删除部门；还有下级部门或用户的部门不能删除。</summary>
         Public Shared Function delPart(ByVal doer As UserRoleSystem, ByVal departId As Long, ByRef msg As String) As Boolean
-            Dim d As DepartmentSystem = getInstance(departId)
-            If d Is Nothing Then
-                msg = Resources.globalization.departNotExsit
-                Return False
-            End If
-            If Not canManage(doer, departId, msg) Then Return False
-            If d.children().Count > 0 OrElse DepartTable.countUsers(departId) > 0 Then
+            If Not (exists(departId, msg) AndAlso canManage(doer, departId, msg)) Then Return False
+            If DepartTable.getChildrenDepart(departId, Nothing).Count > 0 OrElse DepartTable.countUsers(departId) > 0 Then
                 msg = Resources.globalization.departNotEmpty
                 Return False
             End If

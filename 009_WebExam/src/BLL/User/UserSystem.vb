@@ -92,12 +92,8 @@ Namespace BLL.User
 
         ''' <summary>把用户移到部门 departId：doer 须能管理原部门和新部门。</summary>
         Public Function updatePartId(ByVal doer As UserRoleSystem, ByVal departId As Long, ByRef msg As String) As Boolean
-            If DepartmentSystem.getInstance(departId) Is Nothing Then
-                msg = Resources.globalization.departNotExsit
-                Return False
-            End If
-            Return DepartmentSystem.canManage(doer, userDepartmentId, msg) AndAlso DepartmentSystem.canManage(doer, departId, msg) AndAlso
-                UserTable.update(userId, "departId=@p1", departId)
+            Return DepartmentSystem.exists(departId, msg) AndAlso DepartmentSystem.canManage(doer, userDepartmentId, msg) AndAlso
+                DepartmentSystem.canManage(doer, departId, msg) AndAlso UserTable.update(userId, "departId=@p1", departId)
         End Function
 
         Public Function resetPassword(ByVal doer As UserRoleSystem, ByVal newPassword As String, ByRef msg As String) As Boolean
@@ -126,7 +122,7 @@ Namespace BLL.User
         ''' <summary>由 doer（须能管理部门 departId）加一个用户；lifeToDate 为 Nothing 时长期有效。</summary>
         Public Shared Function AddUser(ByVal doer As UserRoleSystem, ByVal departId As Long, ByVal userId As String, ByVal password As String, ByVal email As String, ByVal question As String, ByVal answer As String,
                                        ByVal userName As String, ByVal birthday As Date, ByVal isMan As Boolean, ByVal lifeToDate As Date?, ByRef msg As String) As Boolean
-            Return departExists(departId, msg) AndAlso DepartmentSystem.canManage(doer, departId, msg) AndAlso
+            Return DepartmentSystem.exists(departId, msg) AndAlso DepartmentSystem.canManage(doer, departId, msg) AndAlso
                 createUser(departId, userId, password, email, question, answer, userName, birthday, isMan, lifeToDate, msg)
         End Function
 
@@ -148,7 +144,7 @@ Namespace BLL.User
         ''' </summary>
         Public Shared Function addUsers(ByVal doer As UserRoleSystem, ByVal departId As Long, ByVal userIdPrefix As String, ByVal startNo As Integer, ByVal endNo As Integer, ByVal password As String,
                                         ByVal isMan As Boolean, ByVal lifeToDate As Date?, ByRef addedUsers As List(Of String), ByRef msg As String) As Boolean
-            If Not (departExists(departId, msg) AndAlso DepartmentSystem.canManage(doer, departId, msg)) Then Return False
+            If Not (DepartmentSystem.exists(departId, msg) AndAlso DepartmentSystem.canManage(doer, departId, msg)) Then Return False
             Dim ok As Boolean = True
             For i As Integer = startNo To endNo
                 If createUser(departId, userIdPrefix & i, password, Nothing, Nothing, Nothing, Nothing, Date.MinValue, isMan, lifeToDate, msg) Then
@@ -176,12 +172,6 @@ Namespace BLL.User
         Private Shared Function dateOrNull(ByVal d As Date) As Date?
             If d = Date.MinValue Then Return Nothing
             Return d
-        End Function
-
-        Private Shared Function departExists(ByVal departId As Long, ByRef msg As String) As Boolean
-            If DepartmentSystem.getInstance(departId) IsNot Nothing Then Return True
-            msg = Resources.globalization.departNotExsit
-            Return False
         End Function
 
         ''' <summary>用户名须合乎规则且未被使用。</summary>
