@@ -1,4 +1,5 @@
 -- 网络考试系统的数据库结构；BLL.Install.InstallApplication 在空库上执行（可重复执行）。
+-- 部门树：同级部门按 orderNo 排列；selfRegEx 为自助注册账号的有效天数（NULL 为长期）。
 CREATE TABLE IF NOT EXISTS department (
     departId BIGINT AUTO_INCREMENT PRIMARY KEY,
     parentId BIGINT NOT NULL DEFAULT 0,
@@ -10,6 +11,7 @@ CREATE TABLE IF NOT EXISTS department (
     selfModifyProfile TINYINT(1) NOT NULL DEFAULT 0
 ) DEFAULT CHARSET=utf8mb4;
 
+-- 用户：checkCode 为找回密码邮件中的校验码（用过即清空）；lockedExamState 由“解锁用户”清除。
 CREATE TABLE IF NOT EXISTS users (
     userId VARCHAR(50) PRIMARY KEY,
     password VARCHAR(50) NOT NULL,
