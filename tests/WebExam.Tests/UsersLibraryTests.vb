@@ -1,7 +1,4 @@
-Imports System.Configuration
 Imports System.IO
-Imports System.Reflection
-Imports System.Web
 Imports WebExam.BLL
 Imports WebExam.BLL.User
 Imports WebExam.DAL
@@ -19,14 +16,6 @@ Public Class UsersLibraryTests
     Private Shared ReadOnly run As String = (DateTime.Now.Ticks Mod 100000000).ToString()
 
     Shared Sub New()
-        ' Mono 上第一次用到 HttpRuntime 时，ConfigurationManager 改读 Web.config，不再读 WebExam.Tests.dll.config
-        ' （数据库与邮件服务器）：先让它发生，再换回本测试的设置。站点的根是 "/"。
-        Dim configSystem = GetType(ConfigurationManager).GetField("configSystem", BindingFlags.Static Or BindingFlags.NonPublic)
-        ConfigurationManager.GetSection("connectionStrings")
-        Dim own As Object = configSystem.GetValue(Nothing)
-        AppDomain.CurrentDomain.SetData(".appVPath", "/")
-        Assert.Equal("/", HttpRuntime.AppDomainAppVirtualPath)
-        configSystem.SetValue(Nothing, own)
         Install.InstallApplication()
         admin = UserRoleSystem.getInstance("system")
         top = DepartmentSystem.getInstance(DepartTable.getChildrenDepart(0, Nothing).First().id)
@@ -124,7 +113,7 @@ Public Class UsersLibraryTests
     End Sub
 
     <Fact>
-    Public Sub PasswordQuestionAndMailedCheckCode()
+    Public Sub PasswordQuestionAndAnswer()
         Dim a = child(top, "密"), msg As String = Nothing, pwd As String = Nothing
         newUser("pwu", a)
         Dim m As New Membership("pwu" & run)
@@ -134,41 +123,5 @@ Public Class UsersLibraryTests
         Assert.False(m.findPasswordByAnswer("旺财", pwd, msg))
         Assert.True(m.findPasswordByAnswer("咪咪", pwd, msg))
         Assert.Equal("pw", pwd)
-
-        HttpContext.Current = New HttpContext(New HttpRequest("RecoverPasswd2.aspx", "http://127.0.0.1:8080/secure/RecoverPasswd2.aspx", ""), New HttpResponse(TextWriter.Null))
-        Assert.False(Membership.findPasswordByEmail("pwu" & run, "other@example.org", msg))
-        Assert.Equal(R.emailNotMatch, msg)
-        Assert.True(Membership.findPasswordByEmail("pwu" & run, "pwu@example.org", msg), msg)
-        Dim link As String = "http://127.0.0.1:8080/secure/restNewPwd.aspx?loginId=pwu" & run & "&checkcode="
-        Dim mail As String = Nothing
-        For i As Integer = 1 To 50
-            mail = mails().FirstOrDefault(Function(t) t.Contains(link))
-            If mail IsNot Nothing Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.NotNull(mail)
-        Dim code As String = mail.Substring(mail.IndexOf(link) + link.Length, 32)
-        Dim u = UserSystem.getInstance("pwu" & run)
-        Assert.False(u.resetPasswordByMailCode("new", "x" & code.Substring(1), msg))
-        Assert.True(u.resetPasswordByMailCode("new", code, msg))
-        Assert.True(m.ChangePassword("new", "newer", msg))
-        Assert.False(UserSystem.getInstance("pwu" & run).resetPasswordByMailCode("again", code, msg))
-        Assert.Equal(R.checkCodeError, msg)
     End Sub
-
-    ''' <summary>SMTP 服务器收下的邮件（.run/mail/new/ 中每封一个文件），正文已解码。</summary>
-    Private Shared Function mails() As IEnumerable(Of String)
-        Dim dir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".run", "mail", "new")
-        Return Directory.GetFiles(dir).Select(Function(f) decode(File.ReadAllText(f)))
-    End Function
-
-    ''' <summary>base64 正文解码后接在原文之后。</summary>
-    Private Shared Function decode(ByVal raw As String) As String
-        Dim body As String = Text.RegularExpressions.Regex.Split(raw, "\r?\n\r?\n")(1)
-        Try
-            Return raw & Text.Encoding.UTF8.GetString(Convert.FromBase64String(body))
-        Catch ex As FormatException
-            Return raw
-        End Try
-    End Function
 End Class

@@ -13,10 +13,10 @@ Namespace Common
             End Get
         End Property
 
-        ''' <summary>站点根目录，以目录分隔符结尾。</summary>
+        ''' <summary>站点根目录（不在网站中运行时为程序目录），以目录分隔符结尾。</summary>
         Public Shared ReadOnly Property appRoot As String
             Get
-                Dim root As String = If(HttpRuntime.AppDomainAppPath, AppDomain.CurrentDomain.BaseDirectory)
+                Dim root As String = If(HttpContext.Current Is Nothing, AppDomain.CurrentDomain.BaseDirectory, HttpRuntime.AppDomainAppPath)
                 If Not root.EndsWith(Path.DirectorySeparatorChar) Then root &= Path.DirectorySeparatorChar
                 Return root
             End Get

@@ -1,12 +1,13 @@
 <%@ Page Language="C#" MasterPageFile="~/Page.Master" Inherits="WebExam.Web.DepartmentManagePage" Title="部门管理" %>
 <asp:Content ContentPlaceHolderID="mainCopy" runat="server">
     <script type="text/javascript">
-        // 树中选中部门的编号：选中节点链接的值路径的最后一段。
+        // 树中选中部门的编号：选中节点那一行的展开链接 TreeView_ToggleExpand(树, 节点序号, 部门编号, …) 的第三个参数。
         function selectedDepartId() {
             var a = document.querySelector('#departBox a.selectedDepart');
             if (!a) return '';
-            var m = /'s([^']*)'\)/.exec(decodeURIComponent(a.getAttribute('href')));
-            return m ? m[1].split('\\').pop() : '';
+            var idx = a.id.replace(/^.*departTree_/, '').replace(/_txt$/, '');
+            var m = new RegExp("'" + idx + "','([^']*)'").exec(a.parentNode.parentNode.innerHTML.replace(/&#39;/g, "'"));
+            return m ? m[1] : '';
         }
     </script>
     <h2>部门管理</h2>

@@ -1,0 +1,91 @@
+Imports System.Net
+Imports G = Resources.globalization
+
+''' <summary>用户与部门的页面，像用户那样打开、填写、提交（站点由 scripts/start 启动）。</summary>
+<Collection("site database")>
+Public Class UsersPagesTests
+    Private Const M As String = "ctl00$mainCopy$"
+    Private Const F As String = "ctl00$ContentPlaceHolder1$"
+    ' 本次运行的名字后缀，数据库可能留有以前的运行
+    Private Shared ReadOnly run As String = (DateTime.Now.Ticks Mod 100000000).ToString()
+
+    Shared Sub New()
+        Site.NewClient().GetStringAsync("Install.aspx").Wait()
+    End Sub
+
+    ''' <summary>本单位下的新部门。</summary>
+    Private Shared Function Depart(ByVal name As String, Optional ByVal selfReg As Boolean = False, Optional ByVal selfModify As Boolean = False) As Long
+        Return CLng(Site.Sql("INSERT INTO department (parentId, departName, aliasName, selfReg, selfModifyProfile) VALUES (1, @p0, @p0, @p1, @p2); SELECT LAST_INSERT_ID()", name & run, selfReg, selfModify))
+    End Function
+
+    ''' <summary>部门中的新用户（密码 pw），返回其用户名。</summary>
+    Private Shared Function User(ByVal id As String, ByVal departId As Long) As String
+        Site.Sql("INSERT INTO users (userId, password, userName, departId, email, question, answer, birthday) VALUES (@p0, 'pw', @p0, @p1, @p2, '宠物', '咪咪', '2000-01-02')", id & run, departId, id & "@example.org")
+        Return id & run
+    End Function
+
+    ''' <summary>以 id、password 登录后被送往的页面（学生 exam/，其余 secure/assignment.aspx）。</summary>
+    Private Shared Function Landing(ByVal id As String, ByVal password As String) As String
+        Dim r = Site.NewClient().GetAsync("secure/logon.aspx?userid=" & id & "&pwd=" & password).Result
+        Return If(r.Headers.Location Is Nothing, Nothing, r.Headers.Location.OriginalString)
+    End Function
+
+    Private Shared Function Profile(ByVal prefix As String, ByVal button As String, ByVal ParamArray more As String()) As Dictionary(Of String, String)
+        Return Site.Fields(prefix, {"TB_userName", "张三", "gender", "1", "TB_birthday", "2000-01-02", "TB_email", "z@example.org", button, "保存"}.Concat(more).ToArray())
+    End Function
+
+    <Fact>
+    Public Sub SelfRegistrationLogsTheNewUserOn()
+        Dim d = Depart("自助", selfReg:=True), client = Site.NewClient()
+        Assert.Contains("newUser.aspx?partId=" & d & "'", client.GetStringAsync("selfreg.aspx").Result)
+        Dim r = Site.PostForm(client, "newUser.aspx?partId=" & d, Profile(M, "Btn_save", "TB_userId", "self" & run, "TB_password", "pw", "TB_password_cf", "pw", "TB_question", "q", "TB_answer", "a"))
+        Assert.Equal("/secure/logon.aspx?userid=self" & run & "&pwd=pw", r.Headers.Location.OriginalString)
+        Assert.Equal("/exam/enterexam.aspx", client.GetAsync(r.Headers.Location).Result.Headers.Location.OriginalString)
+    End Sub
+
+    <Fact>
+    Public Sub AdminAddsOneUser()
+        Dim d = Depart("加一")
+        Dim r = Site.PostForm(Site.LoggedOn("system", "system"), "newUser.aspx?fromadmin=1&partId=" & d, Profile(M, "Btn_save", "TB_userId", "one" & run, "TB_password", "pw", "TB_password_cf", "pw", "DDL_lifeDate", "l"))
+        Assert.Contains(String.Format(G.newUserOk, "one" & run), Site.Html(r))
+        Assert.Equal("/exam/enterexam.aspx", Landing("one" & run, "pw"))
+    End Sub
+
+    <Fact>
+    Public Sub AdminAddsUsersInABatch()
+        Dim d = Depart("批量")
+        Dim r = Site.PostForm(Site.LoggedOn("system", "system"), "department/manage/newUsers.aspx?partId=" & d, Site.Fields("",
+            "TB_userId", "b" & run & "_", "TB_start", "1", "TB_end", "3", "TB_password", "pw", "gender", "0", "DDL_lifeDate", "l", "Btn_save", "添加"))
+        Assert.Contains("b" & run & "_1 b" & run & "_2 b" & run & "_3", Site.Html(r))
+    End Sub
+
+    <Fact>
+    Public Sub AdminAddsADepartmentInTheTree()
+        Dim client = Site.LoggedOn("system", "system"), url = "department/manage/DepartmentManagePage.aspx"
+        Dim tree = client.GetStringAsync(url).Result
+        Dim top = Text.RegularExpressions.Regex.Match(tree, "&#39;(sel\|[0-9_]+)&#39;\)"">本单位<").Groups(1).Value
+        Dim html = Site.Html(Site.PostBack(client, url, tree, Site.Fields("", "__EVENTTARGET", M & "departTree", "__EVENTARGUMENT", top)))
+        Assert.Contains("value=""本单位""", html)
+        Dim added = Site.PostBack(client, url, html, Site.Fields(M, "newChild", "新部门" & run, "BtnAdd", "添加"))
+        Assert.Contains("新部门" & run, Site.Html(added))
+        Assert.Equal(1L, CLng(Site.Sql("SELECT COUNT(*) FROM department WHERE parentId = 1 AND departName = @p0", "新部门" & run)))
+    End Sub
+
+    <Fact>
+    Public Sub ManagerResetsAPasswordInTheUserList()
+        Dim d = Depart("名单"), u = User("lst", d)
+        Dim client = Site.LoggedOn("system", "system"), url = "department/manage/userLIst.aspx?id=" & d
+        Assert.Contains(u, client.GetStringAsync(url).Result)
+        Dim r = Site.PostForm(client, url, New Dictionary(Of String, String) From {{F & "TB_importUser", u}, {"newPwd", "np"}, {F & "Btn_resetPwd", "重置密码"}})
+        Assert.Contains(String.Format(G.userPassworRestOk, "np"), Site.Html(r))
+        Assert.Equal("/exam/enterexam.aspx", Landing(u, "np"))
+    End Sub
+
+    <Fact>
+    Public Sub AdminNamesADepartmentManager()
+        Dim d = Depart("经理"), u = User("mgr", d)
+        Dim r = Site.PostForm(Site.LoggedOn("system", "system"), "department/manage/D.aspx?role=2&id=" & d, Site.Fields(F, "TB_user", u, "Btn_addUsers", "添加"))
+        Assert.Contains("value=""" & u & """", Site.Html(r))
+        Assert.Equal("/secure/assignment.aspx", Landing(u, "pw"))
+    End Sub
+End Class
