@@ -21,8 +21,13 @@ Public Module Site
 
     ''' <summary>以 userId 登录（logon.aspx 的 ?userid=&amp;pwd=），返回带 Cookie 的客户端。</summary>
     Public Function LoggedOn(ByVal userId As String, ByVal password As String) As HttpClient
-        Dim client As HttpClient = NewClient()
+        Dim jar As New CookieContainer()
+        Dim client As HttpClient = NewClient(jar)
         client.GetAsync("secure/logon.aspx?userid=" & Uri.EscapeDataString(userId) & "&pwd=" & Uri.EscapeDataString(password)).Wait()
+        ' 学生的 user:roles 是“学生”：HttpClient 不在请求头中发送非 ASCII 字符，故编码后再发
+        For Each c As Cookie In jar.GetCookies(New Uri(BaseUrl))
+            If c.Value.Any(Function(ch) AscW(ch) > 127) Then c.Value = Uri.EscapeDataString(c.Value)
+        Next
         Return client
     End Function
 

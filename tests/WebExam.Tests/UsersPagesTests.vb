@@ -88,4 +88,46 @@ Public Class UsersPagesTests
         Assert.Contains("value=""" & u & """", Site.Html(r))
         Assert.Equal("/secure/assignment.aspx", Landing(u, "pw"))
     End Sub
+
+    <Fact>
+    Public Sub PasswordFoundByTheSecurityQuestion()
+        Dim u = User("ask", Depart("问题")), client = Site.NewClient()
+        Dim r = Site.PostForm(client, "secure/RecoverPasswd.aspx", Site.Fields("", "TB_user", u, "BtnFind1", "回答密码问题"))
+        Assert.Equal("/secure/RecoverPasswd1.aspx?userid=" & u, r.Headers.Location.OriginalString)
+        Dim html = client.GetStringAsync(r.Headers.Location).Result
+        Assert.Contains("宠物", html)
+        r = Site.PostBack(client, r.Headers.Location.OriginalString, html, Site.Fields(M, "TB_answer", "咪咪", "Btn_save", "确定"))
+        Assert.Contains(String.Format(G.passwordFound, "pw"), Site.Html(r))
+    End Sub
+
+    <Fact>
+    Public Sub PasswordResetThroughTheMailedLink()
+        Dim u = User("mail", Depart("邮件")), client = Site.NewClient()
+        Dim r = Site.PostForm(client, "secure/RecoverPasswd2.aspx?userid=" & u, Site.Fields(M, "TB_email", "mail@example.org", "BtnFind2", "发送"))
+        Assert.Contains(G.passwordSended, Site.Html(r))
+        Dim link = "secure/restNewPwd.aspx?loginId=" & u & "&checkcode="
+        Dim mail = Site.MailContaining(link)
+        Dim url = link & Text.RegularExpressions.Regex.Match(mail.Substring(mail.IndexOf(link)), "checkcode=(\w+)").Groups(1).Value
+        r = Site.PostForm(client, url, Site.Fields(M, "TB_password", "fromMail", "TB_password_cf", "fromMail", "Btn_save", "保存"))
+        Assert.Contains(G.success, Site.Html(r))
+        Assert.Equal("/exam/enterexam.aspx", Landing(u, "fromMail"))
+    End Sub
+
+    <Fact>
+    Public Sub UserChangesThePassword()
+        Dim u = User("chg", Depart("改密"))
+        Dim r = Site.PostForm(Site.LoggedOn(u, "pw"), "xgmm.aspx", Site.Fields("", "TB_pwd", "pw", "TB_password", "changed", "TB_password_cf", "changed", "Btn_save", "修改密码"))
+        Assert.Contains(G.success, Site.Html(r))
+        Assert.Equal("/exam/enterexam.aspx", Landing(u, "changed"))
+    End Sub
+
+    <Fact>
+    Public Sub UserEditsTheProfileAndOthersSeeIt()
+        Dim u = User("own", Depart("资料", selfModify:=True))
+        Dim r = Site.PostForm(Site.LoggedOn(u, "pw"), "secure/editselfinfo.aspx", Profile(M, "Btn_save"))
+        Assert.Contains(G.success, Site.Html(r))
+        Dim card = Site.LoggedOn("system", "system").GetStringAsync("department/userinfo.aspx?userid=" & u).Result
+        Assert.Contains("value=""张三""", card)
+        Assert.Contains("mailto:z@example.org", card)
+    End Sub
 End Class
