@@ -68,6 +68,7 @@ Namespace Global.Resources
         Public Shared ReadOnly Property userExpired As String = GetString("userExpired")
         Public Shared ReadOnly Property userPassworRestOk As String = GetString("userPassworRestOk")
         Public Shared ReadOnly Property departNotEmpty As String = GetString("departNotEmpty")
+        Public Shared ReadOnly Property subjectNotEmpty As String = GetString("subjectNotEmpty")
         Public Shared ReadOnly Property selfRegClosed As String = GetString("selfRegClosed")
         Public Shared ReadOnly Property checkCodeError As String = GetString("checkCodeError")
         Public Shared ReadOnly Property emailNotMatch As String = GetString("emailNotMatch")

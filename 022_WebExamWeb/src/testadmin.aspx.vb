@@ -7,6 +7,15 @@ Partial Class secure_storage_testadmin
         AddHandler Me.Load, AddressOf Page_Load
     End Sub
 
+    ''' <summary>科目（?subject=编号）的名称与其题库管理员。</summary>
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim subjectId As Long = CLng(Request.QueryString("subject"))
+        Dim subject As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(subjectId)
+        If subject IsNot Nothing Then L_subjectName.Text = subject.fullName
+        GridView1.DataSource = WebExam.BLL.User.UserRoleSystem.getRoleUsers(WebExam.DAL.UserRolesTable.RoleEnumData.testManager, subjectId)
+        GridView1.DataBind()
+    End Sub
+
     ''' <summary>
     ''' RowCreated also runs on postbacks, so the confirmation is attached again on every request.
     ''' </summary>

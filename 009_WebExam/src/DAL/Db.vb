@@ -38,5 +38,12 @@ Namespace DAL
                 Return t
             End Using
         End Function
+
+        ''' <summary>按 ids 的先后重写表 table（主键 idColumn）中同级节点的次序 orderNo。</summary>
+        Friend Sub setOrder(ByVal table As String, ByVal idColumn As String, ByVal ids As List(Of Long))
+            For i As Integer = 0 To ids.Count - 1
+                Execute("UPDATE " & table & " SET orderNo=@p1 WHERE " & idColumn & "=@p0", ids(i), i + 1)
+            Next
+        End Sub
     End Module
 End Namespace

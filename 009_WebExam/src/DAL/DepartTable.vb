@@ -3,8 +3,7 @@ Namespace DAL
     Public Class DepartTable
         ''' <summary>一个部门。selfRegEx 是自助注册的账号有效天数（Nothing 为长期）。</summary>
         Public Class DepartData
-            Public Property id As Long
-            Public Property parentId As Long
+            Inherits TreeNodeData
             Public Property departName As String
             Public Property aliasName As String
             Public Property selfReg As Boolean
@@ -57,9 +56,7 @@ Namespace DAL
 
         ''' <summary>按 ids 的先后重写同级部门的顺序。</summary>
         Friend Shared Sub setOrder(ByVal ids As List(Of Long))
-            For i As Integer = 0 To ids.Count - 1
-                Db.Execute("UPDATE department SET orderNo=@p1 WHERE departId=@p0", ids(i), i + 1)
-            Next
+            Db.setOrder("department", "departId", ids)
         End Sub
 
         Friend Shared Sub delDepart(ByVal id As Long)

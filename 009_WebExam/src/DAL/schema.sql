@@ -35,6 +35,25 @@ CREATE TABLE IF NOT EXISTS user_roles (
     PRIMARY KEY (userId, role, rangeId)
 ) DEFAULT CHARSET=utf8mb4;
 
+-- 科目树：同级科目按 orderNo 排列；testSecure 为题库只对管理者和 store_users 中的用户开放，
+-- paperSecure 与它一同设置，cmsSecure 为科目中的内容须审核后发布。
+CREATE TABLE IF NOT EXISTS subject (
+    subjectId BIGINT AUTO_INCREMENT PRIMARY KEY,
+    parentId BIGINT NOT NULL DEFAULT 0,
+    subjectName VARCHAR(100) NOT NULL,
+    orderNo INT NOT NULL DEFAULT 0,
+    testSecure TINYINT(1) NOT NULL DEFAULT 0,
+    paperSecure TINYINT(1) NOT NULL DEFAULT 0,
+    cmsSecure TINYINT(1) NOT NULL DEFAULT 0
+) DEFAULT CHARSET=utf8mb4;
+
+-- 可以使用不开放的题库（testSecure）的用户。
+CREATE TABLE IF NOT EXISTS store_users (
+    subjectId BIGINT NOT NULL,
+    userId VARCHAR(50) NOT NULL,
+    PRIMARY KEY (subjectId, userId)
+) DEFAULT CHARSET=utf8mb4;
+
 CREATE TABLE IF NOT EXISTS log (
     logId BIGINT AUTO_INCREMENT PRIMARY KEY,
     logTime DATETIME NOT NULL,
