@@ -76,6 +76,11 @@ Namespace BLL
             Return True
         End Function
 
+        ''' <summary>doer 能管理科目 subjectId 中的内容：系统管理员，或内容管理员的范围含全部、该科目或其上级科目（不存在的科目如 -1 只有前两者）。</summary>
+        Friend Shared Function canManageContent(ByVal doer As UserRoleSystem, ByVal subjectId As Long, ByRef msg As String) As Boolean
+            Return subjects.canManage(doer, RoleEnumData.cmsManager, subjectId, msg)
+        End Function
+
         ''' <summary>删除科目；还有下级科目的科目不能删除。</summary>
         Public Shared Function delPart(ByVal doer As UserRoleSystem, ByVal subjectId As Long, ByRef msg As String) As Boolean
             If Not (subjects.exists(subjectId, msg) AndAlso subjects.canManage(doer, subjectId, msg)) Then Return False

@@ -55,7 +55,7 @@ Namespace Common
         End Function
 
         ''' <summary>data/ 下的文件夹，不存在时创建；以目录分隔符结尾。</summary>
-        Private Shared Function folder(ByVal ParamArray names As String()) As String
+        Friend Shared Function folder(ByVal ParamArray names As String()) As String
             Dim p As String = Path.Combine(appRoot, "data", Path.Combine(names))
             Directory.CreateDirectory(p)
             Return p & Path.DirectorySeparatorChar

@@ -67,3 +67,16 @@ CREATE TABLE IF NOT EXISTS online_users (
     ip VARCHAR(50) NULL,
     lastTime DATETIME NOT NULL
 ) DEFAULT CHARSET=utf8mb4;
+
+-- 内容：kind 为 BLL.Content.contentEnum（1 文章，2 新闻，3 练习），status 为审核状态（0 待审核，1 未通过，2 已发布）；
+-- subjectId 为所在科目（新闻为 -1）；文章与新闻的正文在 data/cms/<contentId>.html，练习的网址在 link。
+CREATE TABLE IF NOT EXISTS content (
+    contentId BIGINT AUTO_INCREMENT PRIMARY KEY,
+    kind INT NOT NULL,
+    userId VARCHAR(50) NOT NULL,
+    subject VARCHAR(200) NOT NULL,
+    subjectId BIGINT NOT NULL DEFAULT -1,
+    status INT NOT NULL DEFAULT 0,
+    link VARCHAR(255) NULL,
+    addTime DATETIME NOT NULL
+) DEFAULT CHARSET=utf8mb4;

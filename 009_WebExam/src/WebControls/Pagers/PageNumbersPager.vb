@@ -35,6 +35,14 @@ Namespace WebControls.Pagers
             End Set
         End Property
 
+        ''' <summary>把 data 的第 page 页（每页 pageSize 条）绑定到数据控件 target（GridView、Repeater…），并记下页数。</summary>
+        Public Sub bindPage(ByVal target As Object, ByVal data As IEnumerable, ByVal page As Integer, Optional ByVal pageSize As Integer = 15)
+            Dim pds As New PagedDataSource With {.DataSource = data, .AllowPaging = True, .PageSize = pageSize, .CurrentPageIndex = page - 1}
+            PageCount = pds.PageCount
+            target.DataSource = pds
+            target.DataBind()
+        End Sub
+
         Public Sub RaisePostBackEvent(ByVal eventArgument As String) Implements IPostBackEventHandler.RaisePostBackEvent
             CurrentPageNumber = CInt(eventArgument)
             RaiseEvent PageNumberChanged(Me, New PageNumberChangedEventArgs())
