@@ -4,7 +4,7 @@
     <p><a href="secure/logon.aspx">登录</a></p>
     <asp:Repeater ID="Repeater_news" runat="server">
         <HeaderTemplate><h3>新闻</h3><ul></HeaderTemplate>
-        <ItemTemplate><li><%# Container.DataItem %></li></ItemTemplate>
+        <ItemTemplate><li><a href='data/cms/<%# Eval("contentId") %>.html' target="_blank"><%# Eval("subject") %></a> <%# Eval("addTime", "{0:yyyy-MM-dd}") %></li></ItemTemplate>
         <FooterTemplate></ul></FooterTemplate>
     </asp:Repeater>
 </asp:Content>

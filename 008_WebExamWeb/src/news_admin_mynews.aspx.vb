@@ -61,4 +61,9 @@ Partial Class news_admin_mynews
         e.Cancel = True
     End Sub
 
+    ''' <summary>当前用户的新闻的第 page 页。</summary>
+    Private Sub bound(ByVal page As Integer)
+        PageNumbersPager1.bindPage(GridView1, BLL.Content.myList(User.Identity.Name, BLL.Content.contentEnum.News).DefaultView, page)
+    End Sub
+
 End Class

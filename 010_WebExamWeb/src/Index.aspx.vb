@@ -6,8 +6,10 @@ Partial Public Class Index
         AddHandler Me.Load, AddressOf Page_Load
     End Sub
 
-    ''' <summary>首页的新闻列表随内容管理部分绑定。</summary>
+    ''' <summary>首页的新闻：已发布的新闻，新的在前。</summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Repeater_news.DataSource = WebExam.BLL.News.publicList()
+        Repeater_news.DataBind()
     End Sub
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init

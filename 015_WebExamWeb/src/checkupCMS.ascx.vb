@@ -173,4 +173,9 @@ Partial Class cms_admin_checkupCMS
     End Sub
 #End Region
 
+    ''' <summary>当前用户可以审核的内容的第 page 页。</summary>
+    Private Sub bound(ByVal page As Integer)
+        PageNumbersPager1.bindPage(GridView1, BLL.Content.reviewList(User.Identity.Name).DefaultView, page)
+    End Sub
+
 End Class

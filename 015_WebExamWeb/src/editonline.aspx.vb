@@ -9,13 +9,13 @@ Imports Resources
 ''' </summary>
 Public Class cms_sdmin_editonline
     Inherits PageBase
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Public Shadows ReadOnly Property Master() As WebExam.Web.Page
         Get
             Return CType(MyBase.Master, WebExam.Web.Page)
         End Get
     End Property
-    Implements System.Web.SessionState.IRequiresSessionState
 
     Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
     Protected WithEvents DialogWindow As Global.Telerik.Web.UI.RadWindow

@@ -2,13 +2,13 @@ Imports System.Web.UI.WebControls
 Imports WebExam.BLL
 Partial Public Class cms_admin_myArticle
     Inherits System.Web.UI.Page
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Public Shadows ReadOnly Property Master() As WebExam.Web.Page
         Get
             Return CType(MyBase.Master, WebExam.Web.Page)
         End Get
     End Property
-    Implements System.Web.SessionState.IRequiresSessionState
 
     Protected WithEvents GridView1 As Global.System.Web.UI.WebControls.GridView
     Protected WithEvents PageNumbersPager1 As Global.WebExam.WebControls.Pagers.PageNumbersPager
@@ -91,5 +91,10 @@ Partial Public Class cms_admin_myArticle
             bound(1, BLL.Content.contentEnum.Article)
             PageNumbersPager1.CurrentPageNumber = 1
         End If
+    End Sub
+
+    ''' <summary>当前用户的 kind 内容的第 page 页。</summary>
+    Private Sub bound(ByVal page As Integer, ByVal kind As BLL.Content.contentEnum)
+        PageNumbersPager1.bindPage(GridView1, BLL.Content.myList(User.Identity.Name, kind).DefaultView, page)
     End Sub
 End Class

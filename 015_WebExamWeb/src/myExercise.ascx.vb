@@ -83,4 +83,9 @@ Partial Class cms_admin_myExercise
             PageNumbersPager1.CurrentPageNumber = 1
         End If
     End Sub
+
+    ''' <summary>当前用户的 kind 内容的第 page 页。</summary>
+    Private Sub bound(ByVal page As Integer, ByVal kind As BLL.Content.contentEnum)
+        PageNumbersPager1.bindPage(GridView1, BLL.Content.myList(User.Identity.Name, kind).DefaultView, page)
+    End Sub
 End Class

@@ -1,0 +1,14 @@
+<%@ Page Language="C#" MasterPageFile="~/Page.Master" Inherits="WebExam.Web.cms_admin_myExercise" Title="我的练习" %>
+<asp:Content ContentPlaceHolderID="mainCopy" runat="server">
+    <h2>我的练习</h2>
+    <asp:GridView ID="GridView1" runat="server" AutoGenerateColumns="false">
+        <Columns>
+            <asp:TemplateField><ItemTemplate><input type="checkbox" name="select" value='<%# Eval("contentId") %>' /></ItemTemplate></asp:TemplateField>
+            <asp:TemplateField HeaderText="标题"><ItemTemplate><a href='<%# Eval("link") %>' target="_blank"><%# Eval("subject") %></a><asp:Label ID="L_status" runat="server" Text='<%# Eval("status") %>' Visible="false" /></ItemTemplate></asp:TemplateField>
+            <asp:TemplateField HeaderText="状态"><ItemTemplate><asp:Image ID="I_status" runat="server" AlternateText='<%# new[] { "待审核", "未通过", "已发布" }[(int)Eval("status")] %>' /></ItemTemplate></asp:TemplateField>
+            <asp:BoundField DataField="addTime" HeaderText="时间" DataFormatString="{0:yyyy-MM-dd HH:mm}" />
+        </Columns>
+    </asp:GridView>
+    <we:PageNumbersPager ID="PageNumbersPager1" runat="server" />
+    <p><asp:Button ID="Btn_Delete" runat="server" Text="删除" OnClientClick="return confirmdel();" /></p>
+</asp:Content>
