@@ -13,6 +13,15 @@
         <li><a href="department/manage/DepartmentManagePage.aspx" target="main">部门与用户</a></li>
         <li><a href="secure/storage/SubjectTreePage.aspx" target="main">科目管理</a></li>
         <li><a href="secure/onlysystem/cache.aspx" target="main">树菜单缓存</a></li>
+        <li><a href="cms/admin/editMyCatalog.aspx" target="main">我的栏目</a></li>
+        <li><a href="cms/admin/myArticle.aspx" target="main">我的文章</a></li>
+        <li><a href="cms/admin/myExercise.aspx" target="main">我的练习</a></li>
+        <li><a href="cms/admin/checkupCMS.aspx" target="main">内容审核</a></li>
+        <li><a href="news/admin/mynews.aspx" target="main">我的新闻</a></li>
+        <li><a href="secure/serverFiles/getFiles.aspx?path=1" target="main">服务器文件</a></li>
+        <li><a href="secure/multimedia/uploadzip.aspx" target="main">上传压缩包</a></li>
+        <li><a href="secure/onlysystem/config.aspx" target="main">系统设置</a></li>
+        <li><a href="secure/onlysystem/log.aspx" target="main">系统日志</a></li>
         <li><a href="secure/editselfinfo.aspx" target="main">个人资料</a></li>
         <li><a href="xgmm.aspx" target="main">修改密码</a></li>
         <li><a href="readme.htm" target="main">关于</a></li>

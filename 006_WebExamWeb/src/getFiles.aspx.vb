@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Web
 
-Partial Class secure_serverFiles_getFiles
+Partial Public Class secure_serverFiles_getFiles
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Text
 Imports System.Web.Configuration
 
-Partial Class secure_serverFiles_getFolderChildren
+Partial Public Class secure_serverFiles_getFolderChildren
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
     Private pRoot As String

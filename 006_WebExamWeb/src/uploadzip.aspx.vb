@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Web
 
-Partial Class secure_multimedia_uploadzip
+Partial Public Class secure_multimedia_uploadzip
     Inherits PageBase
     Implements System.Web.SessionState.IRequiresSessionState
 

@@ -38,4 +38,15 @@ Partial Class secure_onlysystem_log
         bound(True, Now)
     End Sub
 
+    ''' <summary>一页日志（20 条，新的在前）：forward 为真时早于 from，否则晚于 from；本页最晚、最早的时间记为 max、min 供翻页。</summary>
+    Private Sub bound(ByVal forward As Boolean, ByVal from As Date)
+        Dim t As Data.DataTable = DAL.LogTable.getPage(forward, from, 20)
+        If t.Rows.Count > 0 Then
+            ViewState("max") = t.Rows(0)(dateIndex)
+            ViewState("min") = t.Rows(t.Rows.Count - 1)(dateIndex)
+        End If
+        GridView1.DataSource = t
+        GridView1.DataBind()
+    End Sub
+
 End Class
