@@ -40,13 +40,21 @@ Public Module Site
         Return d
     End Function
 
-    ''' <summary>打开页面，带上其 __VIEWSTATE 等隐藏字段和 fields 提交表单。</summary>
-    Public Function PostForm(ByVal client As HttpClient, ByVal url As String, ByVal fields As Dictionary(Of String, String)) As HttpResponseMessage
-        Return PostBack(client, url, client.GetStringAsync(url).Result, fields)
+    ''' <summary>打开页面，带上其 __VIEWSTATE 等隐藏字段和 fields（及上传的文件 file）提交表单。</summary>
+    Public Function PostForm(ByVal client As HttpClient, ByVal url As String, ByVal fields As Dictionary(Of String, String), Optional ByVal file As Upload = Nothing) As HttpResponseMessage
+        Return PostBack(client, url, client.GetStringAsync(url).Result, fields, file)
     End Function
 
-    ''' <summary>在上一次回应的页面 html 上回发：像浏览器那样带上表单现有的值（文本、隐藏字段、选中的单选与复选框、下拉框的选中项），再加上 fields。</summary>
-    Public Function PostBack(ByVal client As HttpClient, ByVal url As String, ByVal html As String, ByVal fields As Dictionary(Of String, String)) As HttpResponseMessage
+    ''' <summary>随表单上传的文件：表单字段名、文件名、内容。</summary>
+    Public Class Upload
+        Public field, name As String, data As Byte()
+    End Class
+
+    ''' <summary>
+    ''' 在上一次回应的页面 html 上回发：像浏览器那样带上表单现有的值（文本、隐藏字段、选中的单选与复选框、下拉框的选中项），再加上 fields；
+    ''' 有 file 时以 multipart/form-data 提交。
+    ''' </summary>
+    Public Function PostBack(ByVal client As HttpClient, ByVal url As String, ByVal html As String, ByVal fields As Dictionary(Of String, String), Optional ByVal file As Upload = Nothing) As HttpResponseMessage
         Dim form As New Dictionary(Of String, String)
         For Each tag As Match In Regex.Matches(html, "<input\s[^>]*>")
             Dim a = Attributes(tag.Value)
@@ -64,7 +72,13 @@ Public Module Site
         For Each f In fields
             form(f.Key) = f.Value
         Next
-        Return client.PostAsync(url, New FormUrlEncodedContent(form)).Result
+        If file Is Nothing Then Return client.PostAsync(url, New FormUrlEncodedContent(form)).Result
+        Dim body As New MultipartFormDataContent()
+        For Each f In form
+            body.Add(New StringContent(f.Value), """" & f.Key & """")
+        Next
+        body.Add(New ByteArrayContent(file.data), """" & file.field & """", """" & file.name & """")
+        Return client.PostAsync(url, body).Result
     End Function
 
     Private Function Attributes(ByVal tag As String) As Dictionary(Of String, String)

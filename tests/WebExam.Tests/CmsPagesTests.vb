@@ -1,0 +1,172 @@
+Imports System.IO
+Imports System.Net
+Imports G = Resources.globalization
+
+''' <summary>内容（栏目、文章、审核、新闻）与系统页面（设置、日志、服务器文件、压缩包），像用户那样打开、填写、提交（站点由 scripts/start 启动）。</summary>
+<Collection("site database")>
+Public Class CmsPagesTests
+    Private Const M As String = "ctl00$mainCopy$"
+    ' 本次运行的名字后缀，数据库可能留有以前的运行
+    Private Shared ReadOnly run As String = (DateTime.Now.Ticks Mod 100000000).ToString()
+    Private Shared ReadOnly web As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "WebExamWeb")
+
+    Shared Sub New()
+        Site.NewClient().GetStringAsync("Install.aspx").Wait()
+    End Sub
+
+    ''' <summary>新用户 id（密码 pw），role 不为 0 时有该角色（5 内容管理员）于范围 rangeId；返回登录后的客户端。</summary>
+    Private Shared Function Client(ByVal id As String, Optional ByVal role As Integer = 0, Optional ByVal rangeId As Long = 0) As Http.HttpClient
+        Site.Sql("INSERT INTO users (userId, password, userName, departId) VALUES (@p0, 'pw', @p0, 1)", id & run)
+        If role <> 0 Then Site.Sql("INSERT INTO user_roles VALUES (@p0, @p1, @p2)", id & run, role, rangeId)
+        Return Site.LoggedOn(id & run, "pw")
+    End Function
+
+    ''' <summary>顶层科目下的新科目，其中的内容须审核后发布。</summary>
+    Private Shared Function SecureSubject(ByVal name As String) As Long
+        Return CLng(Site.Sql("INSERT INTO subject (parentId, subjectName, cmsSecure) VALUES (1, @p0, 1); SELECT LAST_INSERT_ID()", name & run))
+    End Function
+
+    ''' <summary>userId 在科目 subjectId 中的一条待审核的内容（kind：1 文章，2 新闻，3 练习），返回其编号。</summary>
+    Private Shared Function Item(ByVal userId As String, ByVal kind As Integer, ByVal title As String, ByVal subjectId As Long) As Long
+        Return CLng(Site.Sql("INSERT INTO content (kind, userId, subject, subjectId, status, addTime) VALUES (@p0, @p1, @p2, @p3, 0, NOW()); SELECT LAST_INSERT_ID()", kind, userId, title & run, subjectId))
+    End Function
+
+    Private Shared Function Checked(ByVal id As Long, ByVal button As String) As Dictionary(Of String, String)
+        Return New Dictionary(Of String, String) From {{"select", id}, {button, "x"}}
+    End Function
+
+    Private Shared Function Exists(ByVal id As Long) As Boolean
+        Return Site.Sql("SELECT contentId FROM content WHERE contentId = @p0", id) IsNot Nothing
+    End Function
+
+    <Fact>
+    Public Sub UserKeepsACatalogTree()
+        Dim c = Client("cat"), url = "cms/admin/editMyCatalog.aspx"
+        Dim post = Sub(selected As String, name As String, button As String) Site.PostForm(c, url, New Dictionary(Of String, String) From {{"selectedId", selected}, {"newName", name}, {button, "x"}})
+        post("", "语文", "Btn_add")
+        post("1", "古诗", "Btn_add")
+        post("2", "唐诗", "Btn_rename")
+        Dim xml = c.GetStringAsync("cms/admin/myCatalog.aspx").Result
+        Assert.Matches("<item id=""1"" text=""语文"">\s*<item id=""2"" text=""唐诗"" />\s*</item>", xml)
+        post("1", "", "Btn_delete")
+        Assert.DoesNotContain("<item", c.GetStringAsync("cms/admin/myCatalog.aspx").Result)
+    End Sub
+
+    <Fact>
+    Public Sub WriterAddsAnArticleThatWaitsForReviewAndEditsIt()
+        Dim p = SecureSubject("栏"), writer = Client("wr"), url = "cms/admin/editonline.aspx?catalogId=" & p
+        Assert.Contains("全部科目\/栏" & run, writer.GetStringAsync(url).Result)
+        Dim r = Site.PostForm(writer, url, Site.Fields(M, "newstitle", "文章" & run, "newscontent", "<p>正文</p>", "Btnadd", "保存"))
+        Assert.Contains(G.success, Site.Html(r))
+        Dim id = CLng(Site.Sql("SELECT contentId FROM content WHERE userId = @p0 AND kind = 1 AND subjectId = @p1 AND status = 0", "wr" & run, p))
+        Assert.Equal("<p>正文</p>", writer.GetStringAsync("data/cms/" & id & ".html").Result)
+        url = "cms/admin/editonline.aspx?id=" & id
+        Dim html = writer.GetStringAsync(url).Result
+        Assert.Contains("value=""文章" & run & """", html)
+        Site.PostBack(writer, url, html, Site.Fields(M, "newstitle", "改过" & run, "newscontent", "<p>改</p>", "Btnadd", "保存"))
+        Assert.Equal("改过" & run, Site.Sql("SELECT subject FROM content WHERE contentId = @p0", id))
+    End Sub
+
+    <Fact>
+    Public Sub WriterDeletesFromMyArticlesAndMyExercises()
+        Dim writer = Client("mine")
+        For Each page In {"myArticle", "myExercise"}
+            Dim id = Item("mine" & run, If(page = "myArticle", 1, 3), page, 1), url = "cms/admin/" & page & ".aspx"
+            Dim html = writer.GetStringAsync(url).Result
+            Assert.Contains(">" & page & run & "</a>", html)
+            Site.PostBack(writer, url, html, Checked(id, M & "Btn_Delete"))
+            Assert.False(Exists(id))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ReviewerAllowsAndDeletesWhatWasWritten()
+        Dim p = SecureSubject("审"), reviewer = Client("rev", 5, p), id = Item("someone", 1, "待审", p)
+        Dim url = "cms/admin/checkupCMS.aspx", prefix = "ctl00$ContentPlaceHolder1$", html = reviewer.GetStringAsync(url).Result
+        Assert.Contains(">待审" & run & "</a>", html)
+        html = Site.Html(Site.PostBack(reviewer, url, html, Checked(id, prefix & "Btn_allow")))
+        Assert.Equal(2, CInt(Site.Sql("SELECT status FROM content WHERE contentId = @p0", id)))
+        Assert.Contains("src=""../../images/standard_msg_ok.gif"" alt=""已发布""", html)
+        Site.PostBack(reviewer, url, html, Checked(id, prefix & "Btn_Delete"))
+        Assert.False(Exists(id))
+    End Sub
+
+    <Fact>
+    Public Sub AdminPublishesNewsOnTheHomePageAndEditsIt()
+        Dim admin = Site.LoggedOn("system", "system")
+        Dim r = Site.PostForm(admin, "news/admin/addnews.aspx", Site.Fields(M, "newstitle", "新闻" & run, "newscontent", "<b>今天</b>", "Btnadd", "保存"))
+        Assert.Equal("/news/admin/mynews.aspx", r.Headers.Location.OriginalString)
+        Dim id = Site.Sql("SELECT contentId FROM content WHERE subject = @p0 AND kind = 2 AND status = 2", "新闻" & run)
+        Assert.Contains("<a href='data/cms/" & id & ".html' target=""_blank"">新闻" & run & "</a>", Site.NewClient().GetStringAsync("Index.aspx").Result)
+        Dim url = "news/admin/addnews.aspx?edit=1&id=" & id, html = admin.GetStringAsync(url).Result
+        Assert.Contains("&lt;b&gt;今天&lt;/b&gt;", html)
+        Site.PostBack(admin, url, html, Site.Fields(M, "newstitle", "更正" & run, "newscontent", "<b>明天</b>", "Btnadd", "保存"))
+        Assert.Equal("更正" & run, Site.Sql("SELECT subject FROM content WHERE contentId = @p0", id))
+    End Sub
+
+    <Fact>
+    Public Sub NewsDeletedFromMyNews()
+        Dim admin = Site.LoggedOn("system", "system"), id = Item("system", 2, "旧闻", -1), url = "news/admin/mynews.aspx"
+        Dim html = admin.GetStringAsync(url).Result
+        Assert.Contains(">旧闻" & run & "</a>", html)
+        html = Site.Html(Site.PostBack(admin, url, html, Site.Fields("", "__EVENTTARGET", M & "GridView1", "__EVENTARGUMENT", "Delete$0")))
+        Assert.DoesNotContain("旧闻" & run, html)
+        Assert.False(Exists(id))
+    End Sub
+
+    <Fact>
+    Public Sub CommentPostEndsQuietlyOrSendsAnUnknownKindToTheMessagePage()
+        Dim c = Site.NewClient(), url = "cms/exercise/work/comment/newcomment.aspx?work=1&test=2&class=s"
+        Dim r = Site.PostForm(c, url, Site.Fields("", "test_0", "答案", "Bttj", "提交"))
+        Assert.Equal(HttpStatusCode.OK, r.StatusCode)
+        Assert.Equal("", Site.Html(r))
+        r = Site.PostForm(c, url, Site.Fields("", "plainTextBox", "2", "Bttj", "提交"))
+        Assert.Equal("/msg.htm?jm=unkownerror", r.Headers.Location.OriginalString)
+    End Sub
+
+    <Fact>
+    Public Sub AdminSendsATestMailAndUploadsTheLicenceFile()
+        Dim admin = Site.LoggedOn("system", "system"), url = "secure/onlysystem/config.aspx", html = admin.GetStringAsync(url).Result
+        Assert.Contains("value=""127.0.0.1:2525""", html)
+        Dim r = Site.PostBack(admin, url, html, Site.Fields(M, "TB_userId", "u", "TB_password", "p", "TB_send", "cfg" & run & "@127.0.0.1", "Btn_test", "x"))
+        Assert.Contains(G.TestEmailServerOk, Site.Html(r))
+        Assert.NotNull(Site.MailContaining("cfg" & run & "@127.0.0.1"))
+        Dim licence = Text.Encoding.ASCII.GetBytes("licence " & run)
+        Site.PostBack(admin, url, html, Site.Fields(M, "Button2", "x"), New Site.Upload With {.field = M & "Fpath", .name = "my.QZn", .data = licence})
+        Assert.Equal(licence, File.ReadAllBytes(Path.Combine(web, "my.QZn")))
+    End Sub
+
+    <Fact>
+    Public Sub AdminReadsTheLogAndPurgesOldEntries()
+        Site.Sql("INSERT INTO log (logTime, userId, message) VALUES ('2001-01-01', 'old', @p0), (NOW(), 'new', @p1)", "旧日志" & run, "新日志" & run)
+        Dim admin = Site.LoggedOn("system", "system"), url = "secure/onlysystem/log.aspx", html = admin.GetStringAsync(url).Result
+        Assert.Contains("新日志" & run, html)
+        Site.PostBack(admin, url, html, Site.Fields("", "TB_start", "2002-01-01", "Button1", "删除"))
+        Assert.Null(Site.Sql("SELECT logId FROM log WHERE message = @p0", "旧日志" & run))
+        Assert.NotNull(Site.Sql("SELECT logId FROM log WHERE message = @p0", "新日志" & run))
+    End Sub
+
+    <Fact>
+    Public Sub UserUploadsListsAndDeletesServerFiles()
+        Dim c = Client("files"), folder = Path.Combine(web, "data", "users", "files" & run, "public", "pics")
+        Directory.CreateDirectory(folder)
+        Assert.Contains("<item id=""%5cpics"" text=""pics"" child=""0""", c.GetStringAsync("secure/serverFiles/getFolderChildren.aspx?id=1").Result)
+        Dim url = "secure/serverFiles/getFiles.aspx?path=%5cpics"
+        Dim html = Site.Html(Site.PostForm(c, url, Site.Fields("", "btn_upload", "x"), New Site.Upload With {.field = "FileUpload1", .name = "a.txt", .data = {65}}))
+        Assert.Contains("href='/data/users/files" & run & "/public/pics/a.txt'", html)
+        Assert.Equal("A", c.GetStringAsync("data/users/files" & run & "/public/pics/a.txt").Result)
+        Site.PostBack(c, url, html, Site.Fields("", "tb_data", "a.txt", "__EVENTTARGET", "deleteFilesButton"))
+        Assert.False(File.Exists(Path.Combine(folder, "a.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub ZipUnpacksIntoTheTempFolderOfTheUser()
+        Dim c = Client("zip"), zip As New MemoryStream()
+        Using a As New Compression.ZipArchive(zip, Compression.ZipArchiveMode.Create, True), w As New StreamWriter(a.CreateEntry("dir/b.txt").Open())
+            w.Write("zip" & run)
+        End Using
+        Dim r = Site.PostForm(c, "secure/multimedia/uploadzip.aspx", Site.Fields("", "Button1", "x"), New Site.Upload With {.field = "Fpath", .name = "a.zip", .data = zip.ToArray()})
+        Assert.Equal("/secure/multimedia/mytempfile.aspx", r.Headers.Location.OriginalString)
+        Assert.Equal("zip" & run, File.ReadAllText(Path.Combine(web, "data", "temp", "zip" & run, "dir", "b.txt")))
+    End Sub
+End Class
