@@ -16,17 +16,19 @@ Namespace BLL
             myExercise = 3
         End Enum
 
-        Private ReadOnly row As DataRow
-
-        Friend Sub New(ByVal row As DataRow)
-            Me.row = row
-        End Sub
+        Private row As DataRow
 
         ''' <summary>内容不存在时返回 Nothing，msg 说明原因。</summary>
         Public Shared Function getInstance(ByVal id As Long, ByRef msg As String) As Content
+            Dim c As Content = load(Of Content)(id)
+            If c Is Nothing Then msg = Resources.globalization.objnotexist
+            Return c
+        End Function
+
+        ''' <summary>内容 id 读作 T；不存在时为 Nothing。不分内容的种类。</summary>
+        Protected Shared Function load(Of T As {Content, New})(ByVal id As Long) As T
             Dim row As DataRow = ContentTable.getContent(id)
-            If row Is Nothing Then msg = Resources.globalization.objnotexist
-            Return If(row Is Nothing, Nothing, New Content(row))
+            Return If(row Is Nothing, Nothing, New T With {.row = row})
         End Function
 
         Public ReadOnly Property subject As String
@@ -124,14 +126,9 @@ Namespace BLL
     Public Class News
         Inherits Content
 
-        Private Sub New(ByVal row As DataRow)
-            MyBase.New(row)
-        End Sub
-
         ''' <summary>不存在时返回 Nothing；不分内容的种类。</summary>
         Public Overloads Shared Function getInstance(ByVal id As Long) As News
-            Dim row As DataRow = ContentTable.getContent(id)
-            Return If(row Is Nothing, Nothing, New News(row))
+            Return load(Of News)(id)
         End Function
 
         Public Shared Function add(ByVal userId As String, ByVal subject As String, ByVal subjectId As Long, ByVal content As String, ByRef htmlName As String, ByRef msg As String) As Boolean
@@ -150,14 +147,9 @@ Namespace BLL
     Public Class Article
         Inherits Content
 
-        Private Sub New(ByVal row As DataRow)
-            MyBase.New(row)
-        End Sub
-
         ''' <summary>不存在时返回 Nothing；不分内容的种类。</summary>
         Public Overloads Shared Function getInstance(ByVal id As Long) As Article
-            Dim row As DataRow = ContentTable.getContent(id)
-            Return If(row Is Nothing, Nothing, New Article(row))
+            Return load(Of Article)(id)
         End Function
 
         ''' <summary>outId 为正文的文件名（编号.html）。</summary>
