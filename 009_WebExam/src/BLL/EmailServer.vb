@@ -2,7 +2,7 @@ Imports System.Configuration
 Imports System.Net.Configuration
 Imports System.Net.Mail
 Imports System.Web
-Imports System.Web.Configuration
+Imports System.Xml
 
 Namespace BLL
     ''' <summary>发送邮件；邮件服务器与发件人是 Web.config 的 system.net/mailSettings。</summary>
@@ -31,16 +31,22 @@ Namespace BLL
             End Try
         End Function
 
-        ''' <summary>把邮件服务器（地址、端口、账号、密码）与发件人写入 Web.config 的 system.net/mailSettings。</summary>
+        ''' <summary>
+        ''' 把邮件服务器（地址、端口、账号、密码）与发件人写入 Web.config 的 system.net/mailSettings/smtp。
+        ''' 直接改文件中的这两个元素：Mono 的 Configuration.Save 重写整个 Web.config，丢掉其中的其他设置。
+        ''' </summary>
         Public Shared Sub setMailServer(ByVal server As String, ByVal port As Integer, ByVal userId As String, ByVal password As String, ByVal sender As String)
-            Dim config As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration(HttpContext.Current.Request.ApplicationPath)
-            Dim smtp As SmtpSection = CType(config.GetSectionGroup("system.net/mailSettings"), MailSettingsSectionGroup).Smtp
-            smtp.From = sender
-            smtp.Network.Host = server
-            smtp.Network.Port = port
-            smtp.Network.UserName = userId
-            smtp.Network.Password = password
-            config.Save(ConfigurationSaveMode.Modified)
+            Dim file As String = HttpContext.Current.Server.MapPath("~/Web.config")
+            Dim doc As New XmlDocument With {.PreserveWhitespace = True}
+            doc.Load(file)
+            Dim smtp As XmlElement = doc.SelectSingleNode("/configuration/system.net/mailSettings/smtp")
+            smtp.SetAttribute("from", sender)
+            Dim network As XmlElement = smtp.SelectSingleNode("network")
+            network.SetAttribute("host", server)
+            network.SetAttribute("port", port)
+            network.SetAttribute("userName", userId)
+            network.SetAttribute("password", password)
+            doc.Save(file)
         End Sub
     End Class
 End Namespace
