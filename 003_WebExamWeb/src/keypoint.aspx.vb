@@ -205,4 +205,15 @@ Partial Class secure_storage_keypoint
         ' message is shown.
         databound(subjectID)
     End Sub
+
+    ''' <summary>科目的知识点，以及科目的两个开关。</summary>
+    Private Sub databound(ByVal subjectId As Long)
+        GridView1.DataSource = DAL.TestKeyWordTable.getBySubject(subjectId)
+        GridView1.DataBind()
+        Dim subject As BLL.SubjectSystem = BLL.SubjectSystem.getInstance(subjectId)
+        If subject IsNot Nothing Then
+            CheckBox1.Checked = subject.testSecure
+            CheckBox2.Checked = subject.paperSecure
+        End If
+    End Sub
 End Class

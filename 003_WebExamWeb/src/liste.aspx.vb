@@ -127,4 +127,8 @@ Partial Class storage_liste
         End If
         bound(PageNumbersPager1.CurrentPageNumber)
     End Sub
+    ''' <summary>第 pageNumber 页的试题，按所选的知识点与难度（-1 为全部）。</summary>
+    Private Sub bound(ByVal pageNumber As Integer)
+        PageNumbersPager1.bind(ListView1, DAL.T4Table.getTests(CLng(Request.QueryString("subjectid")), CLng(D_keyPoint.SelectedValue), CInt(D_dgree.SelectedValue)).DefaultView, pageNumber, pageSize)
+    End Sub
 End Class

@@ -168,4 +168,8 @@ Partial Class storage_listf
         bound(Me.PageNumbersPager1.CurrentPageNumber)
     End Sub
 
+    ''' <summary>第 pageNumber 页的试题，按所选的知识点与难度（-1 为全部）。</summary>
+    Private Sub bound(ByVal pageNumber As Integer)
+        PageNumbersPager1.bind(ListView1, DAL.T5Table.getTests(CLng(Request.QueryString("subjectid")), CLng(D_keyPoint.SelectedValue), CInt(D_dgree.SelectedValue)).DefaultView, pageNumber, pageSize)
+    End Sub
 End Class

@@ -37,6 +37,13 @@ Namespace BLL
             End Get
         End Property
 
+        ''' <summary>与 testSecure 一同设置的开关。</summary>
+        Public ReadOnly Property paperSecure As Boolean
+            Get
+                Return data.paperSecure
+            End Get
+        End Property
+
         ''' <summary>科目中的内容须审核后发布。</summary>
         Public ReadOnly Property cmsSecure As Boolean
             Get
@@ -49,6 +56,11 @@ Namespace BLL
             If Not data.testSecure Then Return True
             Dim user As UserRoleSystem = UserRoleSystem.getInstance(userId)
             Return user IsNot Nothing AndAlso (subjects.canManage(user, data.id, Nothing) OrElse SubjectTable.isStoreUser(data.id, userId))
+        End Function
+
+        ''' <summary>科目 subjectId 存在且 doer 能管理它（题库、知识点、题库用户由此管理）；否则 msg 说明原因。</summary>
+        Friend Shared Function canManage(ByVal doer As UserRoleSystem, ByVal subjectId As Long, ByRef msg As String) As Boolean
+            Return subjects.exists(subjectId, msg) AndAlso subjects.canManage(doer, subjectId, msg)
         End Function
 
         ''' <summary>在 parentId（0 为顶层）下加一个科目（排在最后）；失败时返回 Nothing，msg 说明原因。</summary>
@@ -78,7 +90,7 @@ Namespace BLL
 
         ''' <summary>删除科目；还有下级科目的科目不能删除。</summary>
         Public Shared Function delPart(ByVal doer As UserRoleSystem, ByVal subjectId As Long, ByRef msg As String) As Boolean
-            If Not (subjects.exists(subjectId, msg) AndAlso subjects.canManage(doer, subjectId, msg)) Then Return False
+            If Not canManage(doer, subjectId, msg) Then Return False
             If SubjectTable.getChildrenSubject(subjectId).Count > 0 Then
                 msg = Resources.globalization.subjectNotEmpty
                 Return False

@@ -8,7 +8,7 @@ Namespace BLL.User
             admin = RoleEnumData.departmentManager
         End Enum
 
-        Private ReadOnly userId As String
+        Friend ReadOnly userId As String
         Private roles As List(Of UserRoleData)
 
         Private Sub New(ByVal userId As String)

@@ -35,6 +35,16 @@ Namespace WebControls.Pagers
             End Set
         End Property
 
+        ''' <summary>把 data 的第 pageNumber 页（每页 pageSize 项；超出时为最后一页）绑定到 target，并记下页数与当前页。</summary>
+        Public Sub bind(ByVal target As DataBoundControl, ByVal data As IEnumerable, ByVal pageNumber As Integer, ByVal pageSize As Integer)
+            Dim pds As New PagedDataSource With {.DataSource = data, .AllowPaging = True, .PageSize = pageSize}
+            PageCount = pds.PageCount
+            CurrentPageNumber = Math.Max(1, Math.Min(pageNumber, PageCount))
+            pds.CurrentPageIndex = CurrentPageNumber - 1
+            target.DataSource = pds
+            target.DataBind()
+        End Sub
+
         Public Sub RaisePostBackEvent(ByVal eventArgument As String) Implements IPostBackEventHandler.RaisePostBackEvent
             CurrentPageNumber = CInt(eventArgument)
             RaiseEvent PageNumberChanged(Me, New PageNumberChangedEventArgs())
