@@ -12,6 +12,7 @@
         <li><a href="Index.aspx" target="main">首页</a></li>
         <li><a href="department/manage/DepartmentManagePage.aspx" target="main">部门与用户</a></li>
         <li><a href="secure/storage/SubjectTreePage.aspx" target="main">科目管理</a></li>
+        <li><a href="secure/storage/storeTree.htm" target="main">题库</a></li>
         <li><a href="secure/onlysystem/cache.aspx" target="main">树菜单缓存</a></li>
         <li><a href="secure/editselfinfo.aspx" target="main">个人资料</a></li>
         <li><a href="xgmm.aspx" target="main">修改密码</a></li>

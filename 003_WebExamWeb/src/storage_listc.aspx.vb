@@ -169,10 +169,6 @@ Partial Public Class storage_listc
         If key0 = "" Then
             Throw New System.Exception("data error")
         End If
-        ' Each space-separated token of key0 is one blank. For example, score 2 with "a @0 b"
-        ' gives 3 blanks and a full score of 6.
-        Dim keyss = key0.Split(" "c)
-        Dim scoreRatg As Int32 = keyss.Length
         If Len(testText) = 0 Then
             Throw New System.Exception("data error")
         End If
@@ -184,6 +180,10 @@ Partial Public Class storage_listc
             Return
         End If
 
+        ' Each space-separated token of key0 is one blank. For example, score 2 with "a @0 b"
+        ' gives 3 blanks and a full score of 6.
+        Dim keyss = key0.Split(" "c)
+        Dim scoreRatg As Int32 = keyss.Length
         Dim keyxml As String = saveFillKey(score * scoreRatg, key0, key1, key2)
 
         Dim keyPri As New List(Of Int64)
