@@ -8,19 +8,19 @@ Imports G = Resources.globalization
 Public Class SubjectsPagesTests
     Private Const M As String = "ctl00$mainCopy$"
     ' 本次运行的名字后缀，数据库可能留有以前的运行
-    Private Shared ReadOnly run As String = (DateTime.Now.Ticks Mod 100000000).ToString()
+    Friend Shared ReadOnly run As String = (DateTime.Now.Ticks Mod 100000000).ToString()
 
     Shared Sub New()
         Site.NewClient().GetStringAsync("Install.aspx").Wait()
     End Sub
 
     ''' <summary>parentId（1 为安装时建立的顶层科目）下的新科目。</summary>
-    Private Shared Function Subject(ByVal name As String, Optional ByVal parentId As Long = 1) As Long
+    Friend Shared Function Subject(ByVal name As String, Optional ByVal parentId As Long = 1) As Long
         Return CLng(Site.Sql("INSERT INTO subject (parentId, subjectName) VALUES (@p0, @p1); SELECT LAST_INSERT_ID()", parentId, name & run))
     End Function
 
     ''' <summary>新用户（密码 pw），有角色 role（4 题库管理员，5 内容管理员）于范围 rangeId；返回登录后的客户端。</summary>
-    Private Shared Function RoleUser(ByVal id As String, ByVal role As Integer, ByVal rangeId As Long) As Http.HttpClient
+    Friend Shared Function RoleUser(ByVal id As String, ByVal role As Integer, ByVal rangeId As Long) As Http.HttpClient
         Site.Sql("INSERT INTO users (userId, password, userName, departId) VALUES (@p0, 'pw', @p0, 1); INSERT INTO user_roles VALUES (@p0, @p1, @p2)", id & run, role, rangeId)
         Return Site.LoggedOn(id & run, "pw")
     End Function
