@@ -71,10 +71,11 @@ Public Class QuestionBankPagesTests
     End Sub
 
     <Fact>
-    Public Sub TheBankOpensOnTheChosenSubjectsList()
+    Public Sub TheBankOpensOnTheChosenSubjectsListAndOnlyForUsersLoggedOn()
         Dim html = Site.LoggedOn("system", "system").GetStringAsync("secure/storage/edit.aspx?subjectId=7&class=a").Result
         Assert.Contains("<iframe src=""about:blank"" name=""LeftPane""", html)
         Assert.Contains("<iframe src=""lista.aspx?subjectid=7"" name=""testsPane""", html)
+        Assert.Equal(Net.HttpStatusCode.Found, Site.NewClient().GetAsync("editchoicetest.aspx?subjectid=7").Result.StatusCode)
     End Sub
 
     <Fact>
