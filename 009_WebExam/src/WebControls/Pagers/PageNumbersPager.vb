@@ -35,10 +35,12 @@ Namespace WebControls.Pagers
             End Set
         End Property
 
-        ''' <summary>把 data 的第 page 页（每页 pageSize 条）绑定到数据控件 target（GridView、Repeater…），并记下页数。</summary>
-        Public Sub bindPage(ByVal target As Object, ByVal data As IEnumerable, ByVal page As Integer, Optional ByVal pageSize As Integer = 15)
-            Dim pds As New PagedDataSource With {.DataSource = data, .AllowPaging = True, .PageSize = pageSize, .CurrentPageIndex = page - 1}
+        ''' <summary>把 data 的第 pageNumber 页（每页 pageSize 项；超出时为最后一页）绑定到数据控件 target（GridView、Repeater…），并记下页数与当前页。</summary>
+        Public Sub bind(ByVal target As Object, ByVal data As IEnumerable, ByVal pageNumber As Integer, Optional ByVal pageSize As Integer = 15)
+            Dim pds As New PagedDataSource With {.DataSource = data, .AllowPaging = True, .PageSize = pageSize}
             PageCount = pds.PageCount
+            CurrentPageNumber = Math.Max(1, Math.Min(pageNumber, PageCount))
+            pds.CurrentPageIndex = CurrentPageNumber - 1
             target.DataSource = pds
             target.DataBind()
         End Sub
