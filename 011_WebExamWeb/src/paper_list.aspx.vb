@@ -44,4 +44,7 @@ Partial Class paper_listc
     End Sub
 
   
+    Private Sub bound(ByVal pageNumber As Integer)
+        PageNumbersPager1.bind(ListView1, DAL.T2Table.getTests(CLng(Request.QueryString("subjectid")), CLng(D_keyPoint.SelectedValue), CInt(D_dgree.SelectedValue)).DefaultView, pageNumber, pageSize)
+    End Sub
 End Class

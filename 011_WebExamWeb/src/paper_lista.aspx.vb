@@ -52,4 +52,7 @@ Partial Class paper_lista
         bound(1)
     End Sub
  
+    Private Sub bound(ByVal pageNumber As Integer)
+        PageNumbersPager1.bind(ListView1, DAL.T0Table.getTests(CLng(Request.QueryString("subjectid")), CLng(D_keyPoint.SelectedValue), CInt(D_dgree.SelectedValue)).DefaultView, pageNumber, pageSize)
+    End Sub
 End Class

@@ -47,4 +47,7 @@ Partial Public Class paper_listf
         ' A new filter can shrink the result set, so the listing restarts at page 1.
         bound(1)
     End Sub
+    Private Sub bound(ByVal pageNumber As Integer)
+        PageNumbersPager1.bind(ListView1, DAL.T5Table.getTests(CLng(Request.QueryString("subjectid")), CLng(D_keyPoint.SelectedValue), CInt(D_dgree.SelectedValue)).DefaultView, pageNumber, pageSize)
+    End Sub
 End Class

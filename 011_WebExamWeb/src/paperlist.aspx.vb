@@ -146,4 +146,8 @@ Partial Class secure_editpaper_paperlist
         End If
 
     End Sub
+    Private Sub boundPaper()
+        GridView1.DataSource = PaperSystem.myList(Me.getUserId)
+        GridView1.DataBind()
+    End Sub
 End Class

@@ -106,7 +106,7 @@ Namespace BLL
             Return True
         End Function
 
-        Private Shared Function newStatus(ByVal subjectId As Long) As statusEnum
+        Friend Shared Function newStatus(ByVal subjectId As Long) As statusEnum
             Dim s As SubjectSystem = SubjectSystem.getInstance(subjectId)
             Return If(s IsNot Nothing AndAlso s.cmsSecure, statusEnum.waiting, statusEnum.allowed)
         End Function

@@ -28,6 +28,10 @@ Namespace DAL
             Db.Execute("UPDATE content SET subject=@p1, status=@p2 WHERE contentId=@p0", id, subject, CInt(status))
         End Sub
 
+        Friend Shared Sub setLink(ByVal id As Long, ByVal link As String)
+            Db.Execute("UPDATE content SET link=@p1 WHERE contentId=@p0", id, link)
+        End Sub
+
         Friend Shared Sub setStatus(ByVal id As Long, ByVal status As statusEnum)
             Db.Execute("UPDATE content SET status=@p1 WHERE contentId=@p0", id, CInt(status))
         End Sub

@@ -175,3 +175,13 @@ CREATE TABLE IF NOT EXISTS t5 (
     createTime DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
     modifyTime DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP ON UPDATE CURRENT_TIMESTAMP
 ) DEFAULT CHARSET=utf8mb4;
+
+-- 试卷：userId 的试卷，文件在 Common.Configuration.myPaperScriptPath(userId)/<paperId>/；paperType 1 为标准试卷，2 为整页试卷。
+CREATE TABLE IF NOT EXISTS paper (
+    paperId BIGINT AUTO_INCREMENT PRIMARY KEY,
+    userId VARCHAR(50) NOT NULL,
+    title VARCHAR(200) NOT NULL,
+    subjectId BIGINT NOT NULL,
+    paperType INT NOT NULL,
+    addTime DATETIME NOT NULL
+) DEFAULT CHARSET=utf8mb4;
