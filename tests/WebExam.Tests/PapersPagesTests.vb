@@ -1,0 +1,102 @@
+Imports System.Net
+Imports System.Text.RegularExpressions
+Imports G = Resources.globalization
+
+''' <summary>
+''' 试卷的页面（secure/exam/editpaper/）：新建试卷、我的试卷（查看、编辑、导出 Word、做成练习、删除）、从题库选题、随机抽题，
+''' 以及外部程序凭票据取试卷（GetMyPaper.xml/.zip），像用户那样打开、提交、下载。
+''' </summary>
+<Collection("site database")>
+Public Class PapersPagesTests
+    Private Const P As String = "secure/exam/editpaper/"
+    Private Const F As String = "ctl00$ContentPlaceHolder1$"
+
+    Shared Sub New()
+        Site.NewClient().GetStringAsync("Install.aspx").Wait()
+    End Sub
+
+    ''' <summary>教师 id（范围为新科目 subjectId）登录后新建一份试卷，返回其编号。</summary>
+    Private Shared Function NewPaper(ByVal id As String, ByRef subjectId As Long, ByRef teacher As Http.HttpClient) As Long
+        subjectId = SubjectsPagesTests.Subject("卷" & id)
+        teacher = SubjectsPagesTests.RoleUser(id, 3, subjectId)
+        Dim html = Site.Html(Site.PostForm(teacher, P & "creatPaper.aspx?id=" & subjectId, Site.Fields("", "sjbt", "期中" & id, "tj", "新建")))
+        Dim paperId = CLng(Site.Sql("SELECT MAX(paperId) FROM paper WHERE subjectId = @p0", subjectId))
+        Assert.Contains("window.open('loadpaper.aspx?paperid=" & paperId & "&edit=1')", html)
+        Return paperId
+    End Function
+
+    <Fact>
+    Public Sub TeacherCreatesViewsExportsAndDeletesAPaper()
+        Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("pa", s, teacher)
+        Dim list = teacher.GetStringAsync(P & "paperlist.aspx").Result
+        Assert.Contains("loadpaper.aspx?paperid=" & id & "&amp;edit=1", list)
+        Dim view = teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id).Result
+        Assert.Contains("href=""/paperStyle/3.1/standard/test/paper.xslt""", view)
+        Assert.Contains("<title>期中pa</title>", view)
+        Assert.Contains("/paperStyle/3.1/standard/edit/paper.xslt", teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id & "&edit=1").Result)
+        Assert.Contains("<xsl:import href=""../test/paper.xslt""", teacher.GetStringAsync("paperStyle/3.1/standard/edit/paper.xslt").Result)
+        Assert.Equal(G.fileNotExists, teacher.GetStringAsync(P & "loadpaperkey.aspx?paperid=" & id).Result)
+        Dim word = Site.PostBack(teacher, P & "paperlist.aspx", list, Site.Fields("", "__EVENTTARGET", F & "GridView1", "__EVENTARGUMENT", "word$0"))
+        Assert.Equal("PK", Text.Encoding.ASCII.GetString(word.Content.ReadAsByteArrayAsync().Result, 0, 2))
+        Dim after = Site.Html(Site.PostBack(teacher, P & "paperlist.aspx", list, Site.Fields("", "__EVENTTARGET", F & "GridView1", "__EVENTARGUMENT", "Delete$0")))
+        Assert.DoesNotContain("paperid=" & id, after)
+        Assert.Equal(G.fileNotExists, teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id).Result)
+    End Sub
+
+    <Fact>
+    Public Sub TeacherMakesAPaperIntoAnExercise()
+        Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("ex", s, teacher)
+        Dim html = Site.Html(Site.PostForm(teacher, P & "paperlist.aspx", Site.Fields("", "TB_paperId", id.ToString(), "TB_toSubject", s.ToString(), F & "Btn_toEx", "做成练习")))
+        Dim link = CStr(Site.Sql("SELECT link FROM content WHERE kind = 3 AND subjectId = @p0", s))
+        Assert.Contains("<a href=\'" & link & "\' target=\'_blank\'>", html)
+        Assert.Contains("<title>期中ex</title>", Site.NewClient().GetStringAsync(link.TrimStart("/"c)).Result)
+    End Sub
+
+    <Fact>
+    Public Sub AnOutsideProgramFetchesAPaperWithTheLogonTicket()
+        Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("gt", s, teacher)
+        Dim jar As New CookieContainer()
+        Site.NewClient(jar).GetAsync("secure/logon.aspx?userid=gt" & SubjectsPagesTests.run & "&pwd=pw").Wait()
+        Dim t = Uri.EscapeDataString(jar.GetCookies(New Uri(Site.BaseUrl))("WebExamAuth").Value)
+        Dim c = Site.NewClient()
+        Assert.Contains("<title>期中gt</title>", c.GetStringAsync("GetMyPaper.xml.aspx?t=" & t & "&paper=" & id).Result)
+        Dim zip = c.GetAsync("GetMyPaper.zip.aspx?t=" & t & "&paper=" & id).Result.Content.ReadAsByteArrayAsync().Result
+        Assert.Contains("testpaper.xml", New IO.Compression.ZipArchive(New IO.MemoryStream(zip)).Entries.Select(Function(e) e.FullName))
+    End Sub
+
+    ''' <summary>科目中 t0…t5 各一道难度 2 的试题，文字含 mark。</summary>
+    Private Shared Sub Questions(ByVal s As Long, ByVal mark As String)
+        Const common As String = "subjectId, degree, userId, answerIsPlain"
+        Site.Sql("INSERT INTO t0 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sE, sF) VALUES (@p0, 2, 'system', 1, @p1, '甲', '乙', 1, 0, 0, 0, 0, 0);" &
+                 "INSERT INTO t1 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sOther) VALUES (@p0, 2, 'system', 1, @p1, '甲', '乙', 1, 0, 0, 0, 0);" &
+                 "INSERT INTO t2 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, '<key/>');" &
+                 "INSERT INTO t3 (" & common & ", test, scoreYes, scoreNo) VALUES (@p0, 2, 'system', 1, @p1, 1, 0);" &
+                 "INSERT INTO t4 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, '答');" &
+                 "INSERT INTO t5 (" & common & ", xxA, xxB, sA, sB, sC, sD) VALUES (@p0, 2, 'system', 1, @p1, '乙', 1, 0, 0, 0)", s, mark)
+    End Sub
+
+    <Theory>
+    <InlineData("paper_lista.aspx")>
+    <InlineData("paper_listb.aspx")>
+    <InlineData("paper_list.aspx")>
+    <InlineData("paper_listd.aspx")>
+    <InlineData("paper_liste.aspx")>
+    <InlineData("paper_listf.aspx")>
+    Public Sub TeacherBrowsesTheBankForAPaper(ByVal page As String)
+        Dim s = SubjectsPagesTests.Subject("选题"), admin = Site.LoggedOn("system", "system"), url = P & page & "?subjectid=" & s
+        Questions(s, "题" & page)
+        Dim html = admin.GetStringAsync(url).Result
+        Assert.Contains("题" & page, html)
+        Assert.DoesNotContain("题" & page, Site.Html(Site.PostBack(admin, url, html, Site.Fields("", "D_dgree", "5", "Btn_ok", "查询"))))
+    End Sub
+
+    <Fact>
+    Public Sub TeacherCountsTheQuestionsForARandomBlock()
+        Dim s = SubjectsPagesTests.Subject("抽题"), admin = Site.LoggedOn("system", "system"), url = P & "ranTest.aspx?subjectid=" & s & "&tx=3&sfe=2&level=-1&kp=&total=1"
+        Questions(s, "判")
+        Dim html = admin.GetStringAsync(url).Result
+        Assert.Contains(">1</span>", html)
+        Assert.Contains(G.testDesribe3, html)
+        Assert.Contains(">0</span>", Site.Html(Site.PostBack(admin, url, html, Site.Fields("", "DDL_d", "5", "__EVENTTARGET", "DDL_d"))))
+    End Sub
+End Class
