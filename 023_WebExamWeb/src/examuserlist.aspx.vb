@@ -328,4 +328,13 @@ Partial Class examuserlist
     Protected Sub PageNumbersPager1_PageNumberChanged(ByVal sender As Object, ByVal e As WebExam.WebControls.Pagers.PageNumberChangedEventArgs) Handles PageNumbersPager1.PageNumberChanged
         refreshPage()
     End Sub
+    Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Not IsPostBack Then refreshPage()
+    End Sub
+
+    Private Sub refreshPage()
+        Lbl_examid.Text = Server.HtmlEncode(Request.QueryString("id"))
+        Dim es As ExamSystem = ExamSystem.getExamSystem(Request.QueryString("id"))
+        If es IsNot Nothing Then PageNumbersPager1.bind(DataGriduser, es.ExamineeList.examinees().DefaultView, PageNumbersPager1.CurrentPageNumber)
+    End Sub
 End Class

@@ -185,3 +185,44 @@ CREATE TABLE IF NOT EXISTS paper (
     paperType INT NOT NULL,
     addTime DATETIME NOT NULL
 ) DEFAULT CHARSET=utf8mb4;
+
+-- 考试：由 administrator 用自己的试卷 paperId 建立，试卷文件复制在 Common.Configuration.examPath(examId) 中；
+-- randOrder 为试题次序（0 固定，1 随机，2 分页随机），displayScore 为成绩公布程度（0 不公布，1 只公布成绩，2 全部公布），
+-- freeEnter 为考生可自行报名，endCheckTask 为阅卷已结束。
+CREATE TABLE IF NOT EXISTS exam (
+    examId VARCHAR(50) PRIMARY KEY,
+    paperId BIGINT NOT NULL,
+    title VARCHAR(200) NOT NULL,
+    administrator VARCHAR(50) NOT NULL,
+    startTime DATETIME NOT NULL,
+    endTime DATETIME NOT NULL,
+    timeLen INT NOT NULL,
+    randOrder INT NOT NULL DEFAULT 0,
+    displayScore INT NOT NULL DEFAULT 0,
+    testsInOnePage TINYINT(1) NOT NULL DEFAULT 1,
+    lockedPaper TINYINT(1) NOT NULL DEFAULT 0,
+    enterLimitation INT NOT NULL DEFAULT 0,
+    useLevelForResult TINYINT(1) NOT NULL DEFAULT 0,
+    freeEnter TINYINT(1) NOT NULL DEFAULT 0,
+    endCheckTask TINYINT(1) NOT NULL DEFAULT 0
+) DEFAULT CHARSET=utf8mb4;
+
+-- 考试的考生：ip1–ip2 为允许的机器地址范围（NULL 不限），enterTime/submitTime 为进入与交卷的时间，score 为成绩。
+CREATE TABLE IF NOT EXISTS examinee (
+    examId VARCHAR(50) NOT NULL,
+    userId VARCHAR(50) NOT NULL,
+    ip1 VARCHAR(15) NULL,
+    ip2 VARCHAR(15) NULL,
+    enterTime DATETIME NULL,
+    submitTime DATETIME NULL,
+    score DECIMAL(8,2) NULL,
+    PRIMARY KEY (examId, userId)
+) DEFAULT CHARSET=utf8mb4;
+
+-- 按等级给成绩的考试的等级：成绩不低于 minScore 的得 grade。
+CREATE TABLE IF NOT EXISTS exam_grade (
+    examId VARCHAR(50) NOT NULL,
+    grade VARCHAR(50) NOT NULL,
+    minScore DECIMAL(8,2) NOT NULL,
+    PRIMARY KEY (examId, grade)
+) DEFAULT CHARSET=utf8mb4;
