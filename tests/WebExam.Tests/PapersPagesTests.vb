@@ -16,7 +16,7 @@ Public Class PapersPagesTests
     End Sub
 
     ''' <summary>教师 id（范围为新科目 subjectId）登录后新建一份试卷，返回其编号。</summary>
-    Private Shared Function NewPaper(ByVal id As String, ByRef subjectId As Long, ByRef teacher As Http.HttpClient) As Long
+    Friend Shared Function NewPaper(ByVal id As String, ByRef subjectId As Long, ByRef teacher As Http.HttpClient) As Long
         subjectId = SubjectsPagesTests.Subject("卷" & id)
         teacher = SubjectsPagesTests.RoleUser(id, 3, subjectId)
         Dim html = Site.Html(Site.PostForm(teacher, P & "creatPaper.aspx?id=" & subjectId, Site.Fields("", "sjbt", "期中" & id, "tj", "新建")))

@@ -91,9 +91,10 @@ Namespace DAL
         ''' <summary>userId 管理的、考试时间已结束的考试（新的在前）：编号、试卷方式 paperMode、标题、时间、随机 random、考生数、交卷数。</summary>
         Public Shared Function myTimeEndExamDS(ByVal userId As String) As DataSet
             Dim ds As New DataSet()
-            ds.Tables.Add(Db.Table("SELECT x.examId, x.randOrder AS paperMode, x.title, x.startTime, x.endTime, x.randOrder<>0 AS random, " &
+            ds.Tables.Add(Db.Table("SELECT x.examId, x.randOrder AS paperMode, x.title, x.startTime, x.endTime, " &
                                    "(SELECT COUNT(*) FROM examinee e WHERE e.examId=x.examId) AS examinees, (SELECT COUNT(*) FROM examinee e WHERE e.examId=x.examId AND e.submitTime IS NOT NULL) AS submitted " &
                                    "FROM exam x WHERE x.administrator=@p0 AND x.endTime<=NOW() ORDER BY x.endTime DESC", userId))
+            ds.Tables(0).Columns.Add("random", GetType(Boolean), "paperMode <> 0")
             Return ds
         End Function
 

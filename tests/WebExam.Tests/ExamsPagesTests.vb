@@ -1,0 +1,61 @@
+Imports System.Net.Http
+
+''' <summary>
+''' 考试的页面（secure/exam/manageexam/ 与 secure/exam/examInfo.aspx）：用试卷建考试、改设置、考生名单、已结束的考试、等级、按成绩加考生，像用户那样打开、提交。
+''' </summary>
+<Collection("site database")>
+Public Class ExamsPagesTests
+    Friend Const P As String = "secure/exam/manageexam/"
+    Private Const M As String = "ctl00$mainCopy$"
+
+    ''' <summary>新教师 id 用自己的新试卷 paperId 在 startDay 到 endDay 间建一场考试，返回考试编号。</summary>
+    Friend Shared Function NewExam(ByVal id As String, ByVal startDay As String, ByVal endDay As String, ByRef teacher As HttpClient, Optional ByRef paperId As Long = 0) As String
+        Dim s As Long
+        paperId = PapersPagesTests.NewPaper(id, s, teacher)
+        Return Schedule(teacher, paperId, id & SubjectsPagesTests.run, startDay, endDay)
+    End Function
+
+    ''' <summary>teacher 用试卷 paperId 在 startDay 到 endDay 间建一场 60 分钟的考试 examId。</summary>
+    Friend Shared Function Schedule(ByVal teacher As HttpClient, ByVal paperId As Long, ByVal examId As String, ByVal startDay As String, ByVal endDay As String) As String
+        Dim r = Site.PostForm(teacher, P & "newexam.aspx?paperid=" & paperId, Site.Fields(M, "TextBoxid", examId, "TB_start", startDay, "TB_end", endDay, "TextBoxkssj", "60", "Button1", "建立考试"))
+        Assert.EndsWith("kslist.aspx?id=" & examId, r.Headers.Location.OriginalString)
+        Return examId
+    End Function
+
+    ''' <summary>新学生（部门 1，密码 pw，没有角色），返回用户名。</summary>
+    Friend Shared Function Student(ByVal id As String) As String
+        Site.Sql("INSERT INTO users (userId, password, userName, departId) VALUES (@p0, 'pw', @p0, 1)", id & SubjectsPagesTests.run)
+        Return id & SubjectsPagesTests.run
+    End Function
+
+    <Fact>
+    Public Sub TeacherCreatesAnExamEditsItAndManagesExaminees()
+        Dim teacher As HttpClient = Nothing, e = NewExam("ec", "2026-01-01", "2099-12-31", teacher), st = Student("es")
+        Dim list = Site.Html(Site.PostForm(teacher, P & "kslist.aspx?id=" & e, Site.Fields("", "addUsersBox", st, M & "btnaddUserFromDepart", "加入")))
+        Assert.Contains("value=""" & st & """", list)
+        Site.PostBack(teacher, P & "kslist.aspx?id=" & e, list, Site.Fields("", "ip1", "10.0.0.1", "ip2", "10.0.0.9", M & "BtnIp", "设置"))
+        Assert.Equal("10.0.0.9", Site.Sql("SELECT ip2 FROM examinee WHERE examId = @p0 AND userId = @p1", e, st))
+        Site.PostBack(teacher, P & "kslist.aspx?id=" & e, list, Site.Fields("", "select", st, M & "btndel.x", "1", M & "btndel.y", "1"))
+        Assert.Equal(0L, Site.Sql("SELECT COUNT(*) FROM examinee WHERE examId = @p0", e))
+        Assert.Contains("saveSuccess()", Site.Html(Site.PostForm(teacher, P & "editexam.aspx?ei=" & e, Site.Fields("", "TextBoxkssj", "90", "webEnter", "on", "Button1", "保存"))))
+        Dim info = teacher.GetStringAsync("secure/exam/examInfo.aspx?ei=" & e).Result
+        Assert.Contains("value=""90""", info)
+        Assert.Matches("id=""webEnter""[^>]*checked", info)
+    End Sub
+
+    <Fact>
+    Public Sub TeacherGradesAnEndedExamReusesItsResultsAndDeletesIt()
+        Dim teacher As HttpClient = Nothing, paperId As Long, old = NewExam("eo", "2020-01-01", "2020-01-02", teacher, paperId), st = Student("eg")
+        Site.Sql("INSERT INTO examinee (examId, userId, score) VALUES (@p0, @p1, 75)", old, st)
+        Dim ended = teacher.GetStringAsync(P & "endexam.aspx").Result
+        Assert.Contains("apyj('" & old & "')", Net.WebUtility.HtmlDecode(ended))
+        Site.PostForm(teacher, P & "grade.aspx?id=" & old, Site.Fields("", "grade1", "及格", "min1", "60", M & "Butn_save", "保存"))
+        Assert.Equal(60D, CDec(Site.Sql("SELECT minScore FROM exam_grade WHERE examId = @p0 AND grade = '及格'", old)))
+        Dim e = Schedule(teacher, paperId, "en" & SubjectsPagesTests.run, "2026-01-01", "2099-12-31")
+        Dim filtered = Site.Html(Site.PostForm(teacher, P & "examinee_filter.aspx?toexam=" & e, Site.Fields("", "RadioName", old, "operator", "1", "point", "60", "Button_ok", "加入")))
+        Assert.Contains("self.close()", filtered)
+        Assert.Equal(1L, Site.Sql("SELECT COUNT(*) FROM examinee WHERE examId = @p0 AND userId = @p1", e, st))
+        Site.PostBack(teacher, P & "endexam.aspx", ended, Site.Fields("", "__EVENTTARGET", M & "GridView1", "__EVENTARGUMENT", "Delete$0"))
+        Assert.Null(Site.Sql("SELECT examId FROM exam WHERE examId = @p0", old))
+    End Sub
+End Class
