@@ -94,4 +94,11 @@ Partial Class enterExam
 
     End Sub
 
+    Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Not IsPostBack Then
+            DataGrid1.DataSource = ExamineeSystem.myExams(getUserId)
+            DataGrid1.DataBind()
+        End If
+    End Sub
+
 End Class

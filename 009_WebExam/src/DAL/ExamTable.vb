@@ -81,6 +81,22 @@ Namespace DAL
             Return Db.Table("SELECT e.*, u.userName, d.departName FROM examinee e JOIN users u ON u.userId=e.userId LEFT JOIN department d ON d.departId=u.departId WHERE e.examId=@p0 ORDER BY e.userId", examId)
         End Function
 
+        Friend Shared Function getExaminee(ByVal examId As String, ByVal userId As String) As DataRow
+            Dim t As DataTable = Db.Table("SELECT * FROM examinee WHERE examId=@p0 AND userId=@p1", examId, userId)
+            Return If(t.Rows.Count = 0, Nothing, t.Rows(0))
+        End Function
+
+        ''' <summary>userId 作为考生的考试：编号、标题、时间、时长、进入与交卷时间、成绩（公布时）、允许的机器、按等级给成绩，新的在前。</summary>
+        Friend Shared Function examineeExams(ByVal userId As String) As DataTable
+            Return Db.Table("SELECT x.examId, x.title, x.startTime, x.endTime, x.timeLen, e.enterTime, e.submitTime, IF(x.displayScore>0, e.score, NULL) AS score, e.ip1, e.ip2, x.useLevelForResult " &
+                            "FROM examinee e JOIN exam x ON x.examId=e.examId WHERE e.userId=@p0 ORDER BY x.startTime DESC", userId)
+        End Function
+
+        ''' <summary>考试 examId 中 score 所得的等级；没有时为 Nothing。</summary>
+        Friend Shared Function gradeOf(ByVal examId As String, ByVal score As Decimal) As String
+            Return Db.Scalar("SELECT grade FROM exam_grade WHERE examId=@p0 AND minScore<=@p1 ORDER BY minScore DESC LIMIT 1", examId, score)
+        End Function
+
         Friend Shared Function count(ByVal examId As String, ByVal where As String) As Integer
             Return CInt(Db.Scalar("SELECT COUNT(*) FROM examinee WHERE examId=@p0 AND " & where, examId))
         End Function

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports BelvoTia.TestPaperSystem
 Imports WebExam.BLL.User
 Imports WebExam.DAL
 Imports WebExam.DAL.ExamTable.examData
@@ -23,7 +24,7 @@ Namespace BLL.Exam
 
         ''' <summary>考试编号由 1 到 50 个字母、数字、下划线或连字符组成。</summary>
         Public Shared Function IsValidExamId(ByVal examId As String) As Boolean
-            Return Text.RegularExpressions.Regex.IsMatch(If(examId, ""), "^[A-Za-z0-9_-]{1,50}$")
+            Return System.Text.RegularExpressions.Regex.IsMatch(If(examId, ""), "^[A-Za-z0-9_-]{1,50}$")
         End Function
 
         ''' <summary>roleUser 用自己的试卷 paperId 建立考试 examId；编号不正确或已存在、试卷不存在或不是自己的时返回 False，msg 说明原因。</summary>
@@ -155,6 +156,19 @@ Namespace BLL.Exam
                 Return New ExamineeListSystem(Me)
             End Get
         End Property
+
+        ''' <summary>考试的试卷文件。</summary>
+        Friend ReadOnly Property paperFile As String
+            Get
+                Return Path.Combine(Common.Configuration.examPath(examId), ePaper.defaultPaperFileName)
+            End Get
+        End Property
+
+        ''' <summary>考生 userId；不是考生时返回 Nothing。</summary>
+        Public Function ExamineeSystem(ByVal userId As String) As ExamineeSystem
+            Dim r As DataRow = ExamTable.getExaminee(examId, userId)
+            Return If(r Is Nothing, Nothing, New ExamineeSystem(Me, r))
+        End Function
 
         ''' <summary>userId 是考试的管理者；不是时 msg 为“没有权限”。</summary>
         Friend Function isAdministrator(ByVal userId As String, ByRef msg As String) As Boolean

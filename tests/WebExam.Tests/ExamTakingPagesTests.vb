@@ -1,0 +1,33 @@
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' 考生参加考试：我的考试（exam/enterexam.aspx）进入考试，考试页所用的 secure/exam/accessexam/ 各页（领试卷、保存、恢复答案、倒计时、上传文件、交卷），像考试页那样请求。
+''' </summary>
+<Collection("site database")>
+Public Class ExamTakingPagesTests
+    Private Const A As String = "secure/exam/accessexam/"
+
+    <Fact>
+    Public Sub StudentEntersAnExamAnswersUploadsAndHandsIn()
+        Dim teacher As HttpClient = Nothing, e = ExamsPagesTests.NewExam("tk", "2026-01-01", "2099-12-31", teacher), st = ExamsPagesTests.Student("ts")
+        ' 试卷：一道 5 分的单选题，答案 a
+        Dim folder = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "WebExamWeb", "data", "exam", e)
+        IO.File.WriteAllText(IO.Path.Combine(folder, "testpaper.xml"), "<paper><ver>3.2</ver><title>单选</title><fullScore>5</fullScore><main><theme id=""1"" class=""0"" explication=""单选题""><test id=""1"" score=""5""><text>1+1=?</text><choice key=""a"">2</choice><choice key=""b"">3</choice></test></theme></main></paper>")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "testpaper.k.xml"), "<keys><ver>1.0</ver><key id=""1"">a</key></keys>")
+        Site.Sql("INSERT INTO examinee (examId, userId) VALUES (@p0, @p1)", e, st)
+        Dim student = Site.LoggedOn(st, "pw"), list = student.GetStringAsync("exam/enterexam.aspx").Result
+        Dim button = Regex.Match(list, "name=""([^""]*)"" value=""进入考试""").Groups(1).Value
+        Assert.EndsWith("rule.htm?ei=" & e & "&ui=" & st, Site.PostBack(student, "exam/enterexam.aspx", list, Site.Fields("", button, "进入考试")).Headers.Location.OriginalString)
+        Assert.Contains("<test id=""1"" score=""5"">", student.GetStringAsync(A & "paper.aspx?ei=" & e).Result)
+        Dim qs = "ei=" & e & "&ui=" & st, answer = "<answers><test id=""1"">A</test></answers>"
+        Assert.Equal(answer, Site.Html(student.PostAsync(A & "distributePaper.aspx?op=sv&" & qs, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result))
+        Assert.Equal(answer, student.GetStringAsync(A & "loadexamineekey.aspx?" & qs).Result)
+        Assert.DoesNotContain("<EndTime>0</EndTime>", student.GetStringAsync(A & "countDown.aspx?" & qs).Result)
+        Dim up = Site.PostForm(student, A & "uploadfile.aspx?exam=" & e & "&test=1", Site.Fields("", "Btn_OK", "上传"), New Site.Upload With {.field = "Fpath", .name = "a.txt", .data = {65}})
+        Assert.Contains("opener.uploadStatu('1',2,'a.txt')", Site.Html(up))
+        Dim handed = Site.Html(student.PostAsync(A & "distributePaper.aspx?op=sm&" & qs, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result)
+        Assert.Contains("top.location.href='../../../msg.htm?m=", handed)
+        Assert.Equal(5D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
+    End Sub
+End Class
