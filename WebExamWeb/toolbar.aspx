@@ -15,6 +15,7 @@
         <li><a href="secure/storage/storeTree.htm" target="main">题库</a></li>
         <li><a href="secure/exam/editpaper/paperTree.htm" target="main">我的试卷</a></li>
         <li><a href="secure/exam/manageexam/endexam.aspx" target="main">已结束的考试</a></li>
+        <li><a href="secure/exam/score/admscore.aspx" target="main">考试成绩管理</a></li>
         <li><a href="secure/onlysystem/cache.aspx" target="main">树菜单缓存</a></li>
         <li><a href="cms/admin/editMyCatalog.aspx" target="main">我的栏目</a></li>
         <li><a href="cms/admin/myArticle.aspx" target="main">我的文章</a></li>

@@ -31,4 +31,11 @@ Partial Public Class myscore
             End Select
         End If
     End Sub
+    Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Not IsPostBack Then
+            GridView1.DataSource = WebExam.BLL.Exam.ExamineeSystem.myExams(getUserId)
+            GridView1.DataBind()
+        End If
+    End Sub
+
 End Class

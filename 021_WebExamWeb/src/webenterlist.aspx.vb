@@ -74,4 +74,11 @@ Partial Class webenterlist
 
     End Sub
 
+    Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Not IsPostBack Then
+            DataGrid1.DataSource = WebExam.DAQ.ExamForDepartTable.freeEnterExams()
+            DataGrid1.DataBind()
+        End If
+    End Sub
+
 End Class

@@ -29,7 +29,7 @@
             <asp:BoundColumn DataField="useLevelForResult" HeaderText="按等级" />
         </Columns>
     </asp:DataGrid>
-    <p><a href="../logout.aspx">退出</a></p>
+    <p><a href="myscore.aspx">我的成绩</a> <a href="webenterlist.aspx">报名参加考试</a> <a href="../logout.aspx">退出</a></p>
     </form>
 </body>
 </html>

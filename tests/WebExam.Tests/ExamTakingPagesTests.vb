@@ -1,4 +1,5 @@
 Imports System.Net.Http
+Imports G = Resources.globalization
 Imports System.Text.RegularExpressions
 
 ''' <summary>
@@ -29,5 +30,8 @@ Public Class ExamTakingPagesTests
         Dim handed = Site.Html(student.PostAsync(A & "distributePaper.aspx?op=sm&" & qs, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result)
         Assert.Contains("top.location.href='../../../msg.htm?m=", handed)
         Assert.Equal(5D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
+        Dim again = Site.LoggedOn(st, "pw")
+        Assert.Contains(G.examState0, again.GetStringAsync("exam/myscore.aspx").Result)
+        Assert.Equal(answer, again.GetStringAsync("exam/getPublicKey.aspx?ei=" & st & "&ek=" & e).Result)
     End Sub
 End Class

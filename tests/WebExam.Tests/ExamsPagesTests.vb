@@ -1,4 +1,5 @@
 Imports System.Net.Http
+Imports G = Resources.globalization
 
 ''' <summary>
 ''' 考试的页面（secure/exam/manageexam/ 与 secure/exam/examInfo.aspx）：用试卷建考试、改设置、考生名单、已结束的考试、等级、按成绩加考生，像用户那样打开、提交。
@@ -50,12 +51,37 @@ Public Class ExamsPagesTests
         Dim ended = teacher.GetStringAsync(P & "endexam.aspx").Result
         Assert.Contains("apyj('" & old & "')", Net.WebUtility.HtmlDecode(ended))
         Site.PostForm(teacher, P & "grade.aspx?id=" & old, Site.Fields("", "grade1", "及格", "min1", "60", M & "Butn_save", "保存"))
-        Assert.Equal(60D, CDec(Site.Sql("SELECT minScore FROM exam_grade WHERE examId = @p0 AND grade = '及格'", old)))
+        Assert.Contains("<grade name=""及格"" min=""60"" />", teacher.GetStringAsync(P & "gradexml.aspx?id=" & old).Result)
         Dim e = Schedule(teacher, paperId, "en" & SubjectsPagesTests.run, "2026-01-01", "2099-12-31")
         Dim filtered = Site.Html(Site.PostForm(teacher, P & "examinee_filter.aspx?toexam=" & e, Site.Fields("", "RadioName", old, "operator", "1", "point", "60", "Button_ok", "加入")))
         Assert.Contains("self.close()", filtered)
         Assert.Equal(1L, Site.Sql("SELECT COUNT(*) FROM examinee WHERE examId = @p0 AND userId = @p1", e, st))
         Site.PostBack(teacher, P & "endexam.aspx", ended, Site.Fields("", "__EVENTTARGET", M & "GridView1", "__EVENTARGUMENT", "Delete$0"))
         Assert.Null(Site.Sql("SELECT examId FROM exam WHERE examId = @p0", old))
+    End Sub
+
+    <Fact>
+    Public Sub TeacherFollowsMarkingListsScoresAndDeletesAnExam()
+        Dim teacher As HttpClient = Nothing, e = NewExam("em", "2020-02-01", "2020-02-02", teacher)
+        Dim plan = teacher.GetStringAsync(P & "checkplan.aspx?id=" & e).Result
+        Assert.Contains("value=""结束阅卷""", plan)
+        Site.PostBack(teacher, P & "checkplan.aspx?id=" & e, plan, Site.Fields("", "endcheck", "结束阅卷"))
+        Assert.True(CBool(Site.Sql("SELECT endCheckTask FROM exam WHERE examId = @p0", e)))
+        Dim byDate = Site.Html(Site.PostForm(teacher, "ExamEndDatePage.aspx", Site.Fields("", "enddatebox", "2020-03-01", "BtnQ", "查询")))
+        Assert.Contains("<td>" & e & "</td>", byDate)
+        Dim scores = teacher.GetStringAsync("secure/exam/score/admscore.aspx").Result
+        Assert.Contains("<td>" & e & "</td>", scores)
+        Site.PostBack(teacher, "secure/exam/score/admscore.aspx", scores, Site.Fields("", "__EVENTTARGET", "DataGrid2$ctl02$ctl00", "__EVENTARGUMENT", ""))
+        Assert.Null(Site.Sql("SELECT examId FROM exam WHERE examId = @p0", e))
+    End Sub
+
+    <Fact>
+    Public Sub StudentRegistersForAnOpenExam()
+        Dim teacher As HttpClient = Nothing, e = NewExam("ew", "2026-01-01", "2099-12-31", teacher), st = Student("wr")
+        Site.Sql("UPDATE exam SET freeEnter = 1 WHERE examId = @p0", e)
+        Dim pupil = Site.LoggedOn(st, "pw"), list = pupil.GetStringAsync("exam/webenterlist.aspx").Result
+        Dim row = Text.RegularExpressions.Regex.Match(list, ">" & e & "</span>.*?__doPostBack\(&#39;([^&]*)&#39;", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
+        Assert.Contains(G.success, Site.Html(Site.PostBack(pupil, "exam/webenterlist.aspx", list, Site.Fields("", "__EVENTTARGET", row, "__EVENTARGUMENT", ""))))
+        Assert.Contains("<td>" & e & "</td>", pupil.GetStringAsync("exam/enterexam.aspx").Result)
     End Sub
 End Class

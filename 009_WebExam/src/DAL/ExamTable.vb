@@ -86,9 +86,10 @@ Namespace DAL
             Return If(t.Rows.Count = 0, Nothing, t.Rows(0))
         End Function
 
-        ''' <summary>userId 作为考生的考试：编号、标题、时间、时长、进入与交卷时间、成绩（公布时）、允许的机器、按等级给成绩，新的在前。</summary>
+        ''' <summary>userId 作为考生的考试：编号、标题、时间、时长、进入与交卷时间、成绩（公布时）、允许的机器、按等级给成绩、试卷方式、考试已结束（文字 True/False），新的在前。</summary>
         Friend Shared Function examineeExams(ByVal userId As String) As DataTable
-            Return Db.Table("SELECT x.examId, x.title, x.startTime, x.endTime, x.timeLen, e.enterTime, e.submitTime, IF(x.displayScore>0, e.score, NULL) AS score, e.ip1, e.ip2, x.useLevelForResult " &
+            Return Db.Table("SELECT x.examId, x.title, x.startTime, x.endTime, x.timeLen, e.enterTime, e.submitTime, IF(x.displayScore>0, e.score, NULL) AS score, e.ip1, e.ip2, x.useLevelForResult, " &
+                            "x.randOrder AS paperMode, IF(x.endTime<=NOW(), 'True', 'False') AS ended, e.userId " &
                             "FROM examinee e JOIN exam x ON x.examId=e.examId WHERE e.userId=@p0 ORDER BY x.startTime DESC", userId)
         End Function
 

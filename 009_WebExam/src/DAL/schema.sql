@@ -227,3 +227,9 @@ CREATE TABLE IF NOT EXISTS exam_grade (
     minScore DECIMAL(8,2) NOT NULL,
     PRIMARY KEY (examId, grade)
 ) DEFAULT CHARSET=utf8mb4;
+
+-- 到 endTime 为止已结束的考试（ExamEndDatePage）。
+CREATE PROCEDURE IF NOT EXISTS sl_exam_finish(IN endTime DATETIME)
+    SELECT x.examId AS 编号, x.title AS 试卷, x.administrator AS 管理者, x.startTime AS 开始, x.endTime AS 结束,
+           (SELECT COUNT(*) FROM examinee e WHERE e.examId=x.examId) AS 考生, (SELECT COUNT(*) FROM examinee e WHERE e.examId=x.examId AND e.submitTime IS NOT NULL) AS 交卷
+    FROM exam x WHERE x.endTime<=endTime ORDER BY x.endTime DESC;

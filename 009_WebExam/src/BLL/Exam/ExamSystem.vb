@@ -211,15 +211,24 @@ Namespace BLL.Exam
             Return True
         End Function
 
+        ''' <summary>管理者 userId 结束（ended）或重新开始阅卷。</summary>
+        Public Function updateCheckTask(ByVal userId As String, ByVal ended As Boolean) As Boolean
+            If Not isAdministrator(userId, Nothing) Then Return False
+            ExamTable.setField(examId, "endCheckTask", ended)
+            Return True
+        End Function
+
         ''' <summary>管理者 userId 删除考试的等级。</summary>
         Public Function deleteGrade(ByVal userId As String, ByRef msg As String) As Boolean
             Return insertGrade(New Dictionary(Of String, Decimal), userId, msg)
         End Function
 
-        ''' <summary>管理者 userId 把考试的等级设为 grades（等级名 → 最低成绩），取代原有的等级。</summary>
+        ''' <summary>管理者 userId 把考试的等级设为 grades（等级名 → 最低成绩），取代原有的等级，并写出 grade.xml（&lt;grades&gt;&lt;grade name min/&gt;…）。</summary>
         Public Function insertGrade(ByVal grades As Dictionary(Of String, Decimal), ByVal userId As String, ByRef msg As String) As Boolean
             If Not isAdministrator(userId, msg) Then Return False
             ExamTable.setGrades(examId, grades)
+            Dim doc As New XElement("grades", grades.Select(Function(g) New XElement("grade", New XAttribute("name", g.Key), New XAttribute("min", g.Value))))
+            doc.Save(Path.Combine(Common.Configuration.examPath(examId), "grade.xml"))
             Return True
         End Function
     End Class

@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Xml
 Imports BelvoTia.KeyPaperSystem
 Imports BelvoTia.TestPaperSystem
@@ -22,6 +23,16 @@ Namespace BLL.Exam
             Return ExamTable.examineeExams(userId)
         End Function
 
+        ''' <summary>考生 userId 在考试 examId 交卷时的答案文件；没有时为空串。</summary>
+        Public Shared Function getStaticExamineeKeyFile(ByVal userId As String, ByVal examId As String) As String
+            Dim f As String = keyFile(examId, userId)
+            Return If(File.Exists(f), f, "")
+        End Function
+
+        Private Shared Function keyFile(ByVal examId As String, ByVal userId As String) As String
+            Return Path.Combine(Common.Configuration.folder("exam", examId, "key"), Path.GetFileName(userId) & ".xml")
+        End Function
+
         ''' <summary>考生须交卷的时刻（进入时刻加时长，不晚于考试结束）的 Ticks；未进入时为 0。</summary>
         Public ReadOnly Property finishTimeTicks As Long
             Get
@@ -41,13 +52,14 @@ Namespace BLL.Exam
             Return True
         End Function
 
-        ''' <summary>从 ip 保存答案 answerXml；isFinal 时交卷，score 为自动给出的分数。</summary>
+        ''' <summary>从 ip 保存答案 answerXml；isFinal 时交卷（答案另存为答案文件），score 为自动给出的分数。</summary>
         Public Function submitPaper(ByVal ip As String, ByVal isFinal As Boolean, ByVal answerXml As XmlDocument, ByRef score As String, ByRef msg As String) As Boolean
             If Not canAnswer(ip, msg) Then Return False
             ExamTable.updateExaminees(exam.examId, {userId}, "answers=@p1", answerXml.OuterXml)
             If isFinal Then
                 Dim total As Decimal = mark(answerXml)
                 ExamTable.updateExaminees(exam.examId, {userId}, "submitTime=NOW(), score=@p1", total)
+                File.WriteAllText(keyFile(exam.examId, userId), answerXml.OuterXml)
                 score = total.ToString()
             End If
             Return True

@@ -1,4 +1,14 @@
 <%@ Page Language="C#" MasterPageFile="~/Page.Master" Inherits="WebExam.Web.grade" Title="成绩等级" %>
+<asp:Content ContentPlaceHolderID="ContentHead" runat="server">
+    <script type="text/javascript">
+        // 填入已有的等级（gradexml.aspx）。
+        $(function () {
+            $.get('gradexml.aspx' + location.search.replace(/&.*$/, ''), null, null, 'xml').done(function (x) {
+                $(x).find('grade').each(function (i) { $('[name=grade' + (i + 1) + ']').val($(this).attr('name')); $('[name=min' + (i + 1) + ']').val(parseInt($(this).attr('min'), 10)); });
+            });
+        });
+    </script>
+</asp:Content>
 <asp:Content ContentPlaceHolderID="mainCopy" runat="server">
     <h2>考试 <asp:Label ID="L_name" runat="server" /> 的成绩等级</h2>
     <p>从上到下填写等级与该等级的最低分（整数）；遇到空的等级名为止。</p>
