@@ -6,7 +6,7 @@ Imports WebExam.Common
 Imports System.Xml
 Imports System.Text
 #End Region
-Partial Class checkGroupXML
+Partial Public Class checkGroupXML
     Inherits PageBase
     Implements System.Web.SessionState.IRequiresSessionState
 

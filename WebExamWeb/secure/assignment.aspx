@@ -12,7 +12,7 @@
         <asp:Repeater ID="Repeater_msg" runat="server" />
         <asp:Repeater ID="Repeater_check" runat="server">
             <HeaderTemplate><h3>阅卷任务</h3><ul></HeaderTemplate>
-            <ItemTemplate><li><%# Container.DataItem %></li></ItemTemplate>
+            <ItemTemplate><li><a href="exam/overArtificial/checkpaper.aspx?id=<%# Eval("examId") %>">考试 <%# Eval("examId") %></a></li></ItemTemplate>
             <FooterTemplate></ul></FooterTemplate>
         </asp:Repeater>
         <p>您的 IP 地址：<asp:Label ID="LL_ip" runat="server" /></p>

@@ -13,9 +13,7 @@ Public Class ExamTakingPagesTests
     Public Sub StudentEntersAnExamAnswersUploadsAndHandsIn()
         Dim teacher As HttpClient = Nothing, e = ExamsPagesTests.NewExam("tk", "2026-01-01", "2099-12-31", teacher), st = ExamsPagesTests.Student("ts")
         ' 试卷：一道 5 分的单选题，答案 a
-        Dim folder = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "WebExamWeb", "data", "exam", e)
-        IO.File.WriteAllText(IO.Path.Combine(folder, "testpaper.xml"), "<paper><ver>3.2</ver><title>单选</title><fullScore>5</fullScore><main><theme id=""1"" class=""0"" explication=""单选题""><test id=""1"" score=""5""><text>1+1=?</text><choice key=""a"">2</choice><choice key=""b"">3</choice></test></theme></main></paper>")
-        IO.File.WriteAllText(IO.Path.Combine(folder, "testpaper.k.xml"), "<keys><ver>1.0</ver><key id=""1"">a</key></keys>")
+        ExamsPagesTests.SetPaper(e, "<theme id=""1"" class=""0"" explication=""单选题""><test id=""1"" score=""5""><text>1+1=?</text><choice key=""a"">2</choice><choice key=""b"">3</choice></test></theme>", "<key id=""1"">a</key>")
         Site.Sql("INSERT INTO examinee (examId, userId) VALUES (@p0, @p1)", e, st)
         Dim student = Site.LoggedOn(st, "pw"), list = student.GetStringAsync("exam/enterexam.aspx").Result
         Dim button = Regex.Match(list, "name=""([^""]*)"" value=""进入考试""").Groups(1).Value

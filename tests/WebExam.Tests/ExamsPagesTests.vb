@@ -84,4 +84,23 @@ Public Class ExamsPagesTests
         Assert.Contains(G.success, Site.Html(Site.PostBack(pupil, "exam/webenterlist.aspx", list, Site.Fields("", "__EVENTTARGET", row, "__EVENTARGUMENT", ""))))
         Assert.Contains("<td>" & e & "</td>", pupil.GetStringAsync("exam/enterexam.aspx").Result)
     End Sub
+
+    ''' <summary>把考试 examId 的试卷换成 xml（主体 main 的内容），答案文件为 keys（key 元素）。</summary>
+    Friend Shared Sub SetPaper(ByVal examId As String, ByVal main As String, ByVal keys As String)
+        Dim folder = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "WebExamWeb", "data", "exam", examId)
+        IO.File.WriteAllText(IO.Path.Combine(folder, "testpaper.xml"), "<paper><ver>3.2</ver><title>卷</title><fullScore>10</fullScore><main>" & main & "</main></paper>")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "testpaper.k.xml"), "<keys><ver>1.0</ver>" & keys & "</keys>")
+    End Sub
+
+    <Fact>
+    Public Sub TeacherAssignsMarkingToACheckerGroup()
+        Dim teacher As HttpClient = Nothing, e = NewExam("ea", "2020-03-01", "2020-03-02", teacher), checker = Student("ek")
+        SetPaper(e, "<theme id=""1"" class=""2"" explication=""填空题""><test id=""7"" score=""4""><text>首都是____</text></test></theme>", "<key id=""7"">北京</key>")
+        Assert.Contains("keyId=""7""", teacher.GetStringAsync(P & "checkGroupXML.aspx?id=" & e).Result)
+        Dim r = Site.PostForm(teacher, P & "apyj.aspx?id=" & e, Site.Fields("", "keyid_c7", "2", "ul_2", checker, "btnconfirm", "确定"))
+        Assert.Contains("jm=checkassignsucsess", r.Headers.Location.OriginalString)
+        Assert.Contains("<checker>" & checker & "</checker>", teacher.GetStringAsync(P & "groupmem.aspx?id=" & e).Result)
+        Assert.Contains("<test class=""c"" keyId=""7"" group=""2"" />", teacher.GetStringAsync(P & "groupassign.aspx?id=" & e).Result)
+        Assert.Contains("checkpaper.aspx?id=" & e & """", Site.LoggedOn(checker, "pw").GetStringAsync("secure/assignment.aspx").Result)
+    End Sub
 End Class

@@ -98,6 +98,17 @@ Namespace DAL
             Return Db.Scalar("SELECT grade FROM exam_grade WHERE examId=@p0 AND minScore<=@p1 ORDER BY minScore DESC LIMIT 1", examId, score)
         End Function
 
+        Friend Shared Sub setCheckAssign(ByVal examId As String, ByVal rows As IEnumerable(Of Object()))
+            Db.Execute("DELETE FROM check_assign WHERE examId=@p0", examId)
+            For Each r As Object() In rows
+                Db.Execute("INSERT INTO check_assign (examId, testClass, keyId, groupNo) VALUES (@p0, @p1, @p2, @p3)", examId, r(0), r(1), r(2))
+            Next
+        End Sub
+
+        Friend Shared Function checkAssign(ByVal examId As String) As DataTable
+            Return Db.Table("SELECT testClass, keyId, groupNo FROM check_assign WHERE examId=@p0 ORDER BY groupNo, testClass, keyId", examId)
+        End Function
+
         Friend Shared Function count(ByVal examId As String, ByVal where As String) As Integer
             Return CInt(Db.Scalar("SELECT COUNT(*) FROM examinee WHERE examId=@p0 AND " & where, examId))
         End Function

@@ -233,3 +233,20 @@ CREATE PROCEDURE IF NOT EXISTS sl_exam_finish(IN endTime DATETIME)
     SELECT x.examId AS 编号, x.title AS 试卷, x.administrator AS 管理者, x.startTime AS 开始, x.endTime AS 结束,
            (SELECT COUNT(*) FROM examinee e WHERE e.examId=x.examId) AS 考生, (SELECT COUNT(*) FROM examinee e WHERE e.examId=x.examId AND e.submitTime IS NOT NULL) AS 交卷
     FROM exam x WHERE x.endTime<=endTime ORDER BY x.endTime DESC;
+
+-- 阅卷组：考试 examId 的阅卷人 checker 在第 groupNo 组（从 1 起）。
+CREATE TABLE IF NOT EXISTS checker_group (
+    examId VARCHAR(50) NOT NULL,
+    checker VARCHAR(50) NOT NULL,
+    groupNo INT NOT NULL,
+    PRIMARY KEY (examId, checker)
+) DEFAULT CHARSET=utf8mb4;
+
+-- 阅卷分配：第 groupNo 组阅试题 keyId（testClass c 为填空题，e 为问答题）。
+CREATE TABLE IF NOT EXISTS check_assign (
+    examId VARCHAR(50) NOT NULL,
+    testClass CHAR(1) NOT NULL,
+    keyId VARCHAR(50) NOT NULL,
+    groupNo INT NOT NULL,
+    PRIMARY KEY (examId, testClass, keyId)
+) DEFAULT CHARSET=utf8mb4;

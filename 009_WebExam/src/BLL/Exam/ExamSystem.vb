@@ -218,6 +218,47 @@ Namespace BLL.Exam
             Return True
         End Function
 
+        ''' <summary>一道交给阅卷组 GroupNo 的试题：testClass c 为填空题，e 为问答题；KeyId 为试题编号。</summary>
+        Public Structure CheckPaperClass
+            Public GroupNo As Short
+            Public testClass As Char
+            Public KeyId As String
+        End Structure
+
+        ''' <summary>考生 examineeId 所答的试卷文件（各考生同一份）。</summary>
+        Public Function getExamPaperFile(ByVal examineeId As String) As String
+            Return paperFile
+        End Function
+
+        ''' <summary>管理者 userId 把试题 checkPapers（CheckPaperClass）交给各阅卷组，取代原有的分配。</summary>
+        Public Function assignCheckGroup(ByVal userId As String, ByVal checkPapers As Queue, ByRef msg As String) As Boolean
+            If Not isAdministrator(userId, msg) Then Return False
+            ExamTable.setCheckAssign(examId, checkPapers.Cast(Of CheckPaperClass)().Select(Function(c) New Object() {CStr(c.testClass), c.KeyId, c.GroupNo}))
+            Return True
+        End Function
+
+        ''' <summary>试题的分配：&lt;assign&gt;&lt;test class="c|e" keyId group/&gt;…&lt;/assign&gt;。</summary>
+        Public Function overGroupAssignToTestXML() As System.Xml.XmlDocument
+            Dim doc As New System.Xml.XmlDocument()
+            doc.LoadXml(New XElement("assign", ExamTable.checkAssign(examId).Rows.Cast(Of DataRow)().Select(
+                Function(r) New XElement("test", New XAttribute("class", r("testClass")), New XAttribute("keyId", r("keyId")), New XAttribute("group", r("groupNo"))))).ToString())
+            Return doc
+        End Function
+
+        ''' <summary>要阅的试题（试卷中的填空题与问答题）：&lt;tests&gt;&lt;test class="c|e" keyId score&gt;题目&lt;/test&gt;…&lt;/tests&gt;。</summary>
+        Public Function checkSchedule() As System.Xml.XmlDocument
+            Dim paper As TestPaper = TestPaper.getInstanc(paperFile)
+            Dim tests As New XElement("tests")
+            For i As Integer = 0 To paper.tests().count() - 1
+                Dim t As Test = paper.tests().itemOf(i)
+                If t.TestClass = TestClassEnum.fillTest Then tests.Add(New XElement("test", New XAttribute("class", "c"), New XAttribute("keyId", t.testId), New XAttribute("score", t.score), t.convertToFillTest().textNode().text))
+                If t.TestClass = TestClassEnum.answer Then tests.Add(New XElement("test", New XAttribute("class", "e"), New XAttribute("keyId", t.testId), New XAttribute("score", t.score), t.convertToAnswerTest().textNode().text))
+            Next
+            Dim doc As New System.Xml.XmlDocument()
+            doc.LoadXml(tests.ToString())
+            Return doc
+        End Function
+
         ''' <summary>管理者 userId 删除考试的等级。</summary>
         Public Function deleteGrade(ByVal userId As String, ByRef msg As String) As Boolean
             Return insertGrade(New Dictionary(Of String, Decimal), userId, msg)

@@ -67,9 +67,9 @@ Namespace BLL.User
             End Get
         End Property
 
-        ''' <summary>用户的阅卷任务；阅卷部分加入前没有任务。</summary>
+        ''' <summary>用户的阅卷任务：他做阅卷人、阅卷未结束的考试（列 examId）。</summary>
         Public Function myCheckTask() As MySqlDataReader
-            Return Nothing
+            Return DAQ.CheckerGroupTable.myExams(userId)
         End Function
 
         ''' <summary>本人修改资料：所在部门允许自己修改资料时才能改。</summary>
