@@ -346,7 +346,7 @@ Public Class checkScore
 
     Private Function getMatch() As MatchCollection
         If pMC Is Nothing Then
-            Dim re As New Regex("^\S+?=\S+?(?=,)|(?<=,)\S+?=\S+?$|^\S+?=\S+?$")
+            Dim re As New Regex("[^,\s]+=[^,\s]+")
             pMC = re.Matches(pCheckScoreStr)
 
         End If

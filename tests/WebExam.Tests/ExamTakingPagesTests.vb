@@ -32,4 +32,17 @@ Public Class ExamTakingPagesTests
         Assert.Contains(G.examState0, again.GetStringAsync("exam/myscore.aspx").Result)
         Assert.Equal(answer, again.GetStringAsync("exam/getPublicKey.aspx?ei=" & st & "&ek=" & e).Result)
     End Sub
+
+    <Fact>
+    Public Sub CheckerMarksAHandedInFillInAnswer()
+        Dim teacher As HttpClient = Nothing, e = ExamsPagesTests.NewExam("tc", "2026-01-01", "2099-12-31", teacher), st = ExamsPagesTests.Student("tf"), checker = ExamsPagesTests.Student("tr")
+        ExamsPagesTests.SetPaper(e, "<theme id=""1"" class=""2"" explication=""填空题""><test id=""7"" score=""4""><text>首都是____</text></test></theme>", "<key id=""7"">北京</key>")
+        Site.Sql("INSERT INTO examinee (examId, userId) VALUES (@p0, @p1); INSERT INTO checker_group VALUES (@p0, @p2, 1); INSERT INTO check_assign VALUES (@p0, 'c', '7', 1)", e, st, checker)
+        Site.LoggedOn(st, "pw").PostAsync(A & "distributePaper.aspx?op=sm&ei=" & e & "&ui=" & st, New StringContent("<answers><test id=""7"">北京</test></answers>", Text.Encoding.UTF8, "text/xml")).Wait()
+        Dim marker = Site.LoggedOn(checker, "pw"), page = marker.GetStringAsync("secure/exam/overArtificial/checkpaper.aspx?id=" & e).Result
+        Assert.Contains("<td>" & st & "</td>", page)
+        Site.PostBack(marker, "secure/exam/overArtificial/checkpaper.aspx?id=" & e, page, Site.Fields("", "TB_check", st & "=1&3.5", "Button1", "保存分数"))
+        Assert.Equal(3.5D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
+        Assert.Matches("<td>" & st & "</td>.*<td>北京</td>.*<td>北京</td>.*<td>3.50</td>", Regex.Replace(marker.GetStringAsync("secure/exam/overArtificial/check2.aspx?id=" & e & "&test=0").Result, "<span[^>]*>|</span>|\s", ""))
+    End Sub
 End Class

@@ -207,7 +207,7 @@ CREATE TABLE IF NOT EXISTS exam (
     endCheckTask TINYINT(1) NOT NULL DEFAULT 0
 ) DEFAULT CHARSET=utf8mb4;
 
--- 考试的考生：ip1–ip2 为允许的机器地址范围（NULL 不限），enterTime/submitTime 为进入与交卷的时间，answers 为保存的答案（XML），score 为成绩。
+-- 考试的考生：ip1–ip2 为允许的机器地址范围（NULL 不限），enterTime/submitTime 为进入与交卷的时间，answers 为保存的答案（XML），autoScore 为交卷时自动给的分，score 为成绩（自动给的分加阅卷给的分）。
 CREATE TABLE IF NOT EXISTS examinee (
     examId VARCHAR(50) NOT NULL,
     userId VARCHAR(50) NOT NULL,
@@ -216,6 +216,7 @@ CREATE TABLE IF NOT EXISTS examinee (
     enterTime DATETIME NULL,
     submitTime DATETIME NULL,
     answers MEDIUMTEXT NULL,
+    autoScore DECIMAL(8,2) NULL,
     score DECIMAL(8,2) NULL,
     PRIMARY KEY (examId, userId)
 ) DEFAULT CHARSET=utf8mb4;
@@ -250,3 +251,20 @@ CREATE TABLE IF NOT EXISTS check_assign (
     groupNo INT NOT NULL,
     PRIMARY KEY (examId, testClass, keyId)
 ) DEFAULT CHARSET=utf8mb4;
+
+-- 考生的填空题（examinee_key_t2）与问答题（examinee_key_t4）答案，交卷时写入，待阅卷：keyType 为题型（2、4），
+-- content 为标准答案，keyAddr 为空的序号；checker 为领到它的阅卷人，score 为给的分数（未阅为 NULL）。
+CREATE TABLE IF NOT EXISTS examinee_key_t2 (
+    sn INT AUTO_INCREMENT PRIMARY KEY,
+    examineeId VARCHAR(50) NOT NULL,
+    testId BIGINT NOT NULL,
+    keyType SMALLINT NOT NULL,
+    answer TEXT NULL,
+    score DECIMAL(8,2) NULL,
+    checker VARCHAR(50) NULL,
+    examId VARCHAR(50) NOT NULL,
+    content TEXT NULL,
+    keyAddr INT NOT NULL DEFAULT 1,
+    maxScore DECIMAL(8,2) NOT NULL DEFAULT 0
+) DEFAULT CHARSET=utf8mb4;
+CREATE TABLE IF NOT EXISTS examinee_key_t4 LIKE examinee_key_t2;

@@ -58,7 +58,7 @@ Namespace BLL.Exam
             ExamTable.updateExaminees(exam.examId, {userId}, "answers=@p1", answerXml.OuterXml)
             If isFinal Then
                 Dim total As Decimal = mark(answerXml)
-                ExamTable.updateExaminees(exam.examId, {userId}, "submitTime=NOW(), score=@p1", total)
+                ExamTable.updateExaminees(exam.examId, {userId}, "submitTime=NOW(), autoScore=@p1, score=@p1", total)
                 File.WriteAllText(keyFile(exam.examId, userId), answerXml.OuterXml)
                 score = total.ToString()
             End If
@@ -90,16 +90,19 @@ Namespace BLL.Exam
             Return ip.Split("."c).Aggregate(0L, Function(n, part) n * 256 + CLng(part))
         End Function
 
-        ''' <summary>单选、多选、判断题的答案与标准答案相同（不计大小写与首尾空白）时得该题的分数。</summary>
+        ''' <summary>单选、多选、判断题的答案与标准答案相同（不计大小写与首尾空白）时得该题的分数；填空题与问答题的答案留待阅卷。</summary>
         Private Function mark(ByVal answers As XmlDocument) As Decimal
             Dim paper As TestPaper = TestPaper.getInstanc(exam.paperFile)
             Dim keys As Keys = paper.getKeys()
             Dim total As Decimal = 0
             For i As Integer = 0 To paper.tests().count() - 1
                 Dim t As Test = paper.tests().itemOf(i)
-                If t.TestClass <> TestClassEnum.singleTest AndAlso t.TestClass <> TestClassEnum.mulTest AndAlso t.TestClass <> TestClassEnum.judgeTest Then Continue For
                 Dim k As Key = keys.getKeyById(t.testId)
                 Dim a As XmlNode = answers.SelectSingleNode("/answers/test[@id='" & t.testId & "']")
+                If t.TestClass = TestClassEnum.fillTest OrElse t.TestClass = TestClassEnum.answer Then
+                    DAQ.examineeKeyT2Table.add(Marking.table(If(t.TestClass = TestClassEnum.answer, "e"c, "c"c)), exam.examId, userId, CLng(t.testId), t.TestClass, If(a Is Nothing, "", a.InnerText), If(k Is Nothing, "", k.keyValue), t.score)
+                End If
+                If t.TestClass <> TestClassEnum.singleTest AndAlso t.TestClass <> TestClassEnum.mulTest AndAlso t.TestClass <> TestClassEnum.judgeTest Then Continue For
                 If k IsNot Nothing AndAlso a IsNot Nothing AndAlso String.Equals(a.InnerText.Trim(), If(k.keyValue, "").Trim(), StringComparison.OrdinalIgnoreCase) Then total += t.score
             Next
             Return total
