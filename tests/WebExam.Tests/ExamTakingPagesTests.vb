@@ -18,8 +18,10 @@ Public Class ExamTakingPagesTests
         Dim student = Site.LoggedOn(st, "pw"), list = student.GetStringAsync("exam/enterexam.aspx").Result
         Dim button = Regex.Match(list, "name=""([^""]*)"" value=""进入考试""").Groups(1).Value
         Assert.EndsWith("rule.htm?ei=" & e & "&ui=" & st, Site.PostBack(student, "exam/enterexam.aspx", list, Site.Fields("", button, "进入考试")).Headers.Location.OriginalString)
-        Assert.Contains("<test id=""1"" score=""5"">", student.GetStringAsync(A & "paper.aspx?ei=" & e).Result)
         Dim qs = "ei=" & e & "&ui=" & st, answer = "<answers><test id=""1"">A</test></answers>"
+        Assert.Contains("../secure/exam/accessexam/exam.htm", student.GetStringAsync("exam/rule.htm?" & qs).Result)
+        Assert.Contains("distributePaper.aspx?op=", student.GetStringAsync(A & "exam.htm?" & qs).Result)
+        Assert.Contains("<test id=""1"" score=""5"">", student.GetStringAsync(A & "paper.aspx?ei=" & e).Result)
         Assert.Equal(answer, Site.Html(student.PostAsync(A & "distributePaper.aspx?op=sv&" & qs, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result))
         Assert.Equal(answer, student.GetStringAsync(A & "loadexamineekey.aspx?" & qs).Result)
         Assert.DoesNotContain("<EndTime>0</EndTime>", student.GetStringAsync(A & "countDown.aspx?" & qs).Result)
