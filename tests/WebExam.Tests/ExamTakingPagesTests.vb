@@ -1,3 +1,4 @@
+Imports System.Net
 Imports System.Net.Http
 Imports G = Resources.globalization
 Imports System.Text.RegularExpressions
@@ -27,8 +28,11 @@ Public Class ExamTakingPagesTests
         Assert.DoesNotContain("<EndTime>0</EndTime>", student.GetStringAsync(A & "countDown.aspx?" & qs).Result)
         Dim up = Site.PostForm(student, A & "uploadfile.aspx?exam=" & e & "&test=1", Site.Fields("", "Btn_OK", "上传"), New Site.Upload With {.field = "Fpath", .name = "a.txt", .data = {65}})
         Assert.Contains("opener.uploadStatu('1',2,'a.txt')", Site.Html(up))
+        Site.Sql("UPDATE exam SET displayScore = 2 WHERE examId = @p0", e)
         Dim handed = Site.Html(student.PostAsync(A & "distributePaper.aspx?op=sm&" & qs, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result)
         Assert.Contains("top.location.href='../../../msg.htm?m=", handed)
+        Dim msgUrl = Text.RegularExpressions.Regex.Match(handed, "msg\.htm\?m=[^']*").Value
+        Assert.Equal(HttpStatusCode.OK, student.GetAsync(msgUrl).Result.StatusCode)
         Assert.Equal(5D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
         Dim again = Site.LoggedOn(st, "pw")
         Assert.Contains(G.examState0, again.GetStringAsync("exam/myscore.aspx").Result)
