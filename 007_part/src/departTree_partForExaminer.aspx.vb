@@ -4,7 +4,7 @@ Imports WebExam.DAL.DepartTable
 Imports WebExam.DAL.UserRolesTable
 Imports WebExam.BLL.User
 
-Partial Class secure_departTree_partForExaminer
+Partial Public Class secure_departTree_partForExaminer
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -1,4 +1,4 @@
-Partial Class department_manage_getPartChildren
+Partial Public Class department_manage_getPartChildren
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

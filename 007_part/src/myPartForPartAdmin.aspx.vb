@@ -4,7 +4,7 @@ Imports WebExam.DAL.DepartTable
 Imports WebExam.DAL.UserRolesTable
 Imports WebExam.BLL.User
 
-Partial Class department_manage_myPartForPartAdmin
+Partial Public Class department_manage_myPartForPartAdmin
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

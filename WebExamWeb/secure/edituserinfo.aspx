@@ -21,7 +21,7 @@
         </asp:RadioButtonList>
         <asp:RequiredFieldValidator ID="RequiredFieldValidator9" runat="server" ControlToValidate="gender" ErrorMessage="请选择性别" /></p>
     <p>出生日期（年-月-日）：<asp:TextBox ID="TB_birthday" runat="server" />
-        <asp:ImageButton ID="ImgBntCalc" runat="server" AlternateText="日历" OnClientClick="return false;" CausesValidation="false" />
+        <asp:ImageButton ID="ImgBntCalc" runat="server" ImageUrl="~/images/calendar.svg" AlternateText="日历" OnClientClick="return false;" CausesValidation="false" />
         <ajaxToolkit:MaskedEditExtender ID="MaskedEditExtender1" runat="server" TargetControlID="TB_birthday" MaskType="Date" />
         <ajaxToolkit:MaskedEditValidator ID="MaskedEditValidator5" runat="server" ControlToValidate="TB_birthday" ControlExtender="MaskedEditExtender1" ErrorMessage="日期不正确" />
         <ajaxToolkit:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="TB_birthday" />

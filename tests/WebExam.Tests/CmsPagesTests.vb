@@ -55,7 +55,7 @@ Public Class CmsPagesTests
     <Fact>
     Public Sub WriterAddsAnArticleThatWaitsForReviewAndEditsIt()
         Dim p = SecureSubject("栏"), writer = Client("wr"), url = "cms/admin/editonline.aspx?catalogId=" & p
-        Assert.Contains("全部科目\/栏" & run, writer.GetStringAsync(url).Result)
+        Assert.Contains("全部科目/栏" & run, writer.GetStringAsync(url).Result)
         Dim r = Site.PostForm(writer, url, Site.Fields(M, "newstitle", "文章" & run, "newscontent", "<p>正文</p>", "Btnadd", "保存"))
         Assert.Contains(G.success, Site.Html(r))
         Dim id = CLng(Site.Sql("SELECT contentId FROM content WHERE userId = @p0 AND kind = 1 AND subjectId = @p1 AND status = 0", "wr" & run, p))

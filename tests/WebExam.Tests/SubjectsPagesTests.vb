@@ -63,6 +63,20 @@ Public Class SubjectsPagesTests
     End Sub
 
     <Fact>
+    Public Sub AdminAddsAndRemovesATestAdmin()
+        Dim p = Subject("管理"), u = "sadmin" & run, url = "secure/storage/testadmin.aspx?subject=" & p
+        Site.Sql("INSERT INTO users (userId, password, userName, departId) VALUES (@p0, 'pw', @p0, 1)", u)
+        Dim admin = Site.LoggedOn("system", "system")
+        Assert.Contains(G.userIsNotExsits, Site.Html(Site.PostForm(admin, url, Site.Fields("", "TB_User", "nobody" & run, "Btn_add", "添加"))))
+        Dim html = Site.Html(Site.PostForm(admin, url, Site.Fields("", "TB_User", u, "Btn_add", "添加")))
+        Assert.Contains("<td>" & u & "</td>", html)
+        Assert.Equal(4, CInt(Site.Sql("SELECT role FROM user_roles WHERE userId = @p0 AND rangeId = @p1", u, p)))
+        html = Site.Html(Site.PostBack(admin, url, html, Site.Fields("", "__EVENTTARGET", "GridView1", "__EVENTARGUMENT", "Delete$0")))
+        Assert.DoesNotContain("<td>" & u & "</td>", html)
+        Assert.Null(Site.Sql("SELECT role FROM user_roles WHERE userId = @p0", u))
+    End Sub
+
+    <Fact>
     Public Sub AdminClearsTheTreeCaches()
         Dim p = Subject("缓存"), admin = Site.LoggedOn("system", "system")
         admin.GetStringAsync("department/manage/getSubjectChildren.aspx?id=" & p).Wait()
@@ -86,7 +100,7 @@ Public Class SubjectsPagesTests
         Dim p = Subject("角色"), u = "roles" & run
         RoleUser("roles", 4, p)
         Dim admin = Site.LoggedOn("system", "system")
-        Assert.Contains("全部科目\/角色" & run, admin.GetStringAsync("department/manage/manageUserRole.aspx?userid=" & u).Result)
+        Assert.Contains("全部科目/角色" & run, admin.GetStringAsync("department/manage/manageUserRole.aspx?userid=" & u).Result)
         Dim url = "secure/edituserinfo.aspx?userid=" & u, html = admin.GetStringAsync(url).Result
         Assert.Contains("题库管理员", html)
         Dim profile = Site.Fields(M, "TB_userName", "李四", "gender", "0", "TB_birthday", "2001-02-03", "TB_email", "l@example.org", "Btn_save", "保存")

@@ -43,7 +43,7 @@ Public Class UsersLibraryTests
     Public Sub DepartmentTreeKeepsOrderAndRefusesToDeleteWhatIsInUse()
         Dim a = child(top, "甲"), msg As String = Nothing
         Dim b = child(a, "乙"), c = child(a, "丙"), d = child(a, "丁")
-        Assert.Equal(top.partName & "\/甲" & run & "\/丙" & run, c.fullName)
+        Assert.Equal(top.partName & "/甲" & run & "/丙" & run, c.fullName)
         Assert.Equal(idOf(top) & "," & idOf(a) & "," & idOf(c), c.level)
         Assert.Equal("乙 丙 丁", names(a))
         Assert.True(d.moveUp(admin, msg))

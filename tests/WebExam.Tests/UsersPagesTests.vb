@@ -82,6 +82,21 @@ Public Class UsersPagesTests
     End Sub
 
     <Fact>
+    Public Sub DepartmentFeedsGiveTheDepartmentsOfTheRoleRange()
+        Dim exam = Depart("考务"), part = Depart("分管"), u = User("feeds", exam)
+        Dim child = CLng(Site.Sql("INSERT INTO department (parentId, departName, aliasName) VALUES (@p0, @p1, @p1); SELECT LAST_INSERT_ID()", exam, "下级" & run))
+        Site.Sql("INSERT INTO user_roles VALUES (@p0, 3, @p1), (@p0, 2, @p2)", u, exam, part)
+        Dim client = Site.LoggedOn(u, "pw")
+        Dim examiner = client.GetStringAsync("secure/departTree/partForExaminer.aspx").Result
+        Assert.Contains("<item id=""" & exam & """ text=""考务" & run & """ child=""1"" />", examiner)
+        Assert.DoesNotContain("分管" & run, examiner)
+        Dim partAdmin = client.GetStringAsync("department/manage/myPartForPartAdmin.aspx").Result
+        Assert.Contains("<item id=""" & part & """ text=""分管" & run & """ child=""0"" />", partAdmin)
+        Assert.DoesNotContain("考务" & run, partAdmin)
+        Assert.Contains("<item id=""" & child & """ text=""下级" & run & """", client.GetStringAsync("department/manage/getPartChildren.aspx?id=" & exam).Result)
+    End Sub
+
+    <Fact>
     Public Sub AdminNamesADepartmentManager()
         Dim d = Depart("经理"), u = User("mgr", d)
         Dim r = Site.PostForm(Site.LoggedOn("system", "system"), "department/manage/D.aspx?role=2&id=" & d, Site.Fields(F, "TB_user", u, "Btn_addUsers", "添加"))

@@ -133,10 +133,10 @@ Namespace BLL
             End Get
         End Property
 
-        ''' <summary>从顶层节点起的各级名称，以 "\/" 连接。</summary>
+        ''' <summary>从顶层节点起的各级名称，以 "/" 连接。</summary>
         Public ReadOnly Property fullName As String
             Get
-                Return String.Join("\/", path.Select(tree.getName))
+                Return String.Join("/", path.Select(tree.getName))
             End Get
         End Property
 

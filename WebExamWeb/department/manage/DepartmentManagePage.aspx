@@ -20,10 +20,10 @@
         <p>部门名称：<asp:TextBox ID="TB_partName" runat="server" />
             <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="TB_partName" ValidationGroup="name" ErrorMessage="请输入部门名称" />
             <asp:Button ID="Btn_save" runat="server" Text="改名" ValidationGroup="name" /></p>
-        <p>次序：<asp:ImageButton ID="Im_top" runat="server" AlternateText="移到最前" CausesValidation="false" />
-            <asp:ImageButton ID="Im_up" runat="server" AlternateText="上移" CausesValidation="false" />
-            <asp:ImageButton ID="Im_down" runat="server" AlternateText="下移" CausesValidation="false" />
-            <asp:ImageButton ID="Im_bottom" runat="server" AlternateText="移到最后" CausesValidation="false" /></p>
+        <p>次序：<asp:ImageButton ID="Im_top" runat="server" ImageUrl="~/images/top.svg" AlternateText="移到最前" CausesValidation="false" />
+            <asp:ImageButton ID="Im_up" runat="server" ImageUrl="~/images/up.svg" AlternateText="上移" CausesValidation="false" />
+            <asp:ImageButton ID="Im_down" runat="server" ImageUrl="~/images/down.svg" AlternateText="下移" CausesValidation="false" />
+            <asp:ImageButton ID="Im_bottom" runat="server" ImageUrl="~/images/bottom.svg" AlternateText="移到最后" CausesValidation="false" /></p>
         <p><asp:LinkButton ID="LB_admList" runat="server" CausesValidation="false" Text="部门管理员"
             OnClientClick="window.open('D.aspx?role=2&id=' + selectedDepartId(), 'admList'); return false;" />
             <a href="#" onclick="window.open('userLIst.aspx?id=' + selectedDepartId(), 'userList'); return false;">部门用户</a>

@@ -10,10 +10,10 @@
         <p>科目名称：<asp:TextBox ID="TB_partName" runat="server" />
             <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="TB_partName" ValidationGroup="name" ErrorMessage="请输入科目名称" />
             <asp:Button ID="Btn_save" runat="server" Text="改名" ValidationGroup="name" /></p>
-        <p>次序：<asp:ImageButton ID="Im_top" runat="server" AlternateText="移到最前" CausesValidation="false" />
-            <asp:ImageButton ID="UpImageButton" runat="server" AlternateText="上移" CausesValidation="false" />
-            <asp:ImageButton ID="Im_down" runat="server" AlternateText="下移" CausesValidation="false" />
-            <asp:ImageButton ID="Im_bottom" runat="server" AlternateText="移到最后" CausesValidation="false" /></p>
+        <p>次序：<asp:ImageButton ID="Im_top" runat="server" ImageUrl="~/images/top.svg" AlternateText="移到最前" CausesValidation="false" />
+            <asp:ImageButton ID="UpImageButton" runat="server" ImageUrl="~/images/up.svg" AlternateText="上移" CausesValidation="false" />
+            <asp:ImageButton ID="Im_down" runat="server" ImageUrl="~/images/down.svg" AlternateText="下移" CausesValidation="false" />
+            <asp:ImageButton ID="Im_bottom" runat="server" ImageUrl="~/images/bottom.svg" AlternateText="移到最后" CausesValidation="false" /></p>
         <p><asp:HyperLink ID="HL_testadmin" runat="server" Text="题库管理员" />
             <asp:Button ID="BtnDelPart" runat="server" Text="删除科目" CausesValidation="false" OnClientClick="return confirmdel();" /></p>
         <p>新的下级科目：<asp:TextBox ID="newChild" runat="server" />

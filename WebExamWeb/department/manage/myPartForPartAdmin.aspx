@@ -1,0 +1,1 @@
+<%@ Page Language="C#" Inherits="department_manage_myPartForPartAdmin" %>
