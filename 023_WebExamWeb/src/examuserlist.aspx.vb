@@ -83,7 +83,7 @@ Partial Class examuserlist
                     Exit Sub
                 End If
             End If
-            Response.Redirect("~/msg.htm?jm=" & sMsg & "&r=secure/common/mygroup/mygroup.aspx", True)
+            Response.Redirect("~/msg.htm?jm=" & Server.UrlEncode(sMsg) & "&r=secure/common/mygroup/mygroup.aspx", True)
         Else
             Response.Redirect("~/msg.htm?jm=datanotvalid", True)
         End If

@@ -103,4 +103,47 @@ Public Class ExamsPagesTests
         Assert.Contains("<test class=""c"" keyId=""7"" group=""2"" />", teacher.GetStringAsync(P & "groupassign.aspx?id=" & e).Result)
         Assert.Contains("checkpaper.aspx?id=" & e & """", Site.LoggedOn(checker, "pw").GetStringAsync("secure/assignment.aspx").Result)
     End Sub
+
+    <Fact>
+    Public Sub TeacherMarksAnExamineeByHand()
+        Dim teacher As HttpClient = Nothing, e = NewExam("hm", "2020-04-01", "2020-04-02", teacher), st = Student("hs")
+        SetPaper(e, "<theme id=""1"" class=""4"" explication=""问答题""><test id=""8"" score=""10""><text>为什么？</text></test></theme>", "<key id=""8"">因为</key>")
+        Site.Sql("INSERT INTO examinee (examId, userId, autoScore, score) VALUES (@p0, @p1, 5, 5); INSERT INTO examinee_key_t4 (examId, examineeId, testId, keyType, answer, content, maxScore) VALUES (@p0, @p1, 8, 4, '所以', '因为', 10)", e, st)
+        Dim url = P & "carescore.aspx?examid=" & e & "&userid=" & st, page = teacher.GetStringAsync(url).Result
+        Assert.Matches("为什么？.*因为.*所以", page.Replace(vbLf, ""))
+        Dim r = Site.PostBack(teacher, url, page, Site.Fields("", "ctl00$mainCopy$GridView1$ctl02$TB_score", "7", M & "Btn_save", "保存分数"))
+        Assert.EndsWith("kslist.aspx?id=" & e, r.Headers.Location.OriginalString)
+        Assert.Equal(12D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
+    End Sub
+
+    <Fact>
+    Public Sub TeacherPrintsTheExamineeList()
+        Dim teacher As HttpClient = Nothing, e = NewExam("pr", "2026-01-01", "2099-12-31", teacher), st = Student("ps")
+        Site.Sql("INSERT INTO examinee (examId, userId, score) VALUES (@p0, @p1, 80)", e, st)
+        Assert.Matches("期中pr.*<td>" & st & "</td><td>" & st & "</td>.*<td>80.00</td>", teacher.GetStringAsync(P & "print.aspx?examid=" & e).Result.Replace(vbLf, "").Replace(vbCr, ""))
+    End Sub
+
+    <Fact>
+    Public Sub TeacherAddsAGroupOfTwoAsExaminees()
+        Dim teacher As HttpClient = Nothing, e = NewExam("gu", "2026-01-01", "2099-12-31", teacher), a = Student("ga"), b = Student("gb")
+        Dim groups = Site.Html(Site.PostForm(teacher, "secure/common/mygroup/mygroup.aspx", Site.Fields(M, "TB_users", a & ", " & b, "Btn_add", "建立")))
+        Dim id = Text.RegularExpressions.Regex.Match(groups, "<td>(\d+)</td><td>" & a & "," & b & "</td>").Groups(1).Value
+        Dim r = Site.PostForm(teacher, P & "kslist.aspx?id=" & e, Site.Fields("", "addusers", id, M & "BtnadduserFromgroup", "加入用户组"))
+        Assert.EndsWith("&r=secure/common/mygroup/mygroup.aspx", r.Headers.Location.OriginalString)
+        Assert.Equal(2L, Site.Sql("SELECT COUNT(*) FROM examinee WHERE examId = @p0 AND userId IN (@p1, @p2)", e, a, b))
+    End Sub
+
+    <Fact>
+    Public Sub OnlyTheAdministratorMarksPrintsAndAddsHisOwnGroups()
+        Dim teacher As HttpClient = Nothing, e = NewExam("gx", "2026-01-01", "2099-12-31", teacher), st = Student("gs"), other = Site.LoggedOn(Student("go"), "pw")
+        Site.PostForm(other, "secure/common/mygroup/mygroup.aspx", Site.Fields(M, "TB_users", st, "Btn_add", "建立"))
+        Dim grp = Site.Sql("SELECT MAX(groupId) FROM user_group WHERE userId = @p0", st).ToString()
+        For Each client In {teacher, other}
+            Dim r = Site.PostForm(client, P & "kslist.aspx?id=" & e, Site.Fields("", "addusers", grp, M & "BtnadduserFromgroup", "加入用户组"))
+            Assert.Contains("m=" & If(client Is teacher, G.objnotexist, G.nopower), Net.WebUtility.UrlDecode(r.Headers.Location.OriginalString))
+        Next
+        Assert.Equal(0L, Site.Sql("SELECT COUNT(*) FROM examinee WHERE examId = @p0", e))
+        Assert.EndsWith("jm=nopower", other.GetAsync(P & "carescore.aspx?examid=" & e & "&userid=" & st).Result.Headers.Location.OriginalString)
+        Assert.EndsWith("jm=nopower", other.GetAsync(P & "print.aspx?examid=" & e).Result.Headers.Location.OriginalString)
+    End Sub
 End Class

@@ -268,3 +268,11 @@ CREATE TABLE IF NOT EXISTS examinee_key_t2 (
     maxScore DECIMAL(8,2) NOT NULL DEFAULT 0
 ) DEFAULT CHARSET=utf8mb4;
 CREATE TABLE IF NOT EXISTS examinee_key_t4 LIKE examinee_key_t2;
+
+-- 用户组（我的用户组）：用户 owner 自己的用户组 groupId，每个成员 userId 一行；加考生时可按组加入。
+CREATE TABLE IF NOT EXISTS user_group (
+    groupId BIGINT NOT NULL,
+    owner VARCHAR(50) NOT NULL,
+    userId VARCHAR(50) NOT NULL,
+    PRIMARY KEY (groupId, userId)
+) DEFAULT CHARSET=utf8mb4;

@@ -14,6 +14,12 @@ Namespace DAQ
             Return ds
         End Function
 
+        ''' <summary>考生 examineeId 在考试 examId 中的填空题与问答题答案（两表的全部列，keyType 2 或 4），按题型、试题与空排列。</summary>
+        Public Shared Function getExamineeKeys(ByVal examId As String, ByVal examineeId As String) As DataTable
+            Return Db.Table("SELECT * FROM " & table & " WHERE examId=@p0 AND examineeId=@p1 UNION ALL SELECT * FROM " & examineeKeyT4Table.table &
+                            " WHERE examId=@p0 AND examineeId=@p1 ORDER BY keyType, testId, keyAddr", examId, examineeId)
+        End Function
+
         Public Shared Function getCheckedRange(ByVal examId As String, ByVal userId As String, ByRef minSn As Integer, ByRef maxSn As Integer, ByRef msg As String) As Boolean
             Return checkedRange(table, examId, userId, minSn, maxSn)
         End Function

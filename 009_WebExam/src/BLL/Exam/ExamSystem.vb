@@ -71,6 +71,13 @@ Namespace BLL.Exam
             End Get
         End Property
 
+        ''' <summary>考试的标题（建立时试卷的标题）。</summary>
+        Public ReadOnly Property title As String
+            Get
+                Return row("title")
+            End Get
+        End Property
+
         Public ReadOnly Property administrator As String
             Get
                 Return row("administrator")
@@ -318,10 +325,21 @@ Namespace BLL.Exam
             Return True
         End Function
 
-        ''' <summary>加用户组的成员为考生；站点没有用户组，组都不存在。</summary>
+        ''' <summary>加 userId 自己的用户组 groupIds 的成员为考生；有组不存在或不是他的时不加，返回 False。</summary>
         Public Function examAddGroup(ByVal userId As String, ByVal groupIds As String(), ByRef msg As String) As Boolean
-            msg = Resources.globalization.objnotexist
-            Return False
+            If Not exam.isAdministrator(userId, msg) Then Return False
+            Dim id As Long
+            For Each g As String In groupIds
+                If Not Long.TryParse(g, id) OrElse Not UserGroupTable.isMine(userId, id) Then
+                    msg = Resources.globalization.objnotexist
+                    Return False
+                End If
+            Next
+            For Each g As String In groupIds
+                ExamTable.addExaminees(exam.examId, "userId IN (SELECT userId FROM user_group WHERE groupId=@p1)", CLng(g))
+            Next
+            msg = Resources.globalization.success
+            Return True
         End Function
 
         Public Function deleteExaminee(ByVal userId As String, ByVal examineeIds As String(), ByRef msg As String) As Boolean
