@@ -11,7 +11,8 @@ Partial Public Class getPublicKey
         If (Len(userId) > 0) AndAlso (Len(examId) > 0) Then
             Dim filename As String = ExamineeSystem.getStaticExamineeKeyFile(userId, examId)
             If Len(filename) > 0 Then
-
+                Response.ContentType = "text/xml"
+                Response.Charset = "utf-8"
                 Response.WriteFile(filename)
             End If
         End If

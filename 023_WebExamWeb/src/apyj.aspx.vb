@@ -90,7 +90,7 @@ Partial Class apyj
                 Response.Write("<script language='javascript'>alert('" + errorInfo + "')</script>")
                 Return
             Else
-                Dim returnUrl As String = "exam/manageexam/checkplan.aspx?id=" + Server.UrlEncode(examId)
+                Dim returnUrl As String = "secure/exam/manageexam/checkplan.aspx?id=" + Server.UrlEncode(examId)
                 Response.Redirect("~/msg.htm?jm=checkassignsucsess&r=" + Server.UrlEncode(returnUrl), True)
             End If
         End If
