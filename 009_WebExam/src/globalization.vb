@@ -62,6 +62,7 @@ Namespace Global.Resources
         Public Shared ReadOnly Property timeOut As String = GetString("timeOut")
         Public Shared ReadOnly Property notstartexam As String = GetString("notstartexam")
         Public Shared ReadOnly Property examOver As String = GetString("examOver")
+        Public Shared ReadOnly Property enterLimitationOver As String = GetString("enterLimitationOver")
         Public Shared ReadOnly Property userIdIsFree As String = GetString("userIdIsFree")
         Public Shared ReadOnly Property userIdRegex As String = GetString("userIdRegex")
         Public Shared ReadOnly Property userIdUsed As String = GetString("userIdUsed")

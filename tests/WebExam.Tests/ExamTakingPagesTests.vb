@@ -40,6 +40,30 @@ Public Class ExamTakingPagesTests
     End Sub
 
     <Fact>
+    Public Sub StudentsOfARandomExamGetTheirOwnDrawnQuestionsAndEnterOnce()
+        Dim teacher As HttpClient = Nothing, paperId As Long, e = ExamsPagesTests.NewExam("tw", "2026-01-01", "2099-12-31", teacher, paperId)
+        Dim s = Site.Sql("SELECT subjectId FROM paper WHERE paperId = @p0", paperId)
+        ' 题库：三道单选题，“对”在不同的选项；试卷：一个从中抽 2 道、每道 5 分的随机抽题块
+        For Each q In {"'对', '错', '错', 1, 0, 0", "'错', '对', '错', 0, 1, 0", "'错', '错', '对', 0, 0, 1"}
+            Site.Sql("INSERT INTO t0 (subjectId, degree, userId, answerIsPlain, test, xxA, xxB, xxC, sA, sB, sC, sD, sE, sF) VALUES (@p0, 2, 'system', 1, '选对的', " & q & ", 0, 0, 0)", s)
+        Next
+        ExamsPagesTests.SetPaper(e, "<theme id=""1"" class=""0"" explication=""单选题""><ranTest id=""1"" total=""2"" scoreForEach=""5"" score=""10"" level=""-1"" kpId=""-1"" subjectId=""" & s & """ /></theme>", "")
+        Site.Sql("UPDATE exam SET randOrder = 1, enterLimitation = 1 WHERE examId = @p0", e)
+        For Each st In {ExamsPagesTests.Student("tx"), ExamsPagesTests.Student("ty")}
+            Site.Sql("INSERT INTO examinee (examId, userId) VALUES (@p0, @p1)", e, st)
+            Dim student = Site.LoggedOn(st, "pw"), paper = XDocument.Parse(student.GetStringAsync(A & "paper.aspx?ei=" & e).Result)
+            Dim second = student.GetAsync(A & "paper.aspx?ei=" & e).Result
+            Assert.Equal(G.enterLimitationOver, WebUtility.UrlDecode(second.ReasonPhrase))
+            Dim tests = paper.Descendants("test").ToList()
+            Assert.Equal(2, tests.Count)
+            ' 每道答“对”所在选项的字母：按抽到的试题的答案给分
+            Dim answers = "<answers>" & String.Concat(tests.Select(Function(t) "<test id=""" & t.@id & """>" & t.Elements("choice").First(Function(c) c.Value = "对").@key & "</test>")) & "</answers>"
+            student.PostAsync(A & "distributePaper.aspx?op=sm&ei=" & e & "&ui=" & st, New StringContent(answers, Text.Encoding.UTF8, "text/xml")).Wait()
+            Assert.Equal(10D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CheckerMarksAHandedInFillInAnswer()
         Dim teacher As HttpClient = Nothing, e = ExamsPagesTests.NewExam("tc", "2026-01-01", "2099-12-31", teacher), st = ExamsPagesTests.Student("tf"), checker = ExamsPagesTests.Student("tr")
         ExamsPagesTests.SetPaper(e, "<theme id=""1"" class=""2"" explication=""填空题""><test id=""7"" score=""4""><text>首都是____</text></test></theme>", "<key id=""7"">北京</key>")

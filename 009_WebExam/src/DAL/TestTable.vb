@@ -28,6 +28,11 @@ Namespace DAL
             Return tables(table)
         End Function
 
+        ''' <summary>种类号为 testType（0…5）的表的说明。</summary>
+        Friend Shared Function [of](ByVal testType As Integer) As TestTableInfo
+            Return tables.Values.First(Function(t) t.type = testType)
+        End Function
+
         ''' <summary>科目中的试题的条件；keyPointId、degree 小于 0 时不限。参数 @p0 科目、@p1 知识点、@p2 难度。</summary>
         Private ReadOnly Property filter As String
             Get

@@ -207,7 +207,7 @@ CREATE TABLE IF NOT EXISTS exam (
     endCheckTask TINYINT(1) NOT NULL DEFAULT 0
 ) DEFAULT CHARSET=utf8mb4;
 
--- 考试的考生：ip1–ip2 为允许的机器地址范围（NULL 不限），enterTime/submitTime 为进入与交卷的时间，answers 为保存的答案（XML），autoScore 为交卷时自动给的分，score 为成绩（自动给的分加阅卷给的分）。
+-- 考试的考生：ip1–ip2 为允许的机器地址范围（NULL 不限），enterTime/submitTime 为进入与交卷的时间，enterCount 为领试卷（进入考试）的次数，answers 为保存的答案（XML），autoScore 为交卷时自动给的分，score 为成绩（自动给的分加阅卷给的分）。
 CREATE TABLE IF NOT EXISTS examinee (
     examId VARCHAR(50) NOT NULL,
     userId VARCHAR(50) NOT NULL,
@@ -215,6 +215,7 @@ CREATE TABLE IF NOT EXISTS examinee (
     ip2 VARCHAR(15) NULL,
     enterTime DATETIME NULL,
     submitTime DATETIME NULL,
+    enterCount INT NOT NULL DEFAULT 0,
     answers MEDIUMTEXT NULL,
     autoScore DECIMAL(8,2) NULL,
     score DECIMAL(8,2) NULL,

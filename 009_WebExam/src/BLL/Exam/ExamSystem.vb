@@ -197,10 +197,10 @@ Namespace BLL.Exam
             Return True
         End Function
 
-        ''' <summary>管理者 userId 让考生 examineeIds 重新进入考试：清除其进入与交卷时间和成绩。</summary>
+        ''' <summary>管理者 userId 让考生 examineeIds 重新进入考试：清除其进入与交卷时间、进入次数和成绩。</summary>
         Public Function reEnterExam(ByVal userId As String, ByVal examineeIds As String(), ByRef msg As String) As Boolean
             If Not isAdministrator(userId, msg) Then Return False
-            ExamTable.updateExaminees(examId, examineeIds, "enterTime=NULL, submitTime=NULL, score=NULL")
+            ExamTable.updateExaminees(examId, examineeIds, "enterTime=NULL, submitTime=NULL, score=NULL, enterCount=0")
             Return True
         End Function
 
@@ -225,9 +225,14 @@ Namespace BLL.Exam
             Public KeyId As String
         End Structure
 
-        ''' <summary>考生 examineeId 所答的试卷文件（各考生同一份）。</summary>
+        ''' <summary>考生 examineeId 所答的试卷文件：有考生自己的一份（随机试卷的考试中领卷时抽题而成）时为那一份，否则为考试的试卷。</summary>
         Public Function getExamPaperFile(ByVal examineeId As String) As String
-            Return paperFile
+            Return If(File.Exists(examineePaperFile(examineeId)), examineePaperFile(examineeId), paperFile)
+        End Function
+
+        ''' <summary>考生 examineeId 自己的一份试卷的文件（答案、注释文件在其旁）。</summary>
+        Friend Function examineePaperFile(ByVal examineeId As String) As String
+            Return Path.Combine(Common.Configuration.examPath(examId), "paper", Path.GetFileName(examineeId), ePaper.defaultPaperFileName)
         End Function
 
         ''' <summary>管理者 userId 把试题 checkPapers（CheckPaperClass）交给各阅卷组，取代原有的分配。</summary>

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Xml
 Imports BelvoTia.KeyPaperSystem
+Imports BelvoTia.NotePaperSystem
 Imports BelvoTia.TestPaperSystem
 Imports WebExam.DAL
 
@@ -43,14 +44,39 @@ Namespace BLL.Exam
         End Property
 
         ''' <summary>
-        ''' 从 ip 领试卷：在考试时间内、未交卷、ip 在允许的范围内时，记下进入时刻（第一次），paperPath 为试卷文件；否则返回 False，msg 说明原因。
+        ''' 从 ip 领试卷：在考试时间内、未交卷、ip 在允许的范围内、进入次数未满考试的限制（0 为不限）时，记下进入时刻（第一次）与进入次数，
+        ''' paperPath 为考生所答的试卷文件（随机试卷的考试第一次领卷时抽题而成的一份）；否则返回 False，msg 说明原因。
         ''' </summary>
         Public Function distributePaper(ByVal ip As String, ByRef paperPath As String, ByRef msg As String) As Boolean
             If Not canAnswer(ip, msg) Then Return False
-            If IsDBNull(row("enterTime")) Then ExamTable.updateExaminees(exam.examId, {userId}, "enterTime=NOW()")
-            paperPath = exam.paperFile
+            If exam.enterLimitation > 0 AndAlso CInt(row("enterCount")) >= exam.enterLimitation Then
+                msg = Resources.globalization.enterLimitationOver
+                Return False
+            End If
+            ExamTable.updateExaminees(exam.examId, {userId}, "enterCount=enterCount+1, enterTime=IFNULL(enterTime, NOW())")
+            If exam.random AndAlso Not File.Exists(exam.examineePaperFile(userId)) Then drawPaper()
+            paperPath = exam.getExamPaperFile(userId)
             Return True
         End Function
+
+        ''' <summary>
+        ''' 考生自己的一份试卷：考试的试卷（连同答案与注释）中每个随机抽题块换成从题库中随机抽出的那么多道试题（块所在大题的题型，
+        ''' 块的科目、难度与知识点，0 以下为不限；每道为块的分数），另存为 exam.examineePaperFile；试卷中没有随机抽题块时不另存。
+        ''' </summary>
+        Private Sub drawPaper()
+            Dim paper As TestPaper = TestPaper.getInstanc(exam.paperFile)
+            If Not paper.hasRanTest Then Return
+            Dim keys As Keys = paper.getKeys(), notes As Notes = paper.getNotes(), blocks As RanTestList = paper.ranTests()
+            For Each block As RanTest In Enumerable.Range(0, blocks.count()).Select(Function(i) blocks.itemOf(i)).ToList()
+                Dim theme As Theme = block.parentTheme
+                Dim bank As DataTable = TestTableInfo.of(theme.testClass).list(block.subjectId, If(block.kp > 0, block.kp, -1), If(block.difficulty > 0, block.difficulty, -1))
+                For Each r As DataRow In bank.Rows.Cast(Of DataRow)().OrderBy(Function(x) Guid.NewGuid()).Take(block.total)
+                    PaperSystem.appendBankTest(theme, keys, notes, theme.testClass, block.subjectId, r("testId"), block.scoreForEach)
+                Next
+                paper.removeRanTest(block)
+            Next
+            paper.save(exam.examineePaperFile(userId), Nothing)
+        End Sub
 
         ''' <summary>从 ip 保存答案 answerXml；isFinal 时交卷（答案另存为答案文件），score 为自动给出的分数。</summary>
         Public Function submitPaper(ByVal ip As String, ByVal isFinal As Boolean, ByVal answerXml As XmlDocument, ByRef score As String, ByRef msg As String) As Boolean
@@ -92,7 +118,7 @@ Namespace BLL.Exam
 
         ''' <summary>单选、多选、判断题的答案与标准答案相同（不计大小写与首尾空白）时得该题的分数；填空题与问答题的答案留待阅卷。</summary>
         Private Function mark(ByVal answers As XmlDocument) As Decimal
-            Dim paper As TestPaper = TestPaper.getInstanc(exam.paperFile)
+            Dim paper As TestPaper = TestPaper.getInstanc(exam.getExamPaperFile(userId))
             Dim keys As Keys = paper.getKeys()
             Dim total As Decimal = 0
             For i As Integer = 0 To paper.tests().count() - 1
