@@ -24,10 +24,14 @@ Partial Public Class Page
     End Sub
 
     ''' <summary>
-    ''' Errors raised on this master are logged through LogSystem.WriteError.
+    ''' Errors raised on the page that uses this master are logged through LogSystem.WriteError.
     ''' </summary>
-    Protected Sub Page_Error(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Error
+    Protected Sub Page_Error(ByVal sender As Object, ByVal e As System.EventArgs)
         BLL.LogSystem.WriteError()
+    End Sub
+
+    Private Sub Master_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+        AddHandler Page.Error, AddressOf Page_Error
     End Sub
 
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

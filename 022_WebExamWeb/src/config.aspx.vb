@@ -31,13 +31,9 @@ Partial Class secure_onlysystem_config
     Protected Sub Btn_saveLockPort_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_saveLockPort.Click
         If Page.IsValid Then
             L_msg.Visible = False
-            Dim config As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration(Request.ApplicationPath)
-            ' The key is removed before being added so that it ends up holding only the new value.
-            config.AppSettings.Settings.Remove("uKeyPort")
-            config.AppSettings.Settings.Add("uKeyPort", TB_port.Text)
-            ' This writes web.config, and ASP.NET normally restarts the application when that file
-            ' changes.
-            config.Save(System.Configuration.ConfigurationSaveMode.Modified, False)
+            ' Only appSettings/uKeyPort changes in web.config, and ASP.NET normally restarts the
+            ' application when that file changes.
+            WebExam.Common.Utilities.Config.SetSetting("uKeyPort", TB_port.Text)
             ' Refreshing the section makes later reads in this application see the new port
             ' instead of a cached value.
             System.Configuration.ConfigurationManager.RefreshSection("appSettings")

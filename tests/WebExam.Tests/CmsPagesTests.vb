@@ -31,8 +31,9 @@ Public Class CmsPagesTests
         Return CLng(Site.Sql("INSERT INTO content (kind, userId, subject, subjectId, status, addTime) VALUES (@p0, @p1, @p2, @p3, 0, NOW()); SELECT LAST_INSERT_ID()", kind, userId, title & run, subjectId))
     End Function
 
-    Private Shared Function Checked(ByVal id As Long, ByVal button As String) As Dictionary(Of String, String)
-        Return New Dictionary(Of String, String) From {{"select", id}, {button, "x"}}
+    ''' <summary>复选框 select 选中 ids（逗号分开，如浏览器所交），按下 button。</summary>
+    Private Shared Function Checked(ByVal ids As String, ByVal button As String) As Dictionary(Of String, String)
+        Return New Dictionary(Of String, String) From {{"select", ids}, {button, "x"}}
     End Function
 
     Private Shared Function Exists(ByVal id As Long) As Boolean
@@ -40,16 +41,20 @@ Public Class CmsPagesTests
     End Function
 
     <Fact>
-    Public Sub UserKeepsACatalogTree()
+    Public Sub UserKeepsACatalogTreeWhoseEntriesAreSubjectsToWriteIn()
         Dim c = Client("cat"), url = "cms/admin/editMyCatalog.aspx"
-        Dim post = Sub(selected As String, name As String, button As String) Site.PostForm(c, url, New Dictionary(Of String, String) From {{"selectedId", selected}, {"newName", name}, {button, "x"}})
+        Dim post = Sub(selected As String, name As String, button As String) Site.PostForm(c, url, New Dictionary(Of String, String) From {{"selectedId", selected}, {"newName", name & run}, {button, "x"}})
+        Dim subject = Function(name As String) Site.Sql("SELECT subjectId FROM subject WHERE subjectName = @p0", name & run)
         post("", "语文", "Btn_add")
-        post("1", "古诗", "Btn_add")
-        post("2", "唐诗", "Btn_rename")
+        post(subject("语文"), "古诗", "Btn_add")
+        post(subject("古诗"), "唐诗", "Btn_rename")
+        Dim top = subject("语文"), id = subject("唐诗")
         Dim xml = c.GetStringAsync("cms/admin/myCatalog.aspx").Result
-        Assert.Matches("<item id=""1"" text=""语文"">\s*<item id=""2"" text=""唐诗"" />\s*</item>", xml)
-        post("1", "", "Btn_delete")
+        Assert.Matches("<item id=""" & top & """ text=""语文" & run & """>\s*<item id=""" & id & """ text=""唐诗" & run & """ />\s*</item>", xml)
+        Assert.Matches("语文" & run & ".*唐诗" & run & "</span>", c.GetStringAsync("cms/admin/editonline.aspx?catalogId=" & id).Result)
+        post(top, "", "Btn_delete")
         Assert.DoesNotContain("<item", c.GetStringAsync("cms/admin/myCatalog.aspx").Result)
+        Assert.Null(subject("唐诗"))
     End Sub
 
     <Fact>
@@ -68,14 +73,15 @@ Public Class CmsPagesTests
     End Sub
 
     <Fact>
-    Public Sub WriterDeletesFromMyArticlesAndMyExercises()
+    Public Sub WriterDeletesTwoAtOnceFromMyArticlesAndMyExercises()
         Dim writer = Client("mine")
         For Each page In {"myArticle", "myExercise"}
-            Dim id = Item("mine" & run, If(page = "myArticle", 1, 3), page, 1), url = "cms/admin/" & page & ".aspx"
-            Dim html = writer.GetStringAsync(url).Result
+            Dim ids = {Item("mine" & run, If(page = "myArticle", 1, 3), page, 1), Item("mine" & run, If(page = "myArticle", 1, 3), page, 1)}
+            Dim url = "cms/admin/" & page & ".aspx", html = writer.GetStringAsync(url).Result
             Assert.Contains(">" & page & run & "</a>", html)
-            Site.PostBack(writer, url, html, Checked(id, M & "Btn_Delete"))
-            Assert.False(Exists(id))
+            Dim r = Site.PostBack(writer, url, html, Checked(String.Join(",", ids), M & "Btn_Delete"))
+            Assert.Equal(HttpStatusCode.OK, r.StatusCode)
+            Assert.False(ids.Any(AddressOf Exists))
         Next
     End Sub
 
@@ -117,10 +123,12 @@ Public Class CmsPagesTests
     <Fact>
     Public Sub CommentPostEndsQuietlyOrSendsAnUnknownKindToTheMessagePage()
         Dim c = Site.NewClient(), url = "cms/exercise/work/comment/newcomment.aspx?work=1&test=2&class=s"
-        Dim r = Site.PostForm(c, url, Site.Fields("", "test_0", "答案", "Bttj", "提交"))
-        Assert.Equal(HttpStatusCode.OK, r.StatusCode)
-        Assert.Equal("", Site.Html(r))
-        r = Site.PostForm(c, url, Site.Fields("", "plainTextBox", "2", "Bttj", "提交"))
+        For Each answer In {"答案", "<b>答案</b>"}
+            Dim posted = Site.PostForm(c, url, Site.Fields("", "test_0", answer, "plainTextBox", If(answer.StartsWith("<"), "0", "1"), "Bttj", "提交"))
+            Assert.Equal(HttpStatusCode.OK, posted.StatusCode)
+            Assert.Equal("", Site.Html(posted))
+        Next
+        Dim r = Site.PostForm(c, url, Site.Fields("", "plainTextBox", "2", "Bttj", "提交"))
         Assert.Equal("/msg.htm?jm=unkownerror", r.Headers.Location.OriginalString)
     End Sub
 
@@ -137,26 +145,35 @@ Public Class CmsPagesTests
     End Sub
 
     <Fact>
-    Public Sub AdminReadsTheLogAndPurgesOldEntries()
+    Public Sub AdminReadsTheLogWithAPageErrorAndPurgesOldEntries()
         Site.Sql("INSERT INTO log (logTime, userId, message) VALUES ('2001-01-01', 'old', @p0), (NOW(), 'new', @p1)", "旧日志" & run, "新日志" & run)
-        Dim admin = Site.LoggedOn("system", "system"), url = "secure/onlysystem/log.aspx", html = admin.GetStringAsync(url).Result
+        Dim admin = Site.LoggedOn("system", "system"), url = "secure/onlysystem/log.aspx"
+        ' 一个用母版的页面出错（交来的视图状态坏了）
+        Dim failed = admin.PostAsync("cms/admin/myArticle.aspx?err=" & run, New Http.FormUrlEncodedContent(Site.Fields("", "__VIEWSTATE", "!"))).Result
+        Assert.Equal(HttpStatusCode.InternalServerError, failed.StatusCode)
+        Dim html = admin.GetStringAsync(url).Result
         Assert.Contains("新日志" & run, html)
+        Assert.Contains("/cms/admin/myArticle.aspx?err=" & run, html)
         Site.PostBack(admin, url, html, Site.Fields("", "TB_start", "2002-01-01", "Button1", "删除"))
         Assert.Null(Site.Sql("SELECT logId FROM log WHERE message = @p0", "旧日志" & run))
         Assert.NotNull(Site.Sql("SELECT logId FROM log WHERE message = @p0", "新日志" & run))
     End Sub
 
     <Fact>
-    Public Sub UserUploadsListsAndDeletesServerFiles()
-        Dim c = Client("files"), folder = Path.Combine(web, "data", "users", "files" & run, "public", "pics")
-        Directory.CreateDirectory(folder)
+    Public Sub UserUploadsRenamesAndDeletesServerFilesInTheEditorsDialog()
+        Dim c = Client("files"), folder = Path.Combine(web, "data", "users", "files" & run, "public")
+        Directory.CreateDirectory(Path.Combine(folder, "pics"))
         Assert.Contains("<item id=""%5cpics"" text=""pics"" child=""0""", c.GetStringAsync("secure/serverFiles/getFolderChildren.aspx?id=1").Result)
-        Dim url = "secure/serverFiles/getFiles.aspx?path=%5cpics"
+        ' 写文章页的“插入服务器上的文件”窗口所开的网址
+        Dim editor As New Uri(New Uri(Site.BaseUrl), "cms/admin/editonline.aspx")
+        Dim url = New Uri(editor, Text.RegularExpressions.Regex.Match(c.GetStringAsync(editor).Result, "url:""([^""]*)""").Groups(1).Value).PathAndQuery
         Dim html = Site.Html(Site.PostForm(c, url, Site.Fields("", "btn_upload", "x"), New Site.Upload With {.field = "FileUpload1", .name = "a.txt", .data = {65}}))
-        Assert.Contains("href='/data/users/files" & run & "/public/pics/a.txt'", html)
-        Assert.Equal("A", c.GetStringAsync("data/users/files" & run & "/public/pics/a.txt").Result)
-        Site.PostBack(c, url, html, Site.Fields("", "tb_data", "a.txt", "__EVENTTARGET", "deleteFilesButton"))
-        Assert.False(File.Exists(Path.Combine(folder, "a.txt")))
+        Assert.Contains("href='/data/users/files" & run & "/public/a.txt'", html)
+        Assert.Equal("A", c.GetStringAsync("data/users/files" & run & "/public/a.txt").Result)
+        html = Site.Html(Site.PostBack(c, url, html, Site.Fields("", "tb_data", "a.txt", "tb_newFileName", "b.txt", "btn_reName", "改名")))
+        Assert.Contains("href='/data/users/files" & run & "/public/b.txt'", html)
+        Site.PostBack(c, url, html, Site.Fields("", "tb_data", "b.txt", "deleteFilesButton", "删除"))
+        Assert.False(File.Exists(Path.Combine(folder, "b.txt")))
     End Sub
 
     <Fact>
@@ -167,6 +184,32 @@ Public Class CmsPagesTests
         End Using
         Dim r = Site.PostForm(c, "secure/multimedia/uploadzip.aspx", Site.Fields("", "Button1", "x"), New Site.Upload With {.field = "Fpath", .name = "a.zip", .data = zip.ToArray()})
         Assert.Equal("/secure/multimedia/mytempfile.aspx", r.Headers.Location.OriginalString)
-        Assert.Equal("zip" & run, File.ReadAllText(Path.Combine(web, "data", "temp", "zip" & run, "dir", "b.txt")))
+        Dim link = Text.RegularExpressions.Regex.Match(c.GetStringAsync(r.Headers.Location).Result, "<a href='([^']*)'[^>]*>dir/b.txt</a>").Groups(1).Value
+        Assert.Equal("zip" & run, c.GetStringAsync(link).Result)
+    End Sub
+
+    ''' <summary>Web.config 改过后站点重启：等它再应答 url（最多约十秒），返回该页面。</summary>
+    Private Shared Function AfterRestart(ByVal c As Http.HttpClient, ByVal url As String) As String
+        For i As Integer = 1 To 50
+            Threading.Thread.Sleep(200)
+            Dim r = c.GetAsync(url).Result
+            If r.StatusCode = HttpStatusCode.OK Then Return Site.Html(r)
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub AdminSavesTheKeyPortAndTheRestOfWebConfigStays()
+        Dim config = Path.Combine(web, "Web.config"), before = File.ReadAllBytes(config)
+        Dim admin = Site.LoggedOn("system", "system"), url = "secure/onlysystem/config.aspx"
+        Try
+            Site.PostForm(admin, url, Site.Fields(M, "TB_port", "8421", "Btn_saveLockPort", "x"))
+            Dim expected = Text.Encoding.UTF8.GetString(before).Replace("<appSettings />", "<appSettings><add key=""uKeyPort"" value=""8421"" /></appSettings>")
+            Assert.Equal(expected, Text.Encoding.UTF8.GetString(File.ReadAllBytes(config)))
+            Assert.Contains("value=""8421""", AfterRestart(admin, url))
+        Finally
+            File.WriteAllBytes(config, before)
+            AfterRestart(admin, url)
+        End Try
     End Sub
 End Class

@@ -36,17 +36,15 @@ Namespace BLL
         ''' 直接改文件中的这两个元素：Mono 的 Configuration.Save 重写整个 Web.config，丢掉其中的其他设置。
         ''' </summary>
         Public Shared Sub setMailServer(ByVal server As String, ByVal port As Integer, ByVal userId As String, ByVal password As String, ByVal sender As String)
-            Dim file As String = HttpContext.Current.Server.MapPath("~/Web.config")
-            Dim doc As New XmlDocument With {.PreserveWhitespace = True}
-            doc.Load(file)
-            Dim smtp As XmlElement = doc.SelectSingleNode("/configuration/system.net/mailSettings/smtp")
-            smtp.SetAttribute("from", sender)
-            Dim network As XmlElement = smtp.SelectSingleNode("network")
-            network.SetAttribute("host", server)
-            network.SetAttribute("port", port)
-            network.SetAttribute("userName", userId)
-            network.SetAttribute("password", password)
-            doc.Save(file)
+            Common.Utilities.Config.editWebConfig(Sub(doc)
+                                                      Dim smtp As XmlElement = doc.SelectSingleNode("/configuration/system.net/mailSettings/smtp")
+                                                      smtp.SetAttribute("from", sender)
+                                                      Dim network As XmlElement = smtp.SelectSingleNode("network")
+                                                      network.SetAttribute("host", server)
+                                                      network.SetAttribute("port", port)
+                                                      network.SetAttribute("userName", userId)
+                                                      network.SetAttribute("password", password)
+                                                  End Sub)
         End Sub
     End Class
 End Namespace

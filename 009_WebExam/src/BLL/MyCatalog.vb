@@ -3,7 +3,8 @@ Imports System.Xml
 Namespace BLL
     ''' <summary>
     ''' 用户自己的栏目树：用户文件夹 data/users/用户/ 中的 catalog.xml，dhtmlxTree 的 XML 格式
-    ''' （tree id="0"，栏目是层层嵌套的 item，id 为数字，text 为名称）。
+    ''' （tree id="0"，栏目是层层嵌套的 item，text 为名称）。每个栏目是一个科目，id 为其科目编号（写文章页的 catalogId）：
+    ''' 顶层栏目在第一个顶层科目之下，下级栏目在上级栏目的科目之下。
     ''' </summary>
     Public Class MyCatalog
         Private ReadOnly file As String
@@ -29,25 +30,34 @@ Namespace BLL
             Return items().FirstOrDefault(Function(e) e.GetAttribute("id") = id)
         End Function
 
-        ''' <summary>在栏目 parentId 下加栏目 name（parentId 为空或没有该栏目时加在顶层），编号为已有的最大编号加一。</summary>
+        ''' <summary>在栏目 parentId 下加栏目 name（parentId 为空或没有该栏目时加在顶层），并为它加一个科目。</summary>
         Public Sub addChild(ByVal parentId As String, ByVal name As String)
+            Dim parent As XmlElement = item(parentId)
             Dim e As XmlElement = doc.CreateElement("item")
-            e.SetAttribute("id", items().Select(Function(i) CLng(i.GetAttribute("id"))).DefaultIfEmpty(0).Max() + 1)
+            e.SetAttribute("id", SubjectSystem.addCatalog(If(parent Is Nothing, 0, CLng(parentId)), name))
             e.SetAttribute("text", name)
-            CType(If(item(parentId), doc.DocumentElement), XmlElement).AppendChild(e)
+            CType(If(parent, doc.DocumentElement), XmlElement).AppendChild(e)
             doc.Save(file)
         End Sub
 
-        ''' <summary>删除栏目 id 及其下级栏目。</summary>
+        ''' <summary>删除栏目 id 及其下级栏目，连同它们的科目。</summary>
         Public Sub deleteChild(ByVal id As String)
             Dim e As XmlElement = item(id)
-            If e IsNot Nothing Then e.ParentNode.RemoveChild(e)
+            If e IsNot Nothing Then
+                For Each i As XmlElement In {e}.Concat(e.GetElementsByTagName("item").Cast(Of XmlElement)())
+                    SubjectSystem.changeCatalog(i.GetAttribute("id"), Nothing)
+                Next
+                e.ParentNode.RemoveChild(e)
+            End If
             doc.Save(file)
         End Sub
 
         Public Sub renameChild(ByVal id As String, ByVal name As String)
             Dim e As XmlElement = item(id)
-            If e IsNot Nothing Then e.SetAttribute("text", name)
+            If e IsNot Nothing Then
+                e.SetAttribute("text", name)
+                SubjectSystem.changeCatalog(id, name)
+            End If
             doc.Save(file)
         End Sub
     End Class

@@ -71,6 +71,20 @@ Namespace BLL
             Return getInstance(id)
         End Function
 
+        ''' <summary>用户栏目（MyCatalog）的科目：加在 parentId（0 为第一个顶层科目）之下，返回其编号；不查权限。</summary>
+        Friend Shared Function addCatalog(ByVal parentId As Long, ByVal name As String) As Long
+            If parentId = 0 Then parentId = SubjectTable.getChildrenSubject(0).First().id
+            Dim id As Long = SubjectTable.addSubject(parentId, name)
+            subjects.clearCache()
+            Return id
+        End Function
+
+        ''' <summary>用户栏目（MyCatalog）的科目 id 改名为 name（name 为 Nothing 时删除它）；不查权限。</summary>
+        Friend Shared Sub changeCatalog(ByVal id As Long, ByVal name As String)
+            If name Is Nothing Then SubjectTable.delSubject(id) Else SubjectTable.updateName(id, name)
+            subjects.clearCache()
+        End Sub
+
         ''' <summary>题库是否只对管理者和题库用户开放（testSecure），以及与之一同设置的 paperSecure。</summary>
         Public Function setTestSecure(ByVal doer As UserRoleSystem, ByVal testSecure As Boolean, ByVal paperSecure As Boolean, ByRef msg As String) As Boolean
             If Not subjects.canManage(doer, data.id, msg) Then Return False

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Web
+Imports System.Xml
 
 Namespace Common
     ''' <summary>
@@ -69,5 +70,31 @@ Namespace Common.Utilities
         Public Shared Function GetSetting(ByVal key As String) As String
             Return System.Configuration.ConfigurationManager.AppSettings(key)
         End Function
+
+        ''' <summary>
+        ''' 把 appSettings 的 key 设为 value：只改 Web.config 中的这一项（Mono 的 Configuration.Save 重写整个 Web.config，丢掉其中的其他设置）。
+        ''' </summary>
+        Public Shared Sub SetSetting(ByVal key As String, ByVal value As String)
+            editWebConfig(Sub(doc)
+                              Dim settings As XmlElement = doc.SelectSingleNode("/configuration/appSettings")
+                              Dim add As XmlElement = settings.ChildNodes.OfType(Of XmlElement)().FirstOrDefault(Function(a) a.GetAttribute("key") = key)
+                              If add Is Nothing Then
+                                  add = settings.AppendChild(doc.CreateElement("add"))
+                                  add.SetAttribute("key", key)
+                              End If
+                              add.SetAttribute("value", value)
+                          End Sub)
+        End Sub
+
+        ''' <summary>站点的 Web.config 读入（留着空白）、由 edit 改过后写回原处（UTF-8，不加 BOM）。</summary>
+        Friend Shared Sub editWebConfig(ByVal edit As Action(Of XmlDocument))
+            Dim file As String = HttpContext.Current.Server.MapPath("~/Web.config")
+            Dim doc As New XmlDocument With {.PreserveWhitespace = True}
+            doc.Load(file)
+            edit(doc)
+            Using w As New XmlTextWriter(file, New Text.UTF8Encoding(False))
+                doc.Save(w)
+            End Using
+        End Sub
     End Class
 End Namespace

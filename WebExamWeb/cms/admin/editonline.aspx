@@ -3,7 +3,7 @@
     <asp:ScriptManager ID="ScriptManager1" runat="server" />
     <telerik:RadWindowManager ID="RadWindowManager1" runat="server">
         <Windows>
-            <telerik:RadWindow ID="DialogWindow" runat="server" NavigateUrl="~/secure/serverFiles/getFiles.aspx?path=1" Width="760" Height="520" />
+            <telerik:RadWindow ID="DialogWindow" runat="server" NavigateUrl="~/secure/serverFiles/getFiles.aspx?path=%5c" Width="760" Height="520" />
         </Windows>
     </telerik:RadWindowManager>
     <script type="text/javascript">

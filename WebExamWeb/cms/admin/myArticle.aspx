@@ -8,7 +8,7 @@
             <asp:TemplateField HeaderText="标题"><ItemTemplate><asp:HyperLink ID="HL_title" runat="server" Target="_blank" NavigateUrl='<%# "~/data/cms/" + Eval("contentId") + ".html" %>' Text='<%# Eval("subject") %>' /><asp:Label ID="L_status" runat="server" Text='<%# Eval("status") %>' Visible="false" /></ItemTemplate></asp:TemplateField>
             <asp:TemplateField HeaderText="状态"><ItemTemplate><asp:Image ID="I_status" runat="server" AlternateText='<%# new[] { "待审核", "未通过", "已发布" }[(int)Eval("status")] %>' /></ItemTemplate></asp:TemplateField>
             <asp:BoundField DataField="addTime" HeaderText="时间" DataFormatString="{0:yyyy-MM-dd HH:mm}" />
-            <asp:HyperLinkField Text="修改" DataNavigateUrlFields="contentId" DataNavigateUrlFormatString="editonline.aspx?id={0}" />
+            <asp:TemplateField><ItemTemplate><a href='editonline.aspx?id=<%# Eval("contentId") %>'>修改</a></ItemTemplate></asp:TemplateField>
         </Columns>
     </asp:GridView>
     <we:PageNumbersPager ID="PageNumbersPager1" runat="server" />

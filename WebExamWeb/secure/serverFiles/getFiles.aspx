@@ -29,8 +29,8 @@
                     <a href='<%# rootPath.Value + Container.DataItem %>' target="_blank"><%# Container.DataItem %></a></div></ItemTemplate>
             </asp:Repeater>
             <p>新文件名：<input type="text" name="tb_newFileName" />
-                <input type="button" id="btn_reName" runat="server" value="改名" />
-                <input type="button" id="deleteFilesButton" runat="server" value="删除" onclick="if (!confirmdel()) return;" />
+                <input type="submit" id="btn_reName" runat="server" value="改名" causesvalidation="false" />
+                <input type="submit" id="deleteFilesButton" runat="server" value="删除" causesvalidation="false" onclick="return confirmdel();" />
                 <input type="button" id="btn_paste" runat="server" value="插入" onclick="pasteFile()" /></p>
             <p>上传：<asp:FileUpload ID="FileUpload1" runat="server" />
                 <asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="FileUpload1" ValidationGroup="upload" ErrorMessage="请选择文件" />

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" Inherits="WebExam.Web.newcomment" %>
+<%@ Page Language="C#" Inherits="WebExam.Web.newcomment" ValidateRequest="false" %>
 <!DOCTYPE html>
 <html>
 <head runat="server">
