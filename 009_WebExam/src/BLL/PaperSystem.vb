@@ -1,3 +1,5 @@
+Imports BelvoTia.KeyPaperSystem
+Imports BelvoTia.NotePaperSystem
 Imports BelvoTia.TestPaperSystem
 Imports WebExam.BLL.User
 Imports WebExam.DAL
@@ -39,6 +41,13 @@ Namespace BLL
             End Get
         End Property
 
+        ''' <summary>科目。</summary>
+        Public ReadOnly Property subjectId As Long
+            Get
+                Return row("subjectId")
+            End Get
+        End Property
+
         ''' <summary>试卷的文件夹。</summary>
         Public ReadOnly Property folder As String
             Get
@@ -76,6 +85,65 @@ Namespace BLL
             End If
             PaperTable.delete(id)
             Return True
+        End Function
+
+        ''' <summary>
+        ''' 题库中的一道试题放进试卷：种类 testType（0…5，表 t0…t5）、科目 subjectId 中编号为 testId 的试题，作为一道 score 分的试题
+        ''' 加到大题 theme 的末尾，其答案（编号为试卷中的试题编号，满分 score）加到 keys，注释（有时）加到 notes；题库中没有这道题时返回 Nothing。
+        ''' 答案：单选、选择题为得分最高的选项字母，多选题为得分最高的答案（选项字母的组合），判断题为“1”（对）或“0”（错），
+        ''' 填空题为题库中的 key 元素，问答题为参考答案。
+        ''' </summary>
+        Public Shared Function appendBankTest(ByVal theme As Theme, ByVal keys As Keys, ByVal notes As Notes, ByVal testType As TestClassEnum,
+                                              ByVal subjectId As Long, ByVal testId As Long, ByVal score As Decimal) As Test
+            Dim tables As Type() = {GetType(T0Table), GetType(T1Table), GetType(T2Table), GetType(T3Table), GetType(T4Table), GetType(T5Table)}
+            Dim rows As DataRowCollection = TestTableInfo.of(tables(testType)).getTest(subjectId, testId).Rows
+            If rows.Count = 0 Then Return Nothing
+            Dim r As DataRow = rows(0), t As Test = Nothing, keyValue As String = Nothing
+            Select Case testType
+                Case TestClassEnum.singleTest, TestClassEnum.mulTest
+                    Dim s As TestSingle = If(testType = TestClassEnum.singleTest, TestSingle.creatNew(theme, score), TestMul.creatNew(theme, score))
+                    s.textNode.text = r("test")
+                    keyValue = setChoices(s.choices, r, "ABCDEF")
+                    If testType = TestClassEnum.mulTest Then keyValue = bestOf(r, "ABCD", Function(c) If(IsDBNull(r("key" & c)), "", CStr(r("key" & c)).ToLower()))
+                    t = s
+                Case TestClassEnum.ChoiceTest
+                    Dim c As TestChoice = TestChoice.creatNew(theme, score)
+                    keyValue = setChoices(c.choices, r, "ABCD")
+                    t = c
+                Case TestClassEnum.fillTest
+                    Dim f As FillTest = FillTest.creatNew(theme, score)
+                    f.textNode.text = r("test")
+                    t = f
+                Case TestClassEnum.judgeTest
+                    Dim j As JudgeTest = JudgeTest.creatNew(theme, score)
+                    j.textNode.text = r("test")
+                    keyValue = If(r("scoreYes") >= r("scoreNo"), "1", "0")
+                    t = j
+                Case TestClassEnum.answer
+                    Dim a As AnswerTest = AnswerTest.creatNew(theme, score)
+                    a.textNode.text = r("test")
+                    keyValue = r("testKey")
+                    t = a
+            End Select
+            t.isPlainText = r("answerIsPlain")
+            t.level = r("degree")
+            Dim k As Key = If(testType = TestClassEnum.fillTest, keys.appendKey(CStr(r("testKey"))), keys.appendKey(True, score))
+            If testType = TestClassEnum.fillTest Then k.score = score Else k.keyValue = keyValue
+            k.id = t.testId
+            If Not IsDBNull(r("note")) AndAlso CStr(r("note")) <> "" Then notes.appendNote(t.testId, r("note"))
+            Return t
+        End Function
+
+        ''' <summary>选项为 r 中 letters 各列（xxA…）中不空的那些；返回得分（sA…）最高的选项的字母。</summary>
+        Private Shared Function setChoices(ByVal choices As ChoiceList, ByVal r As DataRow, ByVal letters As String) As String
+            Dim given = letters.Where(Function(c) Not IsDBNull(r("xx" & c)) AndAlso CStr(r("xx" & c)) <> "").ToArray()
+            choices.choices = given.Select(Function(c) CStr(r("xx" & c))).ToArray()
+            Return bestOf(r, New String(given), Function(c) choices.keyOf(Array.IndexOf(given, c)))
+        End Function
+
+        ''' <summary>letters 中得分（r 的列 sA…）最高的那个，由 value 给出其答案。</summary>
+        Private Shared Function bestOf(ByVal r As DataRow, ByVal letters As String, ByVal value As Func(Of Char, String)) As String
+            Return value(letters.OrderByDescending(Function(c) CDec(r("s" & c))).First())
         End Function
 
         ''' <summary>userId 的试卷（编号、标题、科目编号与名称、种类、时间），新的在前。</summary>
