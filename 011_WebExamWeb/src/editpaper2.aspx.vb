@@ -23,7 +23,10 @@ Partial Class exam_editpaper_editpaper2
             Return Nothing
         Else
 
-            Return Utilities.ClientAPI.GetSafeJSString("")
+            Dim p As WebExam.BLL.PaperSystem = WebExam.BLL.PaperSystem.getInstance(paperId)
+            Dim paper = If(p Is Nothing, Nothing, p.openFor(User.Identity.Name, Nothing))
+            If paper Is Nothing Then Return Nothing
+            Return Utilities.ClientAPI.GetSafeJSString(WebExam.BLL.PaperSystem.textOf(paper, Request.QueryString("theme"), Request.QueryString("test")).text)
         End If
     End Function
 End Class

@@ -64,15 +64,72 @@ Public Class PapersPagesTests
         Assert.Contains("testpaper.xml", New IO.Compression.ZipArchive(New IO.MemoryStream(zip)).Entries.Select(Function(e) e.FullName))
     End Sub
 
-    ''' <summary>科目中 t0…t5 各一道难度 2 的试题，文字含 mark。</summary>
+    ''' <summary>科目中 t0…t5 各一道难度 2 的试题，文字与注释含 mark；单选、选择题的答案是 A。</summary>
     Private Shared Sub Questions(ByVal s As Long, ByVal mark As String)
-        Const common As String = "subjectId, degree, userId, answerIsPlain"
-        Site.Sql("INSERT INTO t0 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sE, sF) VALUES (@p0, 2, 'system', 1, @p1, '甲', '乙', 1, 0, 0, 0, 0, 0);" &
-                 "INSERT INTO t1 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sOther) VALUES (@p0, 2, 'system', 1, @p1, '甲', '乙', 1, 0, 0, 0, 0);" &
-                 "INSERT INTO t2 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, '<key/>');" &
-                 "INSERT INTO t3 (" & common & ", test, scoreYes, scoreNo) VALUES (@p0, 2, 'system', 1, @p1, 1, 0);" &
-                 "INSERT INTO t4 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, '答');" &
-                 "INSERT INTO t5 (" & common & ", xxA, xxB, sA, sB, sC, sD) VALUES (@p0, 2, 'system', 1, @p1, '乙', 1, 0, 0, 0)", s, mark)
+        Const common As String = "subjectId, degree, userId, answerIsPlain, note"
+        Site.Sql("INSERT INTO t0 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sE, sF) VALUES (@p0, 2, 'system', 1, @p1, @p1, '甲', '乙', 1, 0, 0, 0, 0, 0);" &
+                 "INSERT INTO t1 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sOther) VALUES (@p0, 2, 'system', 1, @p1, @p1, '甲', '乙', 1, 0, 0, 0, 0);" &
+                 "INSERT INTO t2 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, @p1, '<key/>');" &
+                 "INSERT INTO t3 (" & common & ", test, scoreYes, scoreNo) VALUES (@p0, 2, 'system', 1, @p1, @p1, 1, 0);" &
+                 "INSERT INTO t4 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, @p1, '答');" &
+                 "INSERT INTO t5 (" & common & ", xxA, xxB, sA, sB, sC, sD) VALUES (@p0, 2, 'system', 1, @p1, @p1, '乙', 1, 0, 0, 0)", s, mark)
+    End Sub
+
+    ''' <summary>用户 client 对试卷 paperId 的一次修改（savepaper.aspx 的 op 及其值），返回回应。</summary>
+    Private Shared Function Edit(ByVal client As Http.HttpClient, ByVal paperId As Long, ByVal ParamArray pairs As String()) As String
+        Return Site.Html(client.PostAsync(P & "savepaper.aspx?paperid=" & paperId, New Http.FormUrlEncodedContent(Site.Fields("", pairs))).Result)
+    End Function
+
+    ''' <summary>科目 s 中种类 type（0…5）的题库试题的编号。</summary>
+    Private Shared Function BankId(ByVal s As Long, ByVal type As Integer) As String
+        Return Site.Sql("SELECT MAX(testId) FROM t" & type & " WHERE subjectId = @p0", s).ToString()
+    End Function
+
+    <Fact>
+    Public Sub TeacherEditsAPaperInTheBrowser()
+        Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("pe", s, teacher)
+        Questions(s, "编")
+        Assert.Contains("subjectId=""" & s & """", teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id & "&edit=1").Result)
+        Assert.Equal("ok", Edit(teacher, id, "op", "addTheme", "class", "0", "explication", "单选"))
+        Assert.Equal("ok", Edit(teacher, id, "op", "addTheme", "class", "2", "explication", "填空"))
+        Assert.Equal("ok", Edit(teacher, id, "op", "addTest", "theme", "1", "testid", BankId(s, 0), "score", "5"))
+        Assert.Equal("ok", Edit(teacher, id, "op", "addTest", "theme", "2", "testid", BankId(s, 2), "score", "4"))
+        Assert.Equal("ok", Edit(teacher, id, "op", "addRanTest", "theme", "1", "total", "2", "score", "3", "level", "-1", "kp", ""))
+        Assert.Equal("ok", Edit(teacher, id, "op", "text", "theme", "2", "text", "<b>说明</b>"))
+        Assert.Equal("ok", Edit(teacher, id, "op", "key", "test", "2", "key", "北京"))
+        Assert.Equal("ok", Edit(teacher, id, "op", "removeTest", "test", "1"))
+        Dim paper = teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id).Result
+        Assert.Contains("<text id=""1"">&lt;b&gt;说明&lt;/b&gt;</text><test score=""4"" id=""2""", paper)
+        Assert.Contains("<ranTest scoreForEach=""3"" level=""-1"" kpId=""-1"" subjectId=""" & s & """ total=""2""", paper)
+        Assert.DoesNotContain("<test score=""5""", paper)
+        Assert.Contains("<fullScore>10</fullScore>", paper)
+        Dim keys = teacher.GetStringAsync(P & "loadpaperkey.aspx?paperid=" & id).Result
+        Assert.Matches("<key [^>]*id=""2""[^>]*>北京</key>", keys)
+        Assert.DoesNotContain("id=""1""", keys)
+        Dim notes = teacher.GetStringAsync(P & "loadpaper.2.aspx?paperid=" & id).Result
+        Assert.Contains("<note id=""2"">编</note>", notes)
+        Assert.DoesNotContain("id=""1""", notes)
+    End Sub
+
+    <Fact>
+    Public Sub AnotherUserCannotEditMyPaper()
+        Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("po", s, teacher), other As Http.HttpClient = Nothing
+        NewPaper("pp", s, other)
+        Assert.Equal(G.nopower, Edit(other, id, "op", "addTheme", "class", "0", "explication", "单选"))
+        Assert.DoesNotContain("<theme", teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id).Result)
+    End Sub
+
+    <Fact>
+    Public Sub ABankQuestionsKeyScoresTheHandedInAnswer()
+        Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("pk", s, teacher), st = ExamsPagesTests.Student("px")
+        Questions(s, "考")
+        Edit(teacher, id, "op", "addTheme", "class", "0", "explication", "单选")
+        Assert.Equal("ok", Edit(teacher, id, "op", "addTest", "theme", "1", "testid", BankId(s, 0), "score", "5"))
+        Dim e = ExamsPagesTests.Schedule(teacher, id, "pk" & SubjectsPagesTests.run, "2026-01-01", "2099-12-31")
+        Site.Sql("INSERT INTO examinee (examId, userId) VALUES (@p0, @p1)", e, st)
+        Site.LoggedOn(st, "pw").PostAsync("secure/exam/accessexam/distributePaper.aspx?op=sm&ei=" & e & "&ui=" & st,
+            New Http.StringContent("<answers><test id=""1"">A</test></answers>", Text.Encoding.UTF8, "text/xml")).Wait()
+        Assert.Equal(5D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
     End Sub
 
     <Theory>

@@ -87,6 +87,26 @@ Namespace BLL
             Return True
         End Function
 
+        ''' <summary>作者 userId 要编辑的试卷文件（种类 2 为整页试卷，其余为标准试卷）；不是作者时返回 Nothing，msg 说明原因。</summary>
+        Public Function openFor(ByVal userId As String, ByRef msg As String) As ePaper
+            If userId <> Me.userId Then
+                msg = Resources.globalization.nopower
+                Return Nothing
+            End If
+            Dim file As String = IO.Path.Combine(folder, ePaper.defaultPaperFileName)
+            Return If(row("paperType") = 2, CType(WholePaper.getInstanc(file), ePaper), TestPaper.getInstanc(file))
+        End Function
+
+        ''' <summary>试卷中要编辑的文字：大题 themeId 的、试题 testId 的，都不给时为试卷的（整页试卷为其正文）。</summary>
+        Public Shared Function textOf(ByVal paper As ePaper, ByVal themeId As String, ByVal testId As String) As Text
+            If TypeOf paper Is WholePaper Then Return CType(paper, WholePaper).main().getText()
+            Dim tp As TestPaper = paper
+            If Len(themeId) > 0 Then Return tp.getThemeById(CInt(themeId)).getText()
+            ' convertToSingleTest 不查题型，其 textNode 即各种试题的题干
+            If Len(testId) > 0 Then Return tp.getTestById(testId).convertToSingleTest().textNode()
+            Return tp.getText()
+        End Function
+
         ''' <summary>
         ''' 题库中的一道试题放进试卷：种类 testType（0…5，表 t0…t5）、科目 subjectId 中编号为 testId 的试题，作为一道 score 分的试题
         ''' 加到大题 theme 的末尾，其答案（编号为试卷中的试题编号，满分 score）加到 keys，注释（有时）加到 notes；题库中没有这道题时返回 Nothing。

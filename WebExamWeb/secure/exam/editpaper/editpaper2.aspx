@@ -11,7 +11,17 @@
     <form id="form1" runat="server">
         <asp:TextBox ID="newscontent" runat="server" TextMode="MultiLine" Rows="15" Columns="70" />
         <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="newscontent" ErrorMessage="请输入文字" EnableClientScript="false" />
-        <p><asp:Button ID="Button1" runat="server" Text="确定" /></p>
+        <p><asp:Button ID="Button1" runat="server" Text="确定" OnClientClick="return done()" /></p>
     </form>
+    <script type="text/javascript">
+        // 编辑页的文字（?theme= 大题、?test= 试题，都不给时为试卷的）：确定时交给打开本窗口的编辑页，然后关闭。
+        document.getElementById('newscontent').value = _text;
+        function done() {
+            var q = function (name) { return (new RegExp('[?&]' + name + '=([^&]*)').exec(location.search) || [])[1] || ''; };
+            opener.paperEdit({ op: 'text', theme: q('theme'), test: q('test'), text: document.getElementById('newscontent').value });
+            window.close();
+            return false;
+        }
+    </script>
 </body>
 </html>

@@ -18,11 +18,12 @@
             难度：<asp:DropDownList ID="D_dgree" runat="server"><asp:ListItem Value="-1" Text="全部" /><asp:ListItem Value="1" Text="容易" /><asp:ListItem Value="2" Text="较易" /><asp:ListItem Value="3" Text="中等" /><asp:ListItem Value="4" Text="较难" /><asp:ListItem Value="5" Text="难" /></asp:DropDownList>
             <asp:Button ID="Btn_ok" runat="server" Text="查询" /></p>
         <asp:ListView ID="ListView1" runat="server">
-            <LayoutTemplate><table class="tests"><tr><th>编号</th><th>试题</th><th>难度</th></tr><tr id="itemPlaceholder" runat="server" /></table></LayoutTemplate>
+            <LayoutTemplate><table class="tests"><tr><th>编号</th><th>试题</th><th>难度</th><th></th></tr><tr id="itemPlaceholder" runat="server" /></table></LayoutTemplate>
             <ItemTemplate><tr>
                 <td><%# Eval("testId") %></td>
                 <td><uc:displayTest runat="server" text='<%# Eval("test") %>' plain='<%# Eval("answerIsPlain") %>' /><br /><%# (Eval("xxA") is DBNull ? "" : " A. " + Server.HtmlEncode(Convert.ToString(Eval("xxA")))) %><%# (Eval("xxB") is DBNull ? "" : " B. " + Server.HtmlEncode(Convert.ToString(Eval("xxB")))) %><%# (Eval("xxC") is DBNull ? "" : " C. " + Server.HtmlEncode(Convert.ToString(Eval("xxC")))) %><%# (Eval("xxD") is DBNull ? "" : " D. " + Server.HtmlEncode(Convert.ToString(Eval("xxD")))) %><%# (Eval("xxE") is DBNull ? "" : " E. " + Server.HtmlEncode(Convert.ToString(Eval("xxE")))) %><%# (Eval("xxF") is DBNull ? "" : " F. " + Server.HtmlEncode(Convert.ToString(Eval("xxF")))) %></td>
                 <td><%# Eval("degree") %></td>
+                <td><a href="javascript:top.pick(<%# Eval("testId") %>)">选入试卷</a></td>
             </tr></ItemTemplate>
             <EmptyDataTemplate><p>没有试题。</p></EmptyDataTemplate>
         </asp:ListView>

@@ -6,10 +6,11 @@
     <title>随机抽题</title>
     <link href="/css/site.css" rel="stylesheet" type="text/css" />
     <script type="text/javascript">
-        // 确定：把抽题的设置交给打开本窗口的编辑页（window.returnValue），然后关闭。
+        // 确定：把抽题的设置交给打开本窗口的编辑页（加到大题 ?theme= 中），然后关闭。
         function ok() {
             var f = document.forms[0], v = function (name) { var e = f.querySelector('[name$="' + name + '"]'); return e ? e.value : ''; };
-            window.returnValue = { total: v('RTB_testTotal'), score: v('RTB_score'), level: v('DDL_d'), kp: v('LB_keyPoint') };
+            var theme = (/[?&]theme=([^&]*)/.exec(location.search) || [])[1];
+            opener.paperEdit({ op: 'addRanTest', theme: theme, total: v('RTB_testTotal'), score: v('RTB_score'), level: v('DDL_d'), kp: v('LB_keyPoint') });
             window.close();
         }
     </script>

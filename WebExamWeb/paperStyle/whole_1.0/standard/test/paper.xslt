@@ -6,13 +6,16 @@
     <html>
       <head><meta http-equiv="Content-Type" content="text/html; charset=utf-8" /><title><xsl:value-of select="title" /></title></head>
       <body style="position:relative">
-        <h2 style="text-align:center"><xsl:value-of select="title" /></h2>
-        <p style="text-align:center">总分：<xsl:value-of select="fullScore" /></p>
-        <div><xsl:value-of select="main/text" disable-output-escaping="yes" /></div>
-        <xsl:for-each select="floats/float">
-          <div style="position:absolute;left:{@left}px;top:{@top}px"><xsl:value-of select="." /></div>
-        </xsl:for-each>
+        <xsl:apply-templates select="." mode="body" />
       </body>
     </html>
+  </xsl:template>
+  <xsl:template match="paper" mode="body">
+    <h2 style="text-align:center"><xsl:value-of select="title" /></h2>
+    <p style="text-align:center">总分：<xsl:value-of select="fullScore" /></p>
+    <div><xsl:value-of select="main/text" disable-output-escaping="yes" /></div>
+    <xsl:for-each select="floats/float">
+      <div style="position:absolute;left:{@left}px;top:{@top}px"><xsl:value-of select="." /></div>
+    </xsl:for-each>
   </xsl:template>
 </xsl:stylesheet>

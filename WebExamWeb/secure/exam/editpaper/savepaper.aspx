@@ -1,0 +1,1 @@
+<%@ Page Language="C#" Inherits="WebExam.Web.secure_editpaper_savepaper" ValidateRequest="false" %>
