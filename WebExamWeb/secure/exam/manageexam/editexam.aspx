@@ -19,13 +19,13 @@
     <h2>修改考试设置</h2>
     <p><asp:Localize ID="Localize4" runat="server" Text="考试编号：" /><asp:Label ID="L_examid" runat="server" /></p>
     <p><asp:Localize ID="Localize5" runat="server" Text="开始时间（年-月-日 时 分）：" /><asp:TextBox ID="TB_start" runat="server" />
-        <asp:Image ID="ImgBntCalc" runat="server" AlternateText="日历" />
+        <asp:Image ID="ImgBntCalc" runat="server" ImageUrl="~/images/calendar.svg" AlternateText="日历" />
         <ajaxToolkit:MaskedEditExtender ID="MaskedEditExtender2" runat="server" TargetControlID="TB_start" MaskType="Date" />
         <ajaxToolkit:MaskedEditValidator ID="MaskedEditValidator5" runat="server" ControlToValidate="TB_start" ControlExtender="MaskedEditExtender2" ErrorMessage="日期不正确" />
         <ajaxToolkit:CalendarExtender ID="CalendarExtender1" runat="server" TargetControlID="TB_start" />
         <wc:NumberList ID="DDL_hour1" runat="server" Count="24" />时 <wc:NumberList ID="DDL_minute1" runat="server" Count="60" />分</p>
     <p>结束时间：<asp:TextBox ID="TB_end" runat="server" />
-        <asp:Image ID="ImgBntCalc2" runat="server" AlternateText="日历" />
+        <asp:Image ID="ImgBntCalc2" runat="server" ImageUrl="~/images/calendar.svg" AlternateText="日历" />
         <ajaxToolkit:MaskedEditExtender ID="MaskedEditExtender1" runat="server" TargetControlID="TB_end" MaskType="Date" />
         <ajaxToolkit:MaskedEditValidator ID="MaskedEditValidator1" runat="server" ControlToValidate="TB_end" ControlExtender="MaskedEditExtender1" ErrorMessage="日期不正确" />
         <ajaxToolkit:CalendarExtender ID="CalendarExtender2" runat="server" TargetControlID="TB_end" />
