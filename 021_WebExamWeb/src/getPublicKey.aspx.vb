@@ -12,7 +12,6 @@ Partial Public Class getPublicKey
             Dim filename As String = ExamineeSystem.getStaticExamineeKeyFile(userId, examId)
             If Len(filename) > 0 Then
                 Response.ContentType = "text/xml"
-                Response.Charset = "utf-8"
                 Response.WriteFile(filename)
             End If
         End If

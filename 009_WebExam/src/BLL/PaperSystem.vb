@@ -115,8 +115,7 @@ Namespace BLL
         ''' </summary>
         Public Shared Function appendBankTest(ByVal theme As Theme, ByVal keys As Keys, ByVal notes As Notes, ByVal testType As TestClassEnum,
                                               ByVal subjectId As Long, ByVal testId As Long, ByVal score As Decimal) As Test
-            Dim tables As Type() = {GetType(T0Table), GetType(T1Table), GetType(T2Table), GetType(T3Table), GetType(T4Table), GetType(T5Table)}
-            Dim rows As DataRowCollection = TestTableInfo.of(tables(testType)).getTest(subjectId, testId).Rows
+            Dim rows As DataRowCollection = TestTableInfo.of(CInt(testType)).getTest(subjectId, testId).Rows
             If rows.Count = 0 Then Return Nothing
             Dim r As DataRow = rows(0), t As Test = Nothing, keyValue As String = Nothing
             Select Case testType
