@@ -30,9 +30,9 @@
         <asp:CustomValidator ID="CustomValidatorUserId" runat="server" ControlToValidate="TB_userId" ClientValidationFunction="validateUserId" ErrorMessage="用户名不可用" />
         <span id="userIdMsg"></span></p>
     </ContentTemplate></asp:UpdatePanel>
-    <p>密码：<asp:TextBox ID="TB_password" runat="server" />
+    <p>密码：<asp:TextBox ID="TB_password" runat="server" TextMode="Password" />
         <asp:RequiredFieldValidator ID="RequiredFieldValidator3" runat="server" ControlToValidate="TB_password" ErrorMessage="请输入密码" /></p>
-    <p>确认密码：<asp:TextBox ID="TB_password_cf" runat="server" />
+    <p>确认密码：<asp:TextBox ID="TB_password_cf" runat="server" TextMode="Password" />
         <asp:RequiredFieldValidator ID="RequiredFieldValidator4" runat="server" ControlToValidate="TB_password_cf" ErrorMessage="请再输入一次" />
         <asp:CompareValidator ID="CompareValidator1" runat="server" ControlToValidate="TB_password_cf" ControlToCompare="TB_password" ErrorMessage="两次输入的密码不一致" /></p>
     <p>照片（jpg，不超过 50KB）：<asp:FileUpload ID="Fpath" runat="server" /></p>

@@ -157,8 +157,6 @@ Partial Public Class newUser
                 Exit Sub
             End If
             If Request.QueryString("fromadmin") = "1" Then
-                TB_password.TextMode = TextBoxMode.SingleLine
-                TB_password_cf.TextMode = TextBoxMode.SingleLine
 
                 DDL_lifeDate.SelectedValue = "l"
                 DDL_len.Style.Item("display") = "none"

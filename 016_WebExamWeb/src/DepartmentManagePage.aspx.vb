@@ -441,10 +441,12 @@ Partial Public Class DepartmentManagePage
         ' The tree changes only when the stored delete succeeds. Otherwise msg is shown and the
         ' node stays.
         If DepartmentSystem.delPart(urs, departId, msg) Then
-            ' The parent is selected before the node is removed, so the selection never points at
-            ' a removed node.
+            ' The parent is selected and its children are reloaded like after a move, so the
+            ' siblings' postback links match their new places.
             selectedNode.Parent.Selected = True
-            selectedNode.Parent.ChildNodes.Remove(selectedNode)
+            selectedNode = selectedNode.Parent
+            selectedNode.ChildNodes.Clear()
+            Me.PopulateNode(departTree, New TreeNodeEventArgs(selectedNode))
         Else
             Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If

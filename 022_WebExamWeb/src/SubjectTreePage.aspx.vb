@@ -329,11 +329,13 @@ Public Class SubjectTreePage
         Dim roleUser As UserRoleSystem = UserRoleSystem.getInstance(getUserId)
         If roleUser Is Nothing Then Exit Sub
         If SubjectSystem.delPart(roleUser, partId, s) = True Then
-            ' The parent is selected before removal so the selection does not stay on a detached
-            ' node. This assumes the deleted node is not the root. Setting Selected here does not
-            ' rerun displayInfo.
+            ' The parent is selected and its children are reloaded like after a move, so the
+            ' siblings' postback links match their new places. This assumes the deleted node is
+            ' not the root. Setting Selected here does not rerun displayInfo.
             node.Parent.Selected = True
-            node.Parent.ChildNodes.Remove(node)
+            node = node.Parent
+            node.ChildNodes.Clear()
+            PopulateNode(subTree, New TreeNodeEventArgs(node))
         Else
             Master.displayMsg(s, Global.WebExam.Web.Page.iconType.info, Nothing, Global.WebExam.Web.Page.buttonType.ok)
         End If

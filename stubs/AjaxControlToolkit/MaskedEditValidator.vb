@@ -33,6 +33,13 @@ Namespace AjaxControlToolkit
             End Set
         End Property
 
+        ''' <summary>
+        ''' 只在服务器端检查：不登记为浏览器端的验证器（它没有浏览器端的检查函数），页面上其余的验证器照常在浏览器中检查。
+        ''' </summary>
+        Protected Overrides Function DetermineRenderUplevel() As Boolean
+            Return False
+        End Function
+
         Protected Overrides Function EvaluateIsValid() As Boolean
             Dim text As String = GetControlValidationValue(ControlToValidate)
             If text Is Nothing Then text = ""

@@ -53,11 +53,11 @@ Public Class CmsLibraryTests
     Public Sub LogPagesGoBackAndForthInTime()
         Dim t0 = New Date(1990, 1, 1).AddDays(CInt(run) Mod 1000)
         For i As Integer = 1 To 3
-            Site.Sql("INSERT INTO log (logTime, message) VALUES (@p0, @p1)", t0.AddMinutes(i), "第" & i & "条" & run)
+            Site.Sql("INSERT INTO log (logTime, message) VALUES (@p0, @p1)", t0.AddMilliseconds(100 * i), "第" & i & "条" & run)
         Next
-        Dim newer = LogTable.getPage(False, t0.AddMinutes(1), 2).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("message")))
+        Dim newer = LogTable.getPage(False, t0.AddMilliseconds(100), 2).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("message")))
         Assert.Equal({"第3条" & run, "第2条" & run}, newer)
-        Dim older = LogTable.getPage(True, t0.AddMinutes(3), 1).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("message")))
+        Dim older = LogTable.getPage(True, t0.AddMilliseconds(300), 1).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("message")))
         Assert.Equal({"第2条" & run}, older)
     End Sub
 End Class

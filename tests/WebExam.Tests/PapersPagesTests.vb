@@ -50,6 +50,10 @@ Public Class PapersPagesTests
         Dim link = CStr(Site.Sql("SELECT link FROM content WHERE kind = 3 AND subjectId = @p0", s))
         Assert.Contains("<a href=\'" & link & "\' target=\'_blank\'>", html)
         Assert.Contains("<title>期中ex</title>", Site.NewClient().GetStringAsync(link.TrimStart("/"c)).Result)
+        ' 删除练习后，它的试卷不再供下载
+        Dim url = "cms/admin/myExercise.aspx"
+        Site.PostBack(teacher, url, teacher.GetStringAsync(url).Result, Site.Fields("", "select", link.Split("/"c)(3), "ctl00$mainCopy$Btn_Delete", "x"))
+        Assert.Equal(HttpStatusCode.NotFound, Site.NewClient().GetAsync(link.TrimStart("/"c)).Result.StatusCode)
     End Sub
 
     <Fact>

@@ -47,6 +47,9 @@ Public Class SubjectsPagesTests
         html = Site.Html(Site.PostBack(client, url, html, Site.Fields(M, "BtnDelPart", "删除科目")))
         Assert.DoesNotContain("乙改" & run, html)
         Assert.Null(Site.Sql("SELECT subjectId FROM subject WHERE subjectId = @p0", id))
+        ' 删除后，点下一个同级科目选中的就是它
+        html = Site.Html(Site.PostBack(client, url, html, Node(html, "甲" & run)))
+        Assert.Contains("value=""甲" & run & """", html)
     End Sub
 
     <Fact>

@@ -65,6 +65,8 @@ Namespace BLL
             If Not canChange(doer, msg) Then Return False
             ContentTable.delete(row("contentId"))
             IO.File.Delete(fullFile)
+            ' 练习的试卷在 Exercise.add 复制到的文件夹里
+            If row("kind") = contentEnum.myExercise Then Directory.Delete(Common.Configuration.folder("exercise", CStr(row("contentId"))), True)
             Return True
         End Function
 

@@ -2,7 +2,7 @@ Namespace DAL
     ''' <summary>系统日志表。</summary>
     Public Class LogTable
         Friend Shared Sub add(ByVal userId As String, ByVal ip As String, ByVal message As String)
-            Db.Execute("INSERT INTO log (logTime, userId, ip, message) VALUES (NOW(), @p0, @p1, @p2)", userId, ip, message)
+            Db.Execute("INSERT INTO log (logTime, userId, ip, message) VALUES (NOW(6), @p0, @p1, @p2)", userId, ip, message)
         End Sub
 
         ''' <summary>count 条日志（时间、用户、IP、内容），新的在前：older 为真时是早于 from 的最新几条，否则是晚于 from 的最早几条。</summary>
