@@ -341,7 +341,7 @@ Namespace KeyPaperSystem
         ''' under a sibling leaf "c" give "a,b,c". passValue is handed unchanged to every child, and
         ''' a leaf prefixes it.
         ''' </summary>
-        Private Shared Function getFullKey(ByVal standedKey As Key, ByVal passValue As String) As String
+        Public Shared Function getFullKey(ByVal standedKey As Key, ByVal passValue As String) As String
             Dim ks As Key() = standedKey.children
             Dim length As Integer = ks.Count
             If length = 0 Then '已到尽头

@@ -45,7 +45,8 @@ Namespace BLL.Exam
 
         ''' <summary>
         ''' 从 ip 领试卷：在考试时间内、未交卷、ip 在允许的范围内、进入次数未满考试的限制（0 为不限）时，记下进入时刻（第一次）与进入次数，
-        ''' paperPath 为考生所答的试卷文件（随机试卷的考试第一次领卷时抽题而成的一份）；否则返回 False，msg 说明原因。
+        ''' paperPath 为考生所答的试卷文件（随机试卷的考试第一次领卷时抽题而成的一份；固定试卷的考试在第一个考生领卷时给考试的试卷抽题）；
+        ''' 否则返回 False，msg 说明原因。
         ''' </summary>
         Public Function distributePaper(ByVal ip As String, ByRef paperPath As String, ByRef msg As String) As Boolean
             If Not canAnswer(ip, msg) Then Return False
@@ -54,16 +55,19 @@ Namespace BLL.Exam
                 Return False
             End If
             ExamTable.updateExaminees(exam.examId, {userId}, "enterCount=enterCount+1, enterTime=IFNULL(enterTime, NOW())")
-            If exam.random AndAlso Not File.Exists(exam.examineePaperFile(userId)) Then drawPaper()
+            SyncLock GetType(ExamineeSystem)
+                If exam.random AndAlso Not File.Exists(exam.examineePaperFile(userId)) Then drawPaper(exam.examineePaperFile(userId))
+                If Not exam.random Then drawPaper(exam.paperFile)
+            End SyncLock
             paperPath = exam.getExamPaperFile(userId)
             Return True
         End Function
 
         ''' <summary>
-        ''' 考生自己的一份试卷：考试的试卷（连同答案与注释）中每个随机抽题块换成从题库中随机抽出的那么多道试题（块所在大题的题型，
-        ''' 块的科目、难度与知识点，0 以下为不限；每道为块的分数），另存为 exam.examineePaperFile；试卷中没有随机抽题块时不另存。
+        ''' 抽题：考试的试卷（连同答案与注释）中每个随机抽题块换成从题库中随机抽出的那么多道试题（块所在大题的题型，
+        ''' 块的科目、难度与知识点，0 以下为不限；每道为块的分数），另存为 target（考生自己的一份，或考试的试卷本身）；试卷中没有随机抽题块时不另存。
         ''' </summary>
-        Private Sub drawPaper()
+        Private Sub drawPaper(ByVal target As String)
             Dim paper As TestPaper = TestPaper.getInstanc(exam.paperFile)
             If Not paper.hasRanTest Then Return
             Dim keys As Keys = paper.getKeys(), notes As Notes = paper.getNotes(), blocks As RanTestList = paper.ranTests()
@@ -75,7 +79,7 @@ Namespace BLL.Exam
                 Next
                 paper.removeRanTest(block)
             Next
-            paper.save(exam.examineePaperFile(userId), Nothing)
+            paper.save(target, Nothing)
         End Sub
 
         ''' <summary>从 ip 保存答案 answerXml；isFinal 时交卷（答案另存为答案文件），score 为自动给出的分数。</summary>
@@ -116,7 +120,7 @@ Namespace BLL.Exam
             Return ip.Split("."c).Aggregate(0L, Function(n, part) n * 256 + CLng(part))
         End Function
 
-        ''' <summary>单选、多选、判断题的答案与标准答案相同（不计大小写与首尾空白）时得该题的分数；填空题与问答题的答案留待阅卷。</summary>
+        ''' <summary>单选、多选、判断、选择题的答案与标准答案相同（不计大小写与首尾空白）时得该题的分数；填空题与问答题的答案留待阅卷。</summary>
         Private Function mark(ByVal answers As XmlDocument) As Decimal
             Dim paper As TestPaper = TestPaper.getInstanc(exam.getExamPaperFile(userId))
             Dim keys As Keys = paper.getKeys()
@@ -126,9 +130,9 @@ Namespace BLL.Exam
                 Dim k As Key = keys.getKeyById(t.testId)
                 Dim a As XmlNode = answers.SelectSingleNode("/answers/test[@id='" & t.testId & "']")
                 If t.TestClass = TestClassEnum.fillTest OrElse t.TestClass = TestClassEnum.answer Then
-                    DAQ.examineeKeyT2Table.add(Marking.table(If(t.TestClass = TestClassEnum.answer, "e"c, "c"c)), exam.examId, userId, CLng(t.testId), t.TestClass, If(a Is Nothing, "", a.InnerText), If(k Is Nothing, "", k.keyValue), t.score)
+                    DAQ.examineeKeyT2Table.add(Marking.table(If(t.TestClass = TestClassEnum.answer, "e"c, "c"c)), exam.examId, userId, CLng(t.testId), t.TestClass, If(a Is Nothing, "", a.InnerText), If(k Is Nothing, "", Key.getFullKey(k, "")), t.score)
                 End If
-                If t.TestClass <> TestClassEnum.singleTest AndAlso t.TestClass <> TestClassEnum.mulTest AndAlso t.TestClass <> TestClassEnum.judgeTest Then Continue For
+                If t.TestClass <> TestClassEnum.singleTest AndAlso t.TestClass <> TestClassEnum.mulTest AndAlso t.TestClass <> TestClassEnum.judgeTest AndAlso t.TestClass <> TestClassEnum.ChoiceTest Then Continue For
                 If k IsNot Nothing AndAlso a IsNot Nothing AndAlso String.Equals(a.InnerText.Trim(), If(k.keyValue, "").Trim(), StringComparison.OrdinalIgnoreCase) Then total += t.score
             Next
             Return total
