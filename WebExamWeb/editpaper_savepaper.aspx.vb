@@ -6,7 +6,7 @@ Imports WebExam.BLL
 ''' 编辑试卷（secure/exam/editpaper/savepaper.aspx?paperid=）：编辑页（paperStyle/…/edit/ 与 edit.js）的一次修改（表单 op 及其值）
 ''' 用到当前用户自己的试卷上，保存试卷及其答案（.k.xml）与注释（.n.xml）。回应纯文本：成功时为 ok，否则为原因。
 ''' op：addTheme（class、explication，theme 给出时加在其中）、addTest（theme、testid 题库中的编号，可用逗号分隔多个、score）、
-''' addRanTest（theme、total、score、level、kp）、text（theme 或 test 或都不给，text）、key（test、key）、
+''' addRanTest（theme、total、score、level、kp）、text（theme 或 test 或都不给，text）、key（test、key，有子答案的填空题为子答案的 XML）、
 ''' removeTest（test）、removeRanTest（test）、removeTheme（theme）、save。
 ''' </summary>
 Partial Public Class secure_editpaper_savepaper
@@ -17,7 +17,10 @@ Partial Public Class secure_editpaper_savepaper
         Dim msg As String = Resources.globalization.fileNotExists
         Dim paper As ePaper = If(p Is Nothing, Nothing, p.openFor(User.Identity.Name, msg))
         Response.ContentType = "text/plain"
-        Response.Write(If(paper Is Nothing, msg, apply(p, paper, Request.Form)))
+        msg = If(paper Is Nothing, msg, apply(p, paper, Request.Form))
+        ' 保存后 GetMyPaper.zip.aspx 缓存的 testpaper.zip 已旧，下次下载时重建
+        If msg = "ok" Then IO.File.Delete(IO.Path.Combine(p.folder, "testpaper.zip"))
+        Response.Write(msg)
         Response.End()
     End Sub
 
@@ -45,7 +48,8 @@ Partial Public Class secure_editpaper_savepaper
                     k = keys.appendKey(True, tp.getTestById(f("test")).score)
                     k.id = f("test")
                 End If
-                k.keyValue = f("key")
+                ' 填空题的答案每空一个子答案，交来的是其 XML（子答案的 key 元素）
+                If k.keyValue Is Nothing Then k.outXmlNode.InnerXml = f("key") Else k.keyValue = f("key")
             Case "removeTest"
                 tp.removeTest(f("test"))
             Case "removeRanTest"

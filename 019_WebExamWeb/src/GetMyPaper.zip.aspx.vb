@@ -4,7 +4,7 @@ Imports ICSharpCode.SharpZipLib.Zip
 
 ''' <summary>
 ''' Sends the paper folder as testpaper.zip. The archive is built on the first request and reused
-''' afterwards.
+''' until savepaper.aspx saves the paper, which deletes it.
 ''' </summary>
 Public Class downmypaper
     Inherits System.Web.UI.Page

@@ -69,7 +69,7 @@ Public Class PapersPagesTests
         Const common As String = "subjectId, degree, userId, answerIsPlain, note"
         Site.Sql("INSERT INTO t0 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sE, sF) VALUES (@p0, 2, 'system', 1, @p1, @p1, '甲', '乙', 1, 0, 0, 0, 0, 0);" &
                  "INSERT INTO t1 (" & common & ", test, xxA, xxB, sA, sB, sC, sD, sOther) VALUES (@p0, 2, 'system', 1, @p1, @p1, '甲', '乙', 1, 0, 0, 0, 0);" &
-                 "INSERT INTO t2 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, @p1, '<key/>');" &
+                 "INSERT INTO t2 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, @p1, '<key><key for=""0"">甲</key><key for=""1"">乙</key></key>');" &
                  "INSERT INTO t3 (" & common & ", test, scoreYes, scoreNo) VALUES (@p0, 2, 'system', 1, @p1, @p1, 1, 0);" &
                  "INSERT INTO t4 (" & common & ", test, testKey) VALUES (@p0, 2, 'system', 1, @p1, @p1, '答');" &
                  "INSERT INTO t5 (" & common & ", xxA, xxB, sA, sB, sC, sD) VALUES (@p0, 2, 'system', 1, @p1, @p1, '乙', 1, 0, 0, 0)", s, mark)
@@ -90,13 +90,17 @@ Public Class PapersPagesTests
         Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("pe", s, teacher)
         Questions(s, "编")
         Assert.Contains("subjectId=""" & s & """", teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id & "&edit=1").Result)
+        Dim jar As New CookieContainer()
+        Site.NewClient(jar).GetAsync("secure/logon.aspx?userid=pe" & SubjectsPagesTests.run & "&pwd=pw").Wait()
+        Dim zip = "GetMyPaper.zip.aspx?paper=" & id & "&t=" & Uri.EscapeDataString(jar.GetCookies(New Uri(Site.BaseUrl))("WebExamAuth").Value)
+        Site.NewClient().GetByteArrayAsync(zip).Wait()
         Assert.Equal("ok", Edit(teacher, id, "op", "addTheme", "class", "0", "explication", "单选"))
         Assert.Equal("ok", Edit(teacher, id, "op", "addTheme", "class", "2", "explication", "填空"))
         Assert.Equal("ok", Edit(teacher, id, "op", "addTest", "theme", "1", "testid", BankId(s, 0), "score", "5"))
         Assert.Equal("ok", Edit(teacher, id, "op", "addTest", "theme", "2", "testid", BankId(s, 2), "score", "4"))
         Assert.Equal("ok", Edit(teacher, id, "op", "addRanTest", "theme", "1", "total", "2", "score", "3", "level", "-1", "kp", ""))
         Assert.Equal("ok", Edit(teacher, id, "op", "text", "theme", "2", "text", "<b>说明</b>"))
-        Assert.Equal("ok", Edit(teacher, id, "op", "key", "test", "2", "key", "北京"))
+        Assert.Equal("ok", Edit(teacher, id, "op", "key", "test", "2", "key", "<key for=""0"">北京</key><key for=""1"">上海</key>"))
         Assert.Equal("ok", Edit(teacher, id, "op", "removeTest", "test", "1"))
         Dim paper = teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id).Result
         Assert.Contains("<text id=""1"">&lt;b&gt;说明&lt;/b&gt;</text><test score=""4"" id=""2""", paper)
@@ -104,11 +108,13 @@ Public Class PapersPagesTests
         Assert.DoesNotContain("<test score=""5""", paper)
         Assert.Contains("<fullScore>10</fullScore>", paper)
         Dim keys = teacher.GetStringAsync(P & "loadpaperkey.aspx?paperid=" & id).Result
-        Assert.Matches("<key [^>]*id=""2""[^>]*>北京</key>", keys)
+        Assert.Matches("<key [^>]*id=""2""[^>]*><key for=""0"">北京</key><key for=""1"">上海</key></key>", keys)
         Assert.DoesNotContain("id=""1""", keys)
         Dim notes = teacher.GetStringAsync(P & "loadpaper.2.aspx?paperid=" & id).Result
         Assert.Contains("<note id=""2"">编</note>", notes)
         Assert.DoesNotContain("id=""1""", notes)
+        Dim zipped = New IO.Compression.ZipArchive(New IO.MemoryStream(Site.NewClient().GetByteArrayAsync(zip).Result)).GetEntry("testpaper.xml").Open()
+        Assert.Contains("&lt;b&gt;说明&lt;/b&gt;", New IO.StreamReader(zipped).ReadToEnd())
     End Sub
 
     <Fact>

@@ -10,8 +10,8 @@
 <body>
     <form id="form1" runat="server">
         <asp:TextBox ID="newscontent" runat="server" TextMode="MultiLine" Rows="15" Columns="70" />
-        <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="newscontent" ErrorMessage="请输入文字" EnableClientScript="false" />
-        <p><asp:Button ID="Button1" runat="server" Text="确定" OnClientClick="return done()" /></p>
+        <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="newscontent" ErrorMessage="请输入文字" />
+        <p><asp:Button ID="Button1" runat="server" Text="确定" OnClientClick="return Page_ClientValidate() && done()" /></p>
     </form>
     <script type="text/javascript">
         // 编辑页的文字（?theme= 大题、?test= 试题，都不给时为试卷的）：确定时交给打开本窗口的编辑页，然后关闭。

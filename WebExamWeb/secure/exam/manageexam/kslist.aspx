@@ -26,9 +26,9 @@
         </Columns>
     </asp:DataGrid>
     <we:PageNumbersPager ID="PageNumbersPager1" runat="server" />
-    <p>选中的考生：<asp:ImageButton ID="btndel" runat="server" AlternateText="删除" ImageUrl="~/images/delete.gif" />
-        <asp:ImageButton ID="btnreexam" runat="server" AlternateText="重新考试" ImageUrl="~/images/reexam.gif" />
-        <asp:ImageButton ID="ImageButton1" runat="server" AlternateText="打印" ImageUrl="~/images/print.gif" />
+    <p>选中的考生：<asp:ImageButton ID="btndel" runat="server" AlternateText="删除" ImageUrl="~/images/delete.svg" />
+        <asp:ImageButton ID="btnreexam" runat="server" AlternateText="重新考试" ImageUrl="~/images/reexam.svg" />
+        <asp:ImageButton ID="ImageButton1" runat="server" AlternateText="打印" ImageUrl="~/images/print.svg" />
         <a href="javascript:filter()">按以前的成绩加考生</a></p>
     <fieldset><legend>加考生</legend>
         <p>用户名（以逗号分隔）：<input name="addUsersBox" /></p>
