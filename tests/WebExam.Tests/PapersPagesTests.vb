@@ -56,12 +56,17 @@ Public Class PapersPagesTests
         Assert.Equal(HttpStatusCode.NotFound, Site.NewClient().GetAsync(link.TrimStart("/"c)).Result.StatusCode)
     End Sub
 
+    ''' <summary>教师 id 登录所得的票据（WebExamAuth），已为网址编码。</summary>
+    Private Shared Function Ticket(ByVal id As String) As String
+        Dim jar As New CookieContainer()
+        Site.NewClient(jar).GetAsync("secure/logon.aspx?userid=" & id & SubjectsPagesTests.run & "&pwd=pw").Wait()
+        Return Uri.EscapeDataString(jar.GetCookies(New Uri(Site.BaseUrl))("WebExamAuth").Value)
+    End Function
+
     <Fact>
     Public Sub AnOutsideProgramFetchesAPaperWithTheLogonTicket()
         Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("gt", s, teacher)
-        Dim jar As New CookieContainer()
-        Site.NewClient(jar).GetAsync("secure/logon.aspx?userid=gt" & SubjectsPagesTests.run & "&pwd=pw").Wait()
-        Dim t = Uri.EscapeDataString(jar.GetCookies(New Uri(Site.BaseUrl))("WebExamAuth").Value)
+        Dim t = Ticket("gt")
         Dim c = Site.NewClient()
         Assert.Contains("<title>期中gt</title>", c.GetStringAsync("GetMyPaper.xml.aspx?t=" & t & "&paper=" & id).Result)
         Dim zip = c.GetAsync("GetMyPaper.zip.aspx?t=" & t & "&paper=" & id).Result.Content.ReadAsByteArrayAsync().Result
@@ -94,9 +99,7 @@ Public Class PapersPagesTests
         Dim s As Long, teacher As Http.HttpClient = Nothing, id = NewPaper("pe", s, teacher)
         Questions(s, "编")
         Assert.Contains("subjectId=""" & s & """", teacher.GetStringAsync(P & "loadpaper.aspx?paperid=" & id & "&edit=1").Result)
-        Dim jar As New CookieContainer()
-        Site.NewClient(jar).GetAsync("secure/logon.aspx?userid=pe" & SubjectsPagesTests.run & "&pwd=pw").Wait()
-        Dim zip = "GetMyPaper.zip.aspx?paper=" & id & "&t=" & Uri.EscapeDataString(jar.GetCookies(New Uri(Site.BaseUrl))("WebExamAuth").Value)
+        Dim zip = "GetMyPaper.zip.aspx?paper=" & id & "&t=" & Ticket("pe")
         Site.NewClient().GetByteArrayAsync(zip).Wait()
         Assert.Equal("ok", Edit(teacher, id, "op", "addTheme", "class", "0", "explication", "单选"))
         Assert.Equal("ok", Edit(teacher, id, "op", "addTheme", "class", "2", "explication", "填空"))
