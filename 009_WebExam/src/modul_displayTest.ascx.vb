@@ -79,8 +79,7 @@ Public Class modul_displayTest
         Else
             obj.Text = text
         End If
-        ' Both modes take richCss; plainCss is not read in this handler.
-        obj.CssClass = richCss
+        obj.CssClass = If(plain, plainCss, richCss)
 
         ' Added at PreRender, so values of text and plain set any time before then still take
         ' effect.

@@ -38,7 +38,7 @@ Public Class secure_onlysystem_cache
         If DepartmentSystem.deleteAllCacheFile(User.Identity.Name, s) = True Then
             Master.displayMsg(Resources.globalization.success, Global.WebExam.Web.Page.iconType.info, Nothing, Global.WebExam.Web.Page.buttonType.ok)
         Else
-            Master.displayMsg(s, Global.WebExam.Web.Page.iconType.info, Nothing, Global.WebExam.Web.Page.buttonType.ok)
+            Master.displayMsg(s, Global.WebExam.Web.Page.iconType.err, Nothing, Global.WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 
@@ -48,7 +48,7 @@ Public Class secure_onlysystem_cache
         If SubjectSystem.deleteAllCacheFile(User.Identity.Name, s) = True Then
             Master.displayMsg(Resources.globalization.success, Global.WebExam.Web.Page.iconType.info, Nothing, Global.WebExam.Web.Page.buttonType.ok)
         Else
-            Master.displayMsg(s, Global.WebExam.Web.Page.iconType.info, Nothing, Global.WebExam.Web.Page.buttonType.ok)
+            Master.displayMsg(s, Global.WebExam.Web.Page.iconType.err, Nothing, Global.WebExam.Web.Page.buttonType.ok)
         End If
     End Sub
 End Class

@@ -57,9 +57,9 @@ Partial Class secure_onlysystem_config
                 Catch ex As Exception
                 End Try
             End If
-            ' The test mail goes to the sender address. On failure, the message shows retstring as
-            ' SendMail left it.
-            If BLL.EmailServer.SendMail(TB_send.Text, "test email server", "test email server", False, Nothing, Nothing, Nothing, retstring) Then
+            ' The test mail goes to the sender address through the server and port entered here. On
+            ' failure, the message shows retstring as SendMail left it.
+            If BLL.EmailServer.SendMail(TB_send.Text, "test email server", "test email server", False, Nothing, Nothing, Nothing, retstring, mailserver, port) Then
                 L_msg.Text = Resources.globalization.TestEmailServerOk
             Else
                 L_msg.Text = String.Format(Resources.globalization.TestEmailServerFail, retstring)

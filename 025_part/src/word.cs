@@ -178,11 +178,11 @@ public class word
                 
         ParagraphMarkRunProperties titleParagraphMarkRunProperties1 =
             new ParagraphMarkRunProperties();
-       // Justification is appended before indentation to keep the element order the
+       // Indentation is appended before justification to keep the element order the
        // paragraph-properties schema expects.
        Justification justification1 = new Justification() { Val = justification };
-       titleParagraph.Append(justification1);
        titleParagraph.Append(indentation);
+       titleParagraph.Append(justification1);
         titleParagraph.Append(titleParagraphMarkRunProperties1);
 
         var run = new Run();
@@ -194,14 +194,14 @@ public class word
             EastAsia = fontName
         };
         FontSize fontSize1 = new FontSize() { Val = fontSize };
-        // Bold goes in before the fonts and size, following the order the run-properties schema
-        // requires.
+        // Bold goes in after the fonts and before the size, following the order the run-properties
+        // schema requires.
+        runProperties.Append(runFonts1);
         if (bold)
         {
             Bold bold1 = new Bold();
             runProperties.Append(bold1);
         }
-        runProperties.Append(runFonts1);
         runProperties.Append(fontSize1);
 
         var text = new Text(txt);

@@ -124,6 +124,8 @@ Public Class BelvoTiaTests
             Dim paras = doc.MainDocumentPart.Document.Body.Elements(Of W.Paragraph)().Select(Function(p) p.InnerText).ToList()
             Assert.Equal("期中考试", paras(0))
             Assert.Equal("1.单选题", paras(1))
+            ' 段落与字的属性按架构的次序排列（缩进在对齐前，字体在粗体前），Word 才打得开
+            Assert.Empty(New DocumentFormat.OpenXml.Validation.OpenXmlValidator().Validate(doc))
         End Using
     End Sub
 

@@ -139,6 +139,9 @@ Public Class CmsPagesTests
         Dim r = Site.PostBack(admin, url, html, Site.Fields(M, "TB_userId", "u", "TB_password", "p", "TB_send", "cfg" & run & "@127.0.0.1", "Btn_test", "x"))
         Assert.Contains(G.TestEmailServerOk, Site.Html(r))
         Assert.NotNull(Site.MailContaining("cfg" & run & "@127.0.0.1"))
+        ' 测试的是填入而未保存的服务器：那里无人收信，就报失败
+        r = Site.PostBack(admin, url, html, Site.Fields(M, "TB_mailServer", "127.0.0.1:1", "TB_userId", "u", "TB_password", "p", "TB_send", "cfg" & run & "@127.0.0.1", "Btn_test", "x"))
+        Assert.Contains(G.TestEmailServerFail.Split("{"c)(0), Site.Html(r))
         Dim licence = Text.Encoding.ASCII.GetBytes("licence " & run)
         Site.PostBack(admin, url, html, Site.Fields(M, "Button2", "x"), New Site.Upload With {.field = M & "Fpath", .name = "my.QZn", .data = licence})
         Assert.Equal(licence, File.ReadAllBytes(Path.Combine(web, "my.QZn")))

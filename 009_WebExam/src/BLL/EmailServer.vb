@@ -7,11 +7,15 @@ Imports System.Xml
 Namespace BLL
     ''' <summary>发送邮件；邮件服务器与发件人是 Web.config 的 system.net/mailSettings。</summary>
     Public Class EmailServer
-        ''' <summary>发一封邮件；cc、bcc 为逗号分开的地址，attachments 为逗号分开的文件路径（可为空）。失败时 msg 为原因。</summary>
-        Public Shared Function SendMail(ByVal toAddress As String, ByVal subject As String, ByVal body As String, ByVal isHtml As Boolean, ByVal cc As String, ByVal bcc As String, ByVal attachments As String, ByRef msg As String) As Boolean
+        ''' <summary>
+        ''' 发一封邮件；cc、bcc 为逗号分开的地址，attachments 为逗号分开的文件路径（可为空）。失败时 msg 为原因。
+        ''' 给了 server 时经由 server:port 发送（测试未保存的服务器），否则经由 Web.config 中的服务器。
+        ''' </summary>
+        Public Shared Function SendMail(ByVal toAddress As String, ByVal subject As String, ByVal body As String, ByVal isHtml As Boolean, ByVal cc As String, ByVal bcc As String, ByVal attachments As String, ByRef msg As String, Optional ByVal server As String = Nothing, Optional ByVal port As Integer = 25) As Boolean
             Try
                 Dim smtp As SmtpSection = ConfigurationManager.GetSection("system.net/mailSettings/smtp")
                 Using m As New MailMessage(smtp.From, toAddress, subject, body), client As New SmtpClient()
+                    If server IsNot Nothing Then client.Host = server : client.Port = port
                     m.IsBodyHtml = isHtml
                     m.SubjectEncoding = Text.Encoding.UTF8
                     m.BodyEncoding = Text.Encoding.UTF8
