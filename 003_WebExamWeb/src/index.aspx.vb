@@ -159,11 +159,11 @@ Partial Class storage_index
 
     Protected Sub GridView1_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles GridView1.RowDataBound
         If e.Row.RowType = DataControlRowType.DataRow Then
-            ' This depends on column order: the user name is in the second cell and a hyperlink is
-            ' the first control of the third.
-            Dim name As String = e.Row.Cells(1).Text
+            ' This depends on column order: the user name is in the second cell (HTML-encoded by
+            ' the BoundField) and a hyperlink is the first control of the third.
+            Dim name As String = Server.HtmlDecode(e.Row.Cells(1).Text)
             Dim link As HyperLink = CType(e.Row.Cells(2).Controls(0), HyperLink)
-            link.NavigateUrl = String.Format("javascript:userInfo_onclick('{0}')", name)
+            link.NavigateUrl = String.Format("javascript:userInfo_onclick('{0}')", HttpUtility.JavaScriptStringEncode(name))
         End If
     End Sub
 End Class

@@ -100,8 +100,8 @@ Partial Public Class storage_listc
         key2 = Regex.Replace(key2, "\s+", " ")
         key2 = Trim(key2)
 
-        Dim pattern0 As String = "(?<=\s)@0(?=\s)|^@0(?=\s)|(?<=\s)@0$"
-        Dim pattern1 As String = "(?<=\s)@1(?=\s)|^@1(?=\s)|(?<=\s)@1$"
+        Dim pattern0 As String = "(?<=\s)@0(?=\s)|^@0(?=\s)|(?<=\s)@0$|^@0$"
+        Dim pattern1 As String = "(?<=\s)@1(?=\s)|^@1(?=\s)|(?<=\s)@1$|^@1$"
 
         ' A group may not refer to itself. creatFillKey expands each placeholder by recursing into
         ' its group, so a self-reference would never end.

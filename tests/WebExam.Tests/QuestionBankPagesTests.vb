@@ -109,4 +109,21 @@ Public Class QuestionBankPagesTests
         Site.PostBack(manager, url, html, delete)
         Assert.Null(Site.Sql("SELECT userId FROM store_users WHERE subjectId = @p0", s))
     End Sub
+
+    <Fact>
+    Public Sub AFillInGroupHoldingOnlyItsOwnPlaceholderIsRefused()
+        Dim s = SubjectsPagesTests.Subject("自指"), admin = Site.LoggedOn("system", "system")
+        Dim html = Site.Html(Site.PostForm(admin, "secure/storage/listc.aspx?subjectid=" & s, Saved(0, 2, "", "T_test", "首都是__", "T_k0", "北京 @0", "T_k1", "@0", "T_k2", "")))
+        Assert.Contains(G.dataerror, html)
+        Assert.Null(Site.Sql("SELECT testId FROM t2 WHERE subjectId = @p0", s))
+    End Sub
+
+    <Fact>
+    Public Sub ABankUserWithAnApostropheGetsItsOwnLinkAndBox()
+        Dim s = SubjectsPagesTests.Subject("撇号"), user = "o'b" & SubjectsPagesTests.run
+        Site.Sql("INSERT INTO users (userId, password, departId) VALUES (@p0, 'pw', 1); INSERT INTO store_users (subjectId, userId) VALUES (@p1, @p0); UPDATE subject SET testSecure = 1 WHERE subjectId = @p1", user, s)
+        Dim html = Site.LoggedOn("system", "system").GetStringAsync("secure/storage/index.aspx?subjectid=" & s).Result
+        Assert.Contains("javascript:userInfo_onclick(&#39;o\u0027b" & SubjectsPagesTests.run & "&#39;)", html)
+        Assert.Contains("value='o&#39;b" & SubjectsPagesTests.run & "'", html)
+    End Sub
 End Class

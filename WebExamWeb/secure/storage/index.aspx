@@ -13,7 +13,7 @@
     <asp:Panel ID="Panel1" runat="server">
         <asp:GridView ID="GridView1" runat="server" AutoGenerateColumns="false">
             <Columns>
-                <asp:TemplateField><ItemTemplate><input type="checkbox" name="select" value='<%# Eval("userId") %>' /></ItemTemplate></asp:TemplateField>
+                <asp:TemplateField><ItemTemplate><input type="checkbox" name="select" value='<%# HttpUtility.HtmlAttributeEncode(Convert.ToString(Eval("userId"))) %>' /></ItemTemplate></asp:TemplateField>
                 <asp:BoundField DataField="userId" HeaderText="用户名" />
                 <asp:HyperLinkField Text="资料" />
             </Columns>
