@@ -15,7 +15,7 @@ Partial Public Class secure_serverFiles_getFiles
         If qPath = "1" Then qPath = ""
         If Not String.IsNullOrEmpty(qPath) Then
             If User.Identity.IsAuthenticated Then
-                Me.Literal1.Text = Server.UrlDecode(qPath)
+                Me.Literal1.Text = Server.HtmlEncode(Server.UrlDecode(qPath))
                 Dim pDir As String = WebExam.Common.Configuration.myPublicPath(User.Identity.Name)
 
                 Dim dirs As String = Path.Combine(pDir, qPath.Substring(1))
@@ -100,6 +100,8 @@ Partial Public Class secure_serverFiles_getFiles
                         File.Move(opath, npath)
                     End If
                 Catch ex As Exception
+                    Me.L_msg.Visible = True
+                    Me.L_msg.Text = "改名失败！"
                 End Try
             End If
             Me.boundData()

@@ -174,6 +174,8 @@ Public Class CmsPagesTests
         Assert.Contains("href='/data/users/files" & run & "/public/b.txt'", html)
         Site.PostBack(c, url, html, Site.Fields("", "tb_data", "b.txt", "deleteFilesButton", "删除"))
         Assert.False(File.Exists(Path.Combine(folder, "b.txt")))
+        ' 网址中的文件夹名作为文字显示
+        Assert.Contains("文件夹：\x&lt;1</h3>", c.GetStringAsync("secure/serverFiles/getFiles.aspx?path=%5Cx%3C1").Result)
     End Sub
 
     <Fact>

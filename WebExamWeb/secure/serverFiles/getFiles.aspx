@@ -25,8 +25,8 @@
             <h3>文件夹：<asp:Literal ID="Literal1" runat="server" /></h3>
             <input type="hidden" id="rootPath" runat="server" />
             <asp:Repeater ID="Repeater1" runat="server">
-                <ItemTemplate><div><input type="checkbox" name="tb_data" value='<%# Container.DataItem %>' />
-                    <a href='<%# rootPath.Value + Container.DataItem %>' target="_blank"><%# Container.DataItem %></a></div></ItemTemplate>
+                <ItemTemplate><div><input type="checkbox" name="tb_data" value='<%# HttpUtility.HtmlAttributeEncode((string)Container.DataItem) %>' />
+                    <a href='<%# HttpUtility.HtmlAttributeEncode(rootPath.Value + Container.DataItem) %>' target="_blank"><%# HttpUtility.HtmlEncode((string)Container.DataItem) %></a></div></ItemTemplate>
             </asp:Repeater>
             <p>新文件名：<input type="text" name="tb_newFileName" />
                 <input type="submit" id="btn_reName" runat="server" value="改名" causesvalidation="false" />
