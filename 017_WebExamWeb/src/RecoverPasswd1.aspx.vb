@@ -46,7 +46,7 @@ Partial Class RecoverPasswd1
         Dim strError As String = Nothing
 
         If (m.findPasswordByAnswer(sAnswer, sPass, strError)) Then
-            Me.Master.displayMsg(String.Format(Resources.globalization.passwordFound, sPass), WebExam.Web.Page.iconType.error, Nothing, WebExam.Web.Page.buttonType.ok)
+            Me.Master.displayMsg(String.Format(Resources.globalization.passwordFound, sPass), WebExam.Web.Page.iconType.success, Nothing, WebExam.Web.Page.buttonType.ok)
             TB_answer.Value = ""
         Else
             Me.Master.displayMsg(strError, WebExam.Web.Page.iconType.error, Nothing, WebExam.Web.Page.buttonType.ok)

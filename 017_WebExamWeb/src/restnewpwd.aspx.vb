@@ -10,7 +10,7 @@ Partial Class secure_restNewPwd
                 Response.End()
                 Return
             End If
-            L_userId.Text = userid
+            L_userId.Text = Server.HtmlEncode(userid)
         End If
     End Sub
 

@@ -145,4 +145,9 @@ Public Class UsersPagesTests
         Assert.Contains("value=""张三""", card)
         Assert.Contains("mailto:z@example.org", card)
     End Sub
+
+    <Fact>
+    Public Sub TheResetPageShowsTheLoginIdOfTheLinkAsText()
+        Assert.Contains(">x&lt;1</span>", Site.NewClient().GetStringAsync("secure/restNewPwd.aspx?loginId=x%3C1&checkcode=c").Result)
+    End Sub
 End Class
