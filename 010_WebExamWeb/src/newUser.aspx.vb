@@ -23,14 +23,14 @@ Partial Public Class newUser
     End Function
     Protected Sub Btn_save_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_save.Click
         Dim deptId As String = Request.QueryString("partId")
-        If Len(deptId) = 0 Then
+        Dim deptIdLong As Int64
+        If Not Int64.TryParse(deptId, deptIdLong) Then
             Master.displayMsg(Resources.globalization.dataerror, 2, Nothing, 0)
             Exit Sub
         End If
         If Page.IsValid = False Then
             Exit Sub
         End If
-        Dim deptIdLong As Int64 = deptId
         Dim userId = TB_userId.Text
         Dim pwd = TB_password.Text
         Dim email = TB_email.Value
@@ -107,7 +107,9 @@ Partial Public Class newUser
             '用户自己申请新帐号
             If UserSystem.register(deptIdLong, userId, pwd, email, question, answer, userName, birthday, isMan, error_msg) Then
                 savePhto(userId, file)
-                Response.Redirect(String.Format("secure/logon.aspx?userid={0}&pwd={1}", Server.UrlEncode(userId), Server.UrlEncode(pwd)))
+                '以一分钟内有效的身份票据登录，密码不进网址
+                Dim ticket As New System.Web.Security.FormsAuthenticationTicket(userId, False, 1)
+                Response.Redirect(String.Format("secure/logon.aspx?t={0}", Server.UrlEncode(System.Web.Security.FormsAuthentication.Encrypt(ticket))))
             Else
                 Master.displayMsg(error_msg, 2, Nothing, 0)
                 Exit Sub
@@ -144,11 +146,11 @@ Partial Public Class newUser
             Next
 
             Dim deptId As String = Request.QueryString("partId")
-            If Len(deptId) = 0 Then
+            Dim partId As Int64
+            If Not Int64.TryParse(deptId, partId) Then
                 Master.displayMsg(Resources.globalization.dataerror, 2, Nothing, 0)
                 Exit Sub
             End If
-            Dim partId As Int64 = deptId
 
             Dim dept As DepartmentSystem = DepartmentSystem.getInstance(partId)
 

@@ -17,7 +17,8 @@ Partial Class logon
             Dim StrUserID, sPassword As String
             StrUserID = Request.QueryString("userid")
 
-            sPassword = Request.QueryString("pwd")
+            ' 密码只从提交的表单（POST）中取，不从网址中取。
+            sPassword = Request.Form("pwd")
 
             yhm.Value = StrUserID
             If Len(StrUserID) <> 0 And Len(sPassword) <> 0 Then
@@ -34,7 +35,7 @@ Partial Class logon
             Dim ticket As FormsAuthenticationTicket = Nothing
             ticket = FormsAuthentication.Decrypt(strTicket)
 
-            If ticket.Expired Then Return
+            If ticket Is Nothing OrElse ticket.Expired Then Return
 
             StrUserID = ticket.Name
 

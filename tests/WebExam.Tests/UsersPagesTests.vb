@@ -26,7 +26,7 @@ Public Class UsersPagesTests
 
     ''' <summary>以 id、password 登录后被送往的页面（学生 exam/，其余 secure/assignment.aspx）。</summary>
     Private Shared Function Landing(ByVal id As String, ByVal password As String) As String
-        Dim r = Site.NewClient().GetAsync("secure/logon.aspx?userid=" & id & "&pwd=" & password).Result
+        Dim r = Site.NewClient().PostAsync("secure/logon.aspx?userid=" & id, New Http.FormUrlEncodedContent(New Dictionary(Of String, String) From {{"pwd", password}})).Result
         Return If(r.Headers.Location Is Nothing, Nothing, r.Headers.Location.OriginalString)
     End Function
 
@@ -39,7 +39,9 @@ Public Class UsersPagesTests
         Dim d = Depart("自助", selfReg:=True), client = Site.NewClient()
         Assert.Contains("newUser.aspx?partId=" & d & "'", client.GetStringAsync("selfreg.aspx").Result)
         Dim r = Site.PostForm(client, "newUser.aspx?partId=" & d, Profile(M, "Btn_save", "TB_userId", "self" & run, "TB_password", "pw", "TB_password_cf", "pw", "TB_question", "q", "TB_answer", "a"))
-        Assert.Equal("/secure/logon.aspx?userid=self" & run & "&pwd=pw", r.Headers.Location.OriginalString)
+        ' 新用户凭一张身份票据登录，密码不进网址
+        Assert.StartsWith("/secure/logon.aspx?t=", r.Headers.Location.OriginalString)
+        Assert.DoesNotContain("pwd=", r.Headers.Location.OriginalString)
         Assert.Equal("/exam/enterexam.aspx", client.GetAsync(r.Headers.Location).Result.Headers.Location.OriginalString)
     End Sub
 
