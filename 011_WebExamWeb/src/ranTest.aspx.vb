@@ -165,7 +165,6 @@ Public Class exam_editpaper_ranTest
 
                         End Try
                         boundKP(nsb)
-                        boundCound(nsb, tx)
                         Dim score As String = Request.QueryString.Item("sfe")
                         Dim lv As String = Request.QueryString.Item("level")
 
@@ -184,6 +183,8 @@ Public Class exam_editpaper_ranTest
                         If Len(total) > 0 Then
                             RTB_testTotal.Text = total
                         End If
+                        ' Counted once the difficulty and key point from the query string are selected.
+                        boundCound(nsb, tx)
                     End If
                 End If
             End If

@@ -168,5 +168,7 @@ Public Class PapersPagesTests
         Assert.Contains(">1</span>", html)
         Assert.Contains(G.testDesribe3, html)
         Assert.Contains(">0</span>", Site.Html(Site.PostBack(admin, url, html, Site.Fields("", "DDL_d", "5", "__EVENTTARGET", "DDL_d"))))
+        ' 网址给出的难度在第一次打开时就用于计数
+        Assert.Contains("id=""L_testTotal"">0</span>", admin.GetStringAsync(url.Replace("level=-1", "level=5")).Result)
     End Sub
 End Class
