@@ -43,9 +43,9 @@ Partial Class secure_storage_keypoint
 
         End Try
 
-        ' Only a failed conversion leaves -1. A missing subjectid converts to 0 and passes this
-        ' check.
-        If subjectID = -1 Then
+        ' A failed conversion leaves -1 and a missing subjectid converts to 0; neither names a
+        ' subject.
+        If subjectID <= 0 Then
             Master.displayMsg(Resources.globalization.dataerror, Frame.iconType.error, Nothing, Frame.buttonType.OK)
             Return
         End If
