@@ -59,7 +59,7 @@ Public Class PapersPagesTests
     ''' <summary>教师 id 登录所得的票据（WebExamAuth），已为网址编码。</summary>
     Private Shared Function Ticket(ByVal id As String) As String
         Dim jar As New CookieContainer()
-        Site.NewClient(jar).GetAsync("secure/logon.aspx?userid=" & id & SubjectsPagesTests.run & "&pwd=pw").Wait()
+        Site.NewClient(jar).PostAsync("secure/logon.aspx?userid=" & id & SubjectsPagesTests.run, New Http.FormUrlEncodedContent(New Dictionary(Of String, String) From {{"pwd", "pw"}})).Wait()
         Return Uri.EscapeDataString(jar.GetCookies(New Uri(Site.BaseUrl))("WebExamAuth").Value)
     End Function
 
@@ -168,5 +168,7 @@ Public Class PapersPagesTests
         Assert.Contains(">1</span>", html)
         Assert.Contains(G.testDesribe3, html)
         Assert.Contains(">0</span>", Site.Html(Site.PostBack(admin, url, html, Site.Fields("", "DDL_d", "5", "__EVENTTARGET", "DDL_d"))))
+        ' 网址给出的难度在第一次打开时就用于计数
+        Assert.Contains("id=""L_testTotal"">0</span>", admin.GetStringAsync(url.Replace("level=-1", "level=5")).Result)
     End Sub
 End Class
