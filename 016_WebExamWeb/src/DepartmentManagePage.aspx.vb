@@ -81,9 +81,9 @@ Partial Public Class DepartmentManagePage
             For Each rid As Long In roleRange
                 Dim ds As DepartmentSystem = DepartmentSystem.getInstance(rid)
                 If ds Is Nothing Then
-                    ' A department in the role range that cannot be loaded ends the list, so later
-                    ' ones in the range are not shown.
-                    Exit For
+                    ' A department in the role range that cannot be loaded is skipped; later ones
+                    ' in the range are still shown.
+                    Continue For
                 Else
                     addNode(node, rid, ds.partName)
                 End If
@@ -125,8 +125,12 @@ Partial Public Class DepartmentManagePage
             root.SelectAction = TreeNodeSelectAction.None
 
             bounding(root, 0, "")
+            ' Each node is taken out of root before it is added, so the next one is at index 0
+            ' (Mono's Add leaves it in root too).
             For i As Integer = 0 To root.ChildNodes.Count - 1
-                departTree.Nodes.Add(root.ChildNodes.Item(0))
+                Dim top As TreeNode = root.ChildNodes.Item(0)
+                root.ChildNodes.RemoveAt(0)
+                departTree.Nodes.Add(top)
             Next
         End If
     End Sub
@@ -442,11 +446,25 @@ Partial Public Class DepartmentManagePage
         ' node stays.
         If DepartmentSystem.delPart(urs, departId, msg) Then
             ' The parent is selected and its children are reloaded like after a move, so the
-            ' siblings' postback links match their new places.
-            selectedNode.Parent.Selected = True
-            selectedNode = selectedNode.Parent
-            selectedNode.ChildNodes.Clear()
-            Me.PopulateNode(departTree, New TreeNodeEventArgs(selectedNode))
+            ' siblings' postback links match their new places. A top-level department has no
+            ' parent node: the top level is reloaded as on the first load, and with nothing
+            ' selected the edit panel is hidden again.
+            If selectedNode.Parent Is Nothing Then
+                Dim root As New TreeNode
+                bounding(root, 0, "")
+                departTree.Nodes.Clear()
+                For i As Integer = 0 To root.ChildNodes.Count - 1
+                    Dim top As TreeNode = root.ChildNodes.Item(0)
+                    root.ChildNodes.RemoveAt(0)
+                    departTree.Nodes.Add(top)
+                Next
+                Panel2.Visible = False
+            Else
+                selectedNode.Parent.Selected = True
+                selectedNode = selectedNode.Parent
+                selectedNode.ChildNodes.Clear()
+                Me.PopulateNode(departTree, New TreeNodeEventArgs(selectedNode))
+            End If
         Else
             Master.displayMsg(msg, WebExam.Web.Page.iconType.fail, Nothing, WebExam.Web.Page.buttonType.ok)
         End If

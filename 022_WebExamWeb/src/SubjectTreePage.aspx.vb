@@ -105,11 +105,11 @@ Public Class SubjectTreePage
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Me.IsPostBack Then
             ' This holder node only collects the top-level subjects. Only its first child becomes
-            ' the visible root. With no top-level subjects, ChildNodes(0) throws.
+            ' the visible root. With no top-level subjects the tree stays empty.
             Dim tNode As New TreeNode
             tNode.SelectAction = TreeNodeSelectAction.None
             bounding(tNode, 0, "")
-            subTree.Nodes.Add(tNode.ChildNodes(0))
+            If tNode.ChildNodes.Count > 0 Then subTree.Nodes.Add(tNode.ChildNodes(0))
         End If
     End Sub
     ''' <summary>
@@ -330,12 +330,21 @@ Public Class SubjectTreePage
         If roleUser Is Nothing Then Exit Sub
         If SubjectSystem.delPart(roleUser, partId, s) = True Then
             ' The parent is selected and its children are reloaded like after a move, so the
-            ' siblings' postback links match their new places. This assumes the deleted node is
-            ' not the root. Setting Selected here does not rerun displayInfo.
-            node.Parent.Selected = True
-            node = node.Parent
-            node.ChildNodes.Clear()
-            PopulateNode(subTree, New TreeNodeEventArgs(node))
+            ' siblings' postback links match their new places. Setting Selected here does not
+            ' rerun displayInfo. The root has no parent node: the tree is reloaded as on the first
+            ' load, and with nothing selected the edit panel is hidden again.
+            If node.Parent Is Nothing Then
+                Dim tNode As New TreeNode
+                bounding(tNode, 0, "")
+                subTree.Nodes.Clear()
+                If tNode.ChildNodes.Count > 0 Then subTree.Nodes.Add(tNode.ChildNodes(0))
+                Panel2.Visible = False
+            Else
+                node.Parent.Selected = True
+                node = node.Parent
+                node.ChildNodes.Clear()
+                PopulateNode(subTree, New TreeNodeEventArgs(node))
+            End If
         Else
             Master.displayMsg(s, Global.WebExam.Web.Page.iconType.info, Nothing, Global.WebExam.Web.Page.buttonType.ok)
         End If

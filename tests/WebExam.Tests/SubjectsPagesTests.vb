@@ -113,4 +113,31 @@ Public Class SubjectsPagesTests
         Assert.DoesNotContain("题库管理员", html)
         Assert.Null(Site.Sql("SELECT role FROM user_roles WHERE userId = @p0", u))
     End Sub
+
+    <Fact>
+    Public Sub AdminDeletesTheVisibleRootAndTheTreeFallsBackToTheNextOne()
+        ' 次序在“全部科目”之前的顶层科目成为树的根
+        Dim id = CLng(Site.Sql("INSERT INTO subject (parentId, subjectName, orderNo) VALUES (0, @p0, -1); SELECT LAST_INSERT_ID()", "根" & run))
+        Dim client = Site.LoggedOn("system", "system"), url = "secure/storage/SubjectTreePage.aspx"
+        Dim html = client.GetStringAsync(url).Result
+        html = Site.Html(Site.PostBack(client, url, html, Node(html, "根" & run)))
+        Dim r = Site.PostBack(client, url, html, Site.Fields(M, "BtnDelPart", "删除科目"))
+        Assert.Equal(HttpStatusCode.OK, r.StatusCode)
+        html = Site.Html(r)
+        Assert.DoesNotContain("根" & run, html)
+        Assert.Contains(">全部科目<", html)
+        Assert.Null(Site.Sql("SELECT subjectId FROM subject WHERE subjectId = @p0", id))
+    End Sub
+
+    <Fact>
+    Public Sub TreePageOpensWithNoTopLevelSubject()
+        Site.Sql("UPDATE subject SET parentId = -1 WHERE parentId = 0")
+        Try
+            Dim r = Site.LoggedOn("system", "system").GetAsync("secure/storage/SubjectTreePage.aspx").Result
+            Assert.Equal(HttpStatusCode.OK, r.StatusCode)
+            Assert.Contains("科目管理", Site.Html(r))
+        Finally
+            Site.Sql("UPDATE subject SET parentId = 0 WHERE parentId = -1")
+        End Try
+    End Sub
 End Class
