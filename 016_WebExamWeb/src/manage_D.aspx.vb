@@ -71,7 +71,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.AddRole(super_user, UserRolesTable.RoleEnumData.Department, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)
@@ -85,7 +86,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.AddRole(super_user, UserRolesTable.RoleEnumData.Course, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)
@@ -97,7 +99,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.AddRole(super_user, UserRolesTable.RoleEnumData.User, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)
@@ -109,7 +112,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.AddRole(super_user, UserRolesTable.RoleEnumData.Paper, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)
@@ -167,7 +171,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.RemoveRole(super_user, UserRolesTable.RoleEnumData.Department, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)
@@ -181,7 +186,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.RemoveRole(super_user, UserRolesTable.RoleEnumData.Course, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)
@@ -194,7 +200,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.RemoveRole(super_user, UserRolesTable.RoleEnumData.User, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)
@@ -206,7 +213,8 @@ Partial Public Class department_manage_D
                 For Each name As String In New_userList
                     Dim new_user As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(name)
                     If new_user Is Nothing Then
-                        Return
+                        Me.Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.Error)
+                        Exit For
                     End If
                     If (Not new_user.RemoveRole(super_user, UserRolesTable.RoleEnumData.Paper, id, msg)) Then
                         Me.Master.displayMsg(msg, Frame.iconType.Error)

@@ -272,11 +272,13 @@ Partial Public Class department_manage_userLIst
         For Each userid As String In userArray
             Dim targetuserrole As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(userid)
             If targetuserrole Is Nothing Then
-                Exit Sub
+                Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.alert)
+                Continue For
             End If
-            ' The result is ignored, so failed updates raise no message and the input box keeps
-            ' every id.
-            targetuserrole.upExpiredDate(doerrole, isLong, expiredDate, msg)
+            ' A failed update shows its message; the input box keeps every id.
+            If Not targetuserrole.upExpiredDate(doerrole, isLong, expiredDate, msg) Then
+                Master.displayMsg(msg, Frame.iconType.alert)
+            End If
         Next
         bound(PageNumbersPager1.CurrentPageNumber)
     End Sub

@@ -33,7 +33,7 @@ Partial Class secure_edituserinfo
                         Me.gender.SelectedValue = "0"
                     End If
                 Else
-                    Response.Write(userId + globalization.userIsNotExsits)
+                    Response.Write(Server.HtmlEncode(userId) + globalization.userIsNotExsits)
                     Response.End()
                 End If
             End If

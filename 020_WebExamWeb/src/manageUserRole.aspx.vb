@@ -27,8 +27,9 @@ Public Partial Class manageUserRole
         If Not Page.IsPostBack Then
             If Len(userId) = 0 Then
                 Master.displayMsg(globalization.dataerror, Frame.iconType.errorLog, Nothing, Frame.buttonType.none)
+            Else
+                Call boundingRole(userId)
             End If
-            Call boundingRole(userId)
 
         End If
     End Sub

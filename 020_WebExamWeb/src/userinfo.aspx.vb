@@ -12,7 +12,7 @@ Partial Class department_userinfo
                     L_userId.Text = Server.HtmlEncode(userid)
                     TB_userName.Text = user.userName
                     TB_birthday.Text = user.userBirthday.ToShortDateString
-                    L_mail.Text = user.userEmail
+                    L_mail.Text = Server.HtmlEncode(user.userEmail)
                     L_mail.NavigateUrl = String.Format("mailto:{0}", user.userEmail)
                     If user.userIsMan Then
                         gender.SelectedValue = "1"

@@ -99,9 +99,15 @@ Public Class UsersPagesTests
     <Fact>
     Public Sub AdminNamesADepartmentManager()
         Dim d = Depart("经理"), u = User("mgr", d)
-        Dim r = Site.PostForm(Site.LoggedOn("system", "system"), "department/manage/D.aspx?role=2&id=" & d, Site.Fields(F, "TB_user", u, "Btn_addUsers", "添加"))
-        Assert.Contains("value=""" & u & """", Site.Html(r))
+        Dim admin = Site.LoggedOn("system", "system"), url = "department/manage/D.aspx?role=2&id=" & d
+        ' 末尾的逗号留下一个空名字：前面的用户已加上，列表重新绑定并说明有用户不存在
+        Dim html = Site.Html(Site.PostForm(admin, url, Site.Fields(F, "TB_user", u & ",", "Btn_addUsers", "添加")))
+        Assert.Contains(u & "</label>", html)
+        Assert.Contains(G.userIsNotExsits, html)
         Assert.Equal("/secure/assignment.aspx", Landing(u, "pw"))
+        html = Site.Html(Site.PostBack(admin, url, html, Site.Fields("", "tb_selectUser", u & ",", "__EVENTTARGET", "", F & "btn_del", "去掉选中的用户")))
+        Assert.DoesNotContain(u & "</label>", html)
+        Assert.Contains(G.userIsNotExsits, html)
     End Sub
 
     <Fact>
@@ -144,5 +150,43 @@ Public Class UsersPagesTests
         Dim card = Site.LoggedOn("system", "system").GetStringAsync("department/userinfo.aspx?userid=" & u).Result
         Assert.Contains("value=""张三""", card)
         Assert.Contains("mailto:z@example.org", card)
+    End Sub
+
+    <Fact>
+    Public Sub ManagerSetsTheExpiryOfTheListedUsers()
+        Dim d = Depart("有效期"), u = User("exp", d)
+        Dim client = Site.LoggedOn("system", "system"), url = "department/manage/userLIst.aspx?id=" & d
+        ' 名单中不存在的用户只被指出，其后的用户照样设置，列表重新绑定
+        Dim r = Site.PostForm(client, url, Site.Fields(F, "TB_importUser", "nobody" & run & "," & u, "exp", "R_add", "TB_exp", "2031-02-03", "Btn_changeExp", "确定"))
+        Dim html = Site.Html(r)
+        Assert.Contains(G.userIsNotExsits, html)
+        Assert.Contains("<td>2031-02-03</td>", html)
+        Assert.Equal(New Date(2031, 2, 3), CDate(Site.Sql("SELECT lifeToDate FROM users WHERE userId = @p0", u)))
+    End Sub
+
+    <Fact>
+    Public Sub AdminDeletesATopLevelDepartment()
+        Dim id = CLng(Site.Sql("INSERT INTO department (parentId, departName, aliasName) VALUES (0, @p0, @p0); SELECT LAST_INSERT_ID()", "顶层" & run))
+        Dim client = Site.LoggedOn("system", "system"), url = "department/manage/DepartmentManagePage.aspx"
+        Dim tree = client.GetStringAsync(url).Result
+        Dim node = Text.RegularExpressions.Regex.Match(tree, "&#39;(sel\|[0-9_]+)&#39;\)"">顶层" & run & "<").Groups(1).Value
+        Dim html = Site.Html(Site.PostBack(client, url, tree, Site.Fields("", "__EVENTTARGET", M & "departTree", "__EVENTARGUMENT", node)))
+        Dim r = Site.PostBack(client, url, html, Site.Fields(M, "BtnDelPart", "删除部门"))
+        Assert.Equal(HttpStatusCode.OK, r.StatusCode)
+        html = Site.Html(r)
+        Assert.DoesNotContain("顶层" & run, html)
+        Assert.Null(Site.Sql("SELECT departId FROM department WHERE departId = @p0", id))
+        ' 删除后，点留下的顶层部门选中的就是它
+        node = Text.RegularExpressions.Regex.Match(html, "&#39;(sel\|[0-9_]+)&#39;\)"">本单位<").Groups(1).Value
+        html = Site.Html(Site.PostBack(client, url, html, Site.Fields("", "__EVENTTARGET", M & "departTree", "__EVENTARGUMENT", node)))
+        Assert.Contains("value=""本单位""", html)
+    End Sub
+
+    <Fact>
+    Public Sub UserPagesEncodeTheTextTheyShow()
+        Dim u = User("enc", Depart("编码")), admin = Site.LoggedOn("system", "system")
+        Site.Sql("UPDATE users SET email = 'a<b@example.org' WHERE userId = @p0", u)
+        Assert.Contains(">a&lt;b@example.org<", admin.GetStringAsync("department/userinfo.aspx?userid=" & u).Result)
+        Assert.Contains("a&lt;" & run & G.userIsNotExsits, admin.GetStringAsync("secure/edituserinfo.aspx?userid=" & Uri.EscapeDataString("a<" & run)).Result)
     End Sub
 End Class
