@@ -98,6 +98,9 @@ Partial Class checkpaper
 
                 DropDownList1.Items.Add(i)
             End If
+            If Not DropDownList1.Items.FindByValue(Request.QueryString("tx") & "") Is Nothing Then
+                DropDownList1.SelectedValue = Request.QueryString("tx")
+            End If
 
             Me.lbtotal.Text = (ExamineeListSystem.get_submitCount(examId)).ToString
         End If
@@ -398,7 +401,7 @@ Public Class checkScore
         et.setScore(keyAddr, score)
         str1 = et.ToString
         If pCheckScoreStr.StartsWith(str2) Then
-            pCheckScoreStr = pCheckScoreStr.Replace(str2, str1)
+            pCheckScoreStr = str1 & pCheckScoreStr.Substring(str2.Length)
         Else
             pCheckScoreStr = pCheckScoreStr.Replace("," & str2, "," & str1)
         End If

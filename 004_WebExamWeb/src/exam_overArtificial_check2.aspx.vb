@@ -37,14 +37,14 @@ Partial Public Class exam_overArtificial_check2
             Exit Sub
         End If
         checkerGroup = checkerGroup_o.Value
-        bound(examId, userId)
+        bound(examId, userId, examTestId)
 
     End Sub
     ''' <summary>
     ''' Table rows added at run time are not kept across postbacks, so the table is rebuilt from the
     ''' data set on each load, in the data set's row order.
     ''' </summary>
-    Private Sub bound(ByVal examId As String, ByVal userId As String)
+    Private Sub bound(ByVal examId As String, ByVal userId As String, ByVal examTestId As Int64)
         Dim examineeId As String = ""
         Dim ds_examineeKey = examineeKeyT2Table.getCheckKeys(examId, userId)
         Dim boolx As Boolean
@@ -66,7 +66,7 @@ Partial Public Class exam_overArtificial_check2
             content = CStr(dr.Item(8))
             answer = CStr(dr.Item(4))
             keyAddr = CInt(dr.Item(9))
-            If examineeId <> examineeId_temp Then
+            If examineeId <> examineeId_temp AndAlso testId = examTestId Then
                 Dim tableRow As New TableRow
                 Dim tableCell_0 As TableCell
                 Dim label_0 As Label

@@ -15,7 +15,7 @@ Partial Public Class submit
         Dim eId As String = Trim(Request.QueryString("ei"))
         Dim uId As String = Trim(Request.QueryString("ui"))
 
-        If Len(uId) = 0 OrElse Len(eId) = 0 OrElse (op <> "sv" And op <> "sm") Then
+        If Len(uId) = 0 OrElse Len(eId) = 0 OrElse (op <> "sv" And op <> "sm") OrElse uId <> User.Identity.Name Then
             Response.StatusCode = 800
             Response.StatusDescription = Server.UrlEncode(Resources.globalization.dataerror)
             Response.End()
@@ -56,6 +56,12 @@ Partial Public Class submit
         Dim result As Boolean = examinee.submitPaper(IP, (op = "sm"), xmlDoc, strScore, desc)
         Select Case op
             Case "sm"
+                If Not result Then
+                    Response.StatusCode = 803
+                    Response.StatusDescription = Server.UrlEncode(desc)
+                    Response.End()
+                    Exit Sub
+                End If
                 '交卷，结束考试记录考试状态
                 Dim str As String = Nothing
                 If exam.displayScore <> ExamTable.examData.ScorePublicDegree.paperNot Then

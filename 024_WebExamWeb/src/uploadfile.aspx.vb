@@ -27,7 +27,7 @@ Partial Public Class secure_exam_accessexam_upload
             msg = fn
         End If
 
-        Response.Write(String.Format("<script type='text/javascript'>opener.uploadStatu('{0}',2,'{1}');self.close();</script>", ctrlId, msg))
+        Response.Write(String.Format("<script type='text/javascript'>opener.uploadStatu('{0}',2,'{1}');self.close();</script>", HttpUtility.JavaScriptStringEncode(ctrlId), HttpUtility.JavaScriptStringEncode(msg)))
 
     End Sub
 

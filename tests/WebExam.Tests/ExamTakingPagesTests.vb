@@ -16,7 +16,8 @@ Public Class ExamTakingPagesTests
         ' 试卷：一道 5 分的单选题，答案 a；一道 3 分的选择题，答案 b
         ExamsPagesTests.SetPaper(e, "<theme id=""1"" class=""0"" explication=""单选题""><test id=""1"" score=""5""><text>1+1=?</text><choice key=""a"">2</choice><choice key=""b"">3</choice></test></theme>" &
                                  "<theme id=""2"" class=""5"" explication=""选择题""><test id=""2"" score=""3""><choice key=""a"">甲</choice><choice key=""b"">乙</choice></test></theme>", "<key id=""1"">a</key><key id=""2"">b</key>")
-        Site.Sql("INSERT INTO examinee (examId, userId) VALUES (@p0, @p1)", e, st)
+        Dim other = ExamsPagesTests.Student("to")
+        Site.Sql("INSERT INTO examinee (examId, userId) VALUES (@p0, @p1), (@p0, @p2)", e, st, other)
         Dim student = Site.LoggedOn(st, "pw"), list = student.GetStringAsync("exam/enterexam.aspx").Result
         Dim button = Regex.Match(list, "name=""([^""]*)"" value=""进入考试""").Groups(1).Value
         Assert.EndsWith("rule.htm?ei=" & e & "&ui=" & st, Site.PostBack(student, "exam/enterexam.aspx", list, Site.Fields("", button, "进入考试")).Headers.Location.OriginalString)
@@ -26,9 +27,15 @@ Public Class ExamTakingPagesTests
         Assert.Contains("<test id=""1"" score=""5"">", student.GetStringAsync(A & "paper.aspx?ei=" & e).Result)
         Assert.Equal(answer, Site.Html(student.PostAsync(A & "distributePaper.aspx?op=sv&" & qs, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result))
         Assert.Equal(answer, student.GetStringAsync(A & "loadexamineekey.aspx?" & qs).Result)
+        ' 用另一考生的编号保存的答案不算数
+        Dim foreign = student.PostAsync(A & "distributePaper.aspx?op=sv&ei=" & e & "&ui=" & other, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result
+        Assert.Equal(G.dataerror, WebUtility.UrlDecode(foreign.ReasonPhrase))
+        Assert.IsType(Of DBNull)(Site.Sql("SELECT answers FROM examinee WHERE examId = @p0 AND userId = @p1", e, other))
         Assert.DoesNotContain("<EndTime>0</EndTime>", student.GetStringAsync(A & "countDown.aspx?" & qs).Result)
         Dim up = Site.PostForm(student, A & "uploadfile.aspx?exam=" & e & "&test=1", Site.Fields("", "Btn_OK", "上传"), New Site.Upload With {.field = "Fpath", .name = "a.txt", .data = {65}})
         Assert.Contains("opener.uploadStatu('1',2,'a.txt')", Site.Html(up))
+        up = Site.PostForm(student, A & "uploadfile.aspx?exam=" & e & "&test=1", Site.Fields("", "Btn_OK", "上传"), New Site.Upload With {.field = "Fpath", .name = "it's.txt", .data = {65}})
+        Assert.Contains("opener.uploadStatu('1',2,'it\u0027s.txt')", Site.Html(up))
         Site.Sql("UPDATE exam SET displayScore = 2 WHERE examId = @p0", e)
         Dim handed = Site.Html(student.PostAsync(A & "distributePaper.aspx?op=sm&" & qs, New StringContent(answer, Text.Encoding.UTF8, "text/xml")).Result)
         Assert.Contains("top.location.href='../../../msg.htm?m=", handed)
@@ -36,6 +43,9 @@ Public Class ExamTakingPagesTests
         Assert.Equal(HttpStatusCode.OK, student.GetAsync(msgUrl).Result.StatusCode)
         Assert.Equal(8D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
         Dim again = Site.LoggedOn(st, "pw")
+        Dim twice = again.PostAsync(A & "distributePaper.aspx?op=sm&" & qs, New StringContent("<answers />", Text.Encoding.UTF8, "text/xml")).Result
+        Assert.Equal(G.handPaperOk, WebUtility.UrlDecode(twice.ReasonPhrase))
+        Assert.DoesNotContain("top.location", Site.Html(twice))
         Assert.Contains(G.examState0, again.GetStringAsync("exam/myscore.aspx").Result)
         Assert.Equal(answer, again.GetStringAsync("exam/getPublicKey.aspx?ei=" & st & "&ek=" & e).Result)
     End Sub
@@ -79,8 +89,15 @@ Public Class ExamTakingPagesTests
         Site.LoggedOn(st, "pw").PostAsync(A & "distributePaper.aspx?op=sm&ei=" & e & "&ui=" & st, New StringContent("<answers><test id=""7"">北京</test></answers>", Text.Encoding.UTF8, "text/xml")).Wait()
         Dim marker = Site.LoggedOn(checker, "pw"), page = marker.GetStringAsync("secure/exam/overArtificial/checkpaper.aspx?id=" & e).Result
         Assert.Contains("<td>" & st & "</td>", page)
+        ' 组里也有一道问答题时，tx=e 打开问答题
+        Site.Sql("INSERT INTO check_assign VALUES (@p0, 'e', '9', 1); INSERT INTO examinee_key_t4 (examId, examineeId, testId, keyType, answer, content, maxScore) VALUES (@p0, @p1, 9, 4, '因为', '所以', 6)", e, st)
+        Assert.Contains("<option selected=""selected"" value=""e"">", marker.GetStringAsync("secure/exam/overArtificial/checkpaper.aspx?id=" & e & "&tx=e").Result)
         Site.PostBack(marker, "secure/exam/overArtificial/checkpaper.aspx?id=" & e, page, Site.Fields("", "TB_check", st & "=1&3.5", "Button1", "保存分数"))
         Assert.Equal(3.5D, CDec(Site.Sql("SELECT score FROM examinee WHERE examId = @p0 AND userId = @p1", e, st)))
-        Assert.Matches("<td>" & st & "</td>.*<td>北京,南京</td>.*<td>北京</td>.*<td>3.50</td>", Regex.Replace(marker.GetStringAsync("secure/exam/overArtificial/check2.aspx?id=" & e & "&test=0").Result, "<span[^>]*>|</span>|\s", ""))
+        ' 我阅过的另一道题（8）的答案不在第 7 题的列表中
+        Site.Sql("INSERT INTO examinee_key_t2 (examId, examineeId, testId, keyType, answer, content, maxScore, checker, score) VALUES (@p0, @p1, 8, 2, '上海', '上海', 2, @p2, 1)", e, st, checker)
+        Dim mine = Regex.Replace(marker.GetStringAsync("secure/exam/overArtificial/check2.aspx?id=" & e & "&test=7").Result, "<span[^>]*>|</span>|\s", "")
+        Assert.Matches("<td>" & st & "</td>.*<td>北京,南京</td>.*<td>北京</td>.*<td>3.50</td>", mine)
+        Assert.DoesNotContain("上海", mine)
     End Sub
 End Class

@@ -51,9 +51,13 @@
         </ContentTemplate>
     </asp:UpdatePanel>
     <asp:UpdateProgress ID="UpdateProgress1" runat="server" AssociatedUpdatePanelID="UpdatePanel1"><ProgressTemplate>正在处理……</ProgressTemplate></asp:UpdateProgress>
-    <p><a href="check2.aspx?id=" id="mine">我阅过的填空题</a></p>
+    <p><a href="check2.aspx" id="mine">我阅过的填空题</a></p>
     <script type="text/javascript">
-        document.getElementById('mine').href = 'check2.aspx' + location.search.replace(/&.*$/, '') + '&test=0';
+        // 本题（表中标准答案一行的试题）中我阅过的答案。
+        document.getElementById('mine').onclick = function () {
+            var g = document.getElementById('GridView1'), t = g && g.rows.length > 1 && g.rows[1].cells.length > 2 ? g.rows[1].cells[2].textContent : '0';
+            this.href = 'check2.aspx' + location.search.replace(/&.*$/, '') + '&test=' + encodeURIComponent(t);
+        };
     </script>
     </form>
 </body>
