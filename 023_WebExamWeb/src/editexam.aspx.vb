@@ -95,7 +95,12 @@ Partial Public Class editexam
             Exit Sub
         End Try
         Dim timelen As Integer
-        timelen = CType(TextBoxkssj.Text, Integer)
+        Try
+            timelen = CType(TextBoxkssj.Text, Integer)
+        Catch ex1 As InvalidCastException
+            WebMsg1.displayMsg(Resources.globalization.errortimelen, WebControls.WebMsg.iconType.error, Nothing, WebControls.WebMsg.buttonType.cancel)
+            Exit Sub
+        End Try
         ' The duration is in minutes and must be at least one.
         If timelen <= 0 Then
             WebMsg1.displayMsg(Resources.globalization.errortimelen, WebControls.WebMsg.iconType.error, Nothing, WebControls.WebMsg.buttonType.cancel)

@@ -43,10 +43,13 @@ Partial Class grade
             If grade = "" Or grade Is Nothing Then
                 Exit For
             End If
-            ' The minimum goes through Short before widening to Decimal. Fractions are rounded, so
-            ' "59.5" becomes 60, and non-numeric text or values outside -32768..32767 throw.
-            Dim minValue As Decimal = CShort(Request.Form("min" + CStr(i)))
-            ' Dictionary.Add throws if the same grade name is posted twice.
+            ' The minimum is read as a Decimal, so "59.5" stays 59.5. An empty or non-numeric
+            ' minimum, or a grade name posted twice, ends the save with a data error message.
+            Dim minValue As Decimal
+            If gradeValueList.ContainsKey(grade) OrElse Not Decimal.TryParse(Request.Form("min" + CStr(i)), minValue) Then
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "a", "alert('" & GetGlobalResourceObject("globalization", "dataerror") & "')", True)
+                Return
+            End If
             gradeValueList.Add(grade, minValue)
         Next
         Dim es As ExamSystem = ExamSystem.getExamSystem(id)

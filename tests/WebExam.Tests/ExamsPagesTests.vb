@@ -38,6 +38,7 @@ Public Class ExamsPagesTests
         Assert.Equal("10.0.0.9", Site.Sql("SELECT ip2 FROM examinee WHERE examId = @p0 AND userId = @p1", e, st))
         Site.PostBack(teacher, P & "kslist.aspx?id=" & e, list, Site.Fields("", "select", st, M & "btndel.x", "1", M & "btndel.y", "1"))
         Assert.Equal(0L, Site.Sql("SELECT COUNT(*) FROM examinee WHERE examId = @p0", e))
+        Assert.Contains(G.errortimelen, Site.Html(Site.PostForm(teacher, P & "editexam.aspx?ei=" & e, Site.Fields("", "TextBoxkssj", "abc", "webEnter", "on", "Button1", "保存"))))
         Assert.Contains("saveSuccess()", Site.Html(Site.PostForm(teacher, P & "editexam.aspx?ei=" & e, Site.Fields("", "TextBoxkssj", "90", "webEnter", "on", "Button1", "保存"))))
         Dim info = teacher.GetStringAsync("secure/exam/examInfo.aspx?ei=" & e).Result
         Assert.Contains("value=""90""", info)
@@ -50,8 +51,10 @@ Public Class ExamsPagesTests
         Site.Sql("INSERT INTO examinee (examId, userId, score) VALUES (@p0, @p1, 75)", old, st)
         Dim ended = teacher.GetStringAsync(P & "endexam.aspx").Result
         Assert.Contains("apyj('" & old & "')", Net.WebUtility.HtmlDecode(ended))
-        Site.PostForm(teacher, P & "grade.aspx?id=" & old, Site.Fields("", "grade1", "及格", "min1", "60", M & "Butn_save", "保存"))
-        Assert.Contains("<grade name=""及格"" min=""60"" />", teacher.GetStringAsync(P & "gradexml.aspx?id=" & old).Result)
+        Site.PostForm(teacher, P & "grade.aspx?id=" & old, Site.Fields("", "grade1", "及格", "min1", "60", "grade2", "良好", "min2", "79.5", M & "Butn_save", "保存"))
+        Dim grades = teacher.GetStringAsync(P & "gradexml.aspx?id=" & old).Result
+        Assert.Contains("<grade name=""及格"" min=""60"" />", grades)
+        Assert.Contains("<grade name=""良好"" min=""79.5"" />", grades)
         Dim e = Schedule(teacher, paperId, "en" & SubjectsPagesTests.run, "2026-01-01", "2099-12-31")
         Dim filtered = Site.Html(Site.PostForm(teacher, P & "examinee_filter.aspx?toexam=" & e, Site.Fields("", "RadioName", old, "operator", "1", "point", "60", "Button_ok", "加入")))
         Assert.Contains("self.close()", filtered)

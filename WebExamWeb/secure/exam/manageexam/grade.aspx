@@ -4,14 +4,14 @@
         // 填入已有的等级（gradexml.aspx）。
         $(function () {
             $.get('gradexml.aspx' + location.search.replace(/&.*$/, ''), null, null, 'xml').done(function (x) {
-                $(x).find('grade').each(function (i) { $('[name=grade' + (i + 1) + ']').val($(this).attr('name')); $('[name=min' + (i + 1) + ']').val(parseInt($(this).attr('min'), 10)); });
+                $(x).find('grade').each(function (i) { $('[name=grade' + (i + 1) + ']').val($(this).attr('name')); $('[name=min' + (i + 1) + ']').val($(this).attr('min')); });
             });
         });
     </script>
 </asp:Content>
 <asp:Content ContentPlaceHolderID="mainCopy" runat="server">
     <h2>考试 <asp:Label ID="L_name" runat="server" /> 的成绩等级</h2>
-    <p>从上到下填写等级与该等级的最低分（整数）；遇到空的等级名为止。</p>
+    <p>从上到下填写等级与该等级的最低分；遇到空的等级名为止。</p>
     <table>
         <tr><th>等级</th><th>最低分</th></tr>
         <tr><td><input name="grade1" /></td><td><input name="min1" /></td></tr>
