@@ -39,14 +39,15 @@ Public Class ExamEndDatePage
         Dim currentDataReader As MySqlDataReader
 
         SqlContenet.Open()
+        Try
+            currentDataReader = currentSqlCommand.ExecuteReader()
 
-        currentDataReader = currentSqlCommand.ExecuteReader()
-
-        DataGrid2.DataSource = currentDataReader
-        DataGrid2.DataBind()
-        currentDataReader.Close()
-
-        SqlContenet.Close()
+            DataGrid2.DataSource = currentDataReader
+            DataGrid2.DataBind()
+            currentDataReader.Close()
+        Finally
+            SqlContenet.Close()
+        End Try
 
     End Sub
     ''' <summary>

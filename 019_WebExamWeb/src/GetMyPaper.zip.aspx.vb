@@ -40,9 +40,15 @@ Public Class downmypaper
             ' itself. It gets a random name and is moved into place only when complete.
             Dim zippedFileName As String = Path.Combine(WebExam.Common.Configuration.myTempPath(username), Path.GetRandomFileName & ".zip")
             Dim fz As New FastZip()
-            ' True includes subfolders recursively.
-            fz.CreateZip(zippedFileName, sourceDir, True, Nothing)
-            File.Move(zippedFileName, obj)
+            Try
+                ' True includes subfolders recursively.
+                fz.CreateZip(zippedFileName, sourceDir, True, Nothing)
+                File.Move(zippedFileName, obj)
+            Catch ex As IOException When File.Exists(obj)
+                ' A request at the same time moved its archive into place first; that one is sent.
+            Finally
+                File.Delete(zippedFileName)
+            End Try
         End If
 
         Dim fi As New FileInfo(obj)

@@ -27,7 +27,7 @@ Partial Class examuserlist
         lGroup = strGroup
 
         If Not (strExamid = "") Then
-            ExamineeList = ExamSystem.getExamSystem(strExamid).ExamineeList
+            ExamineeList = ExamSystem.getExamSystem(strExamid)?.ExamineeList
             If Not ExamineeList Is Nothing Then
                 msg = Nothing
                 If lGroup > -1 AndAlso Not ExamineeList.addExamineesBySubDepart(getUserId, lGroup, msg) Then
@@ -73,7 +73,7 @@ Partial Class examuserlist
         If sExamid <> "" And sGroupIDs <> "" Then
             sMsg = ""
 
-            ListExaminee = ExamSystem.getExamSystem(sExamid).ExamineeList
+            ListExaminee = ExamSystem.getExamSystem(sExamid)?.ExamineeList
 
             If ListExaminee Is Nothing Then
                 sMsg = "keywordnotexexist"
@@ -273,7 +273,7 @@ Partial Class examuserlist
 
         Dim examId As String = Request.QueryString("id")
         Dim examList As ExamineeListSystem
-        examList = ExamSystem.getExamSystem(examId).ExamineeList
+        examList = ExamSystem.getExamSystem(examId)?.ExamineeList
         If examList Is Nothing Then
             Exit Sub
         End If
