@@ -69,6 +69,10 @@ Namespace KeyPaperSystem
             End Get
         End Property
         Public Sub setEndNodeScore(ByVal score As Decimal)
+            ' A key with no sub-keys is itself the end node.
+            If Me.p_XmlNode.SelectNodes(p_node_key).Count = 0 Then
+                CType(Me.p_XmlNode, XmlElement).SetAttribute(p_node_key_score, score)
+            End If
             setScore(Me.p_XmlNode, score)
         End Sub
         ''' <summary>

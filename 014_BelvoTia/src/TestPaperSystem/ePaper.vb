@@ -227,7 +227,9 @@ Namespace TestPaperSystem
                     End Try
 
                     If result Then
-                        xslTrans.Transform(Me.pFullName, IO.Path.Combine(testPaperDir, "testpaper.htm"))
+                        Using htm As New IO.FileStream(IO.Path.Combine(testPaperDir, "testpaper.htm"), IO.FileMode.Create)
+                            xslTrans.Transform(p_xmlDocument, Nothing, htm)
+                        End Using
                         exMsg = Nothing
                         Return True
                     Else
