@@ -1,6 +1,7 @@
 Imports System.IO
 Imports BelvoTia.TestPaperSystem
 Imports BelvoTia.KeyPaperSystem
+Imports BelvoTia.NotePaperSystem
 Imports DocumentFormat.OpenXml.Packaging
 Imports W = DocumentFormat.OpenXml.Wordprocessing
 
@@ -56,6 +57,7 @@ Public Class BelvoTiaTests
         read.getText.text = "短文"
         addKey(JudgeTest.creatNew(read.themes.appendTheme(TestClassEnum.judgeTest, "阅读判断"), 1), "0")
         Dim vr = VRFlowTest.creatNew(tp.themes.appendTheme(TestClassEnum.VRFlow, "流程题"), 4)
+        Assert.Equal(0, vr.stepCount)
         vr.stepCount = 3
         ids(TestClassEnum.VRFlow) = vr.testId
         ids(TestClassEnum.upload) = UploadTest.creatNew(tp.themes.appendTheme(TestClassEnum.upload, "上交题"), 5).testId
@@ -153,5 +155,69 @@ Public Class BelvoTiaTests
         Assert.Equal("x,y", std(1))
         Assert.Equal("x,y", std(2))
         Assert.Equal(Key.scoreModeEnum.all, g.scoreMode)
+    End Sub
+
+    ''' <summary>题库的题只有一个选项时：选择题仍留两个选项，多出的那个为空。</summary>
+    <Fact>
+    Public Sub FewerChoicesThanTwoLeaveTheSecondEmpty()
+        Dim choices = TestSingle.creatNew(TestPaper.creatNew(file).themes.appendTheme(TestClassEnum.singleTest, "单选题"), 2).choices
+        choices.choices = {"1", "2", "3"}
+        choices.choices = {"唯一"}
+        Assert.Equal({"唯一", ""}, choices.choices)
+    End Sub
+
+    ''' <summary>只给文件名（如默认的答案文件名）时存在当前目录；文件夹建不成时抛出，不装作已存好。</summary>
+    <Fact>
+    Public Sub SaveToABareFileNameOrToAFolderThatCannotBeMade()
+        Dim name = "belvotia-" & Guid.NewGuid().ToString("N")
+        Try
+            Dim tp = TestPaper.creatNew(name & ".xml")
+            tp.getKeys.appendKey(True, 1).id = "1"
+            tp.getNotes.appendNote("1", "批注")
+            Assert.True(tp.save(Nothing))
+            Assert.Equal("1", KeyPaper.getInstanc(name & ".k.xml").keys.getKeyById("1").id)
+            Assert.True(System.IO.File.Exists(name & ".n.xml"))
+        Finally
+            For Each ext In {".xml", ".k.xml", ".n.xml"}
+                System.IO.File.Delete(name & ext)
+            Next
+        End Try
+        Directory.CreateDirectory(dir)
+        System.IO.File.WriteAllText(Path.Combine(dir, "block"), "")
+        Assert.ThrowsAny(Of IOException)(Sub() KeyPaper.creatNew(Path.Combine(dir, "block", KeyPaper.defaultKeyFileName)).save())
+        Assert.ThrowsAny(Of IOException)(Sub() NotePaper.creatNew(Path.Combine(dir, "block", NotePaper.defaultNoteFileName)).save())
+    End Sub
+
+    ''' <summary>
+    ''' savepaper 的 processRichText：富文本中的文件拷进试卷旁的 other 并改指那里，成对的元素每个都处理；
+    ''' 网址与找不到的文件不改。
+    ''' </summary>
+    <Fact>
+    Public Sub RichTextTakesEachFoundFileAndKeepsOtherLinks()
+        Directory.CreateDirectory(dir)
+        System.IO.File.WriteAllText(Path.Combine(dir, "a.swf"), "a")
+        System.IO.File.WriteAllText(Path.Combine(dir, "b.swf"), "b")
+        Dim rich = String.Format("<embed src=""{0}/a.swf""></embed><embed src=""{0}/b.swf""></embed><img src=""lost/x.png"" />", dir)
+        Dim expected = "<embed src=""other/a.swf""></embed><embed src=""other/b.swf""></embed><img src=""lost/x.png"" />"
+        ' 标准试卷：试卷的文字与流程题的 object
+        Dim tp = TestPaper.creatNew(Path.Combine(dir, "tp", "testpaper.xml"))
+        Dim t = tp.getText()
+        t.isPlainText = False
+        t.text = rich
+        Dim vr = VRFlowTest.creatNew(tp.themes.appendTheme(TestClassEnum.VRFlow, "流程题"), 4)
+        vr.objectFile = "http://www.example.com/c.swf"
+        tp.processRichText()
+        tp = TestPaper.getInstanc(tp.fileName)
+        Assert.Equal(expected, tp.getText.text)
+        Assert.Equal("http://www.example.com/c.swf", tp.getTestById(vr.testId).convertToVRFlowTest.objectFile)
+        Assert.Equal("b", System.IO.File.ReadAllText(Path.Combine(dir, "tp", "other", "b.swf")))
+        ' 整页试卷
+        Dim wp = WholePaper.creatNew(Path.Combine(dir, "wp", "testpaper.xml"))
+        Dim node As Xml.XmlElement = wp.getXMLDoc.SelectSingleNode("//text")
+        node.SetAttribute("plain", "0")
+        node.InnerText = rich
+        wp.processRichText()
+        Assert.Equal(expected, WholePaper.getInstanc(wp.fileName).getXMLDoc.SelectSingleNode("//text").InnerText)
+        Assert.Equal("b", System.IO.File.ReadAllText(Path.Combine(dir, "wp", "other", "b.swf")))
     End Sub
 End Class

@@ -59,26 +59,26 @@ Namespace KeyPaperSystem
             save(pFullName)
         End Sub
         Friend Sub save(ByVal filePath As String)
-            ' An empty path does nothing. If the folder cannot be created, the method returns
-            ' without writing.
+            ' An empty path does nothing. A bare file name is written in the current directory. If
+            ' the folder cannot be created, the exception reaches the caller like any other failure
+            ' to write.
             If Len(filePath) > 0 Then
                 Dim writer As XmlTextWriter
                 Dim folder As String = System.IO.Path.GetDirectoryName(filePath)
-                Try
-                    If Not IO.Directory.Exists(folder) Then
-                        IO.Directory.CreateDirectory(folder)
-                    End If
-                Catch ex As Exception
-                    Return '不明原因无法创建文件夹
-                End Try
+                If Len(folder) > 0 AndAlso Not IO.Directory.Exists(folder) Then
+                    IO.Directory.CreateDirectory(folder)
+                End If
                 ' FileMode.Create truncates an existing file before the content is written.
                 Dim fs As New System.IO.FileStream(filePath, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.None)
                 Dim sw As System.IO.TextWriter = New System.IO.StreamWriter(fs, System.Text.Encoding.UTF8)
                 Dim tw = System.IO.TextWriter.Synchronized(sw)
                 writer = New XmlTextWriter(tw)
-                p_xmlDocument.WriteContentTo(writer)
-                writer.Flush()
-                writer.Close()
+                Try
+                    p_xmlDocument.WriteContentTo(writer)
+                    writer.Flush()
+                Finally
+                    writer.Close()
+                End Try
                 ' Only updated after a successful write, so later save() calls go to this path.
                 pFullName = filePath
             End If

@@ -77,13 +77,9 @@ Namespace NotePaperSystem
             If Len(filePath) > 0 Then
                 Dim xtw As XmlTextWriter
                 Dim directory As String = IO.Path.GetDirectoryName(filePath)
-                Try
-                    If Not (IO.Directory.Exists(directory)) Then
-                        IO.Directory.CreateDirectory(directory)
-                    End If
-                Catch ex As Exception
-                    Return
-                End Try
+                If Len(directory) > 0 AndAlso Not (IO.Directory.Exists(directory)) Then
+                    IO.Directory.CreateDirectory(directory)
+                End If
 
                 Dim sw As New IO.FileStream(filePath, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
                 Dim sw1 As New IO.StreamWriter(sw, System.Text.Encoding.UTF8)
@@ -91,10 +87,13 @@ Namespace NotePaperSystem
 
                 xtw = New XmlTextWriter(tw)
 
-                p_xmlDocument.WriteContentTo(xtw)
+                Try
+                    p_xmlDocument.WriteContentTo(xtw)
 
-                xtw.Flush()
-                xtw.Close()
+                    xtw.Flush()
+                Finally
+                    xtw.Close()
+                End Try
 
                 Me.pFullName = filePath
             End If

@@ -40,7 +40,7 @@ Namespace TestPaperSystem
                 Me.count = value.Length
 
                 For i As Integer = 0 To Me.count - 1
-                    Me.choiceOf(i) = value(i)
+                    Me.choiceOf(i) = If(i < value.Length, value(i), "")
                 Next
             End Set
         End Property

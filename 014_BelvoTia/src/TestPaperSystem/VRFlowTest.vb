@@ -17,9 +17,13 @@ Public Class VRFlowTest
     ''' <remarks>使框的个数</remarks>
     Public Property stepCount() As Integer
         Get
-            ' There is no default here. The node is created without stepCount, so reading before
-            ' the first set fails the Integer conversion.
-            Return CType(pObjectNode, XmlElement).GetAttribute(pNodeName_Count)
+            ' The node is created without stepCount, so before the first set it reads as 0.
+            Dim element As XmlElement = CType(pObjectNode, XmlElement)
+            If element.HasAttribute(pNodeName_Count) Then
+                Return element.GetAttribute(pNodeName_Count)
+            Else
+                Return 0
+            End If
         End Get
         Set(ByVal value As Integer)
             CType(pObjectNode, XmlElement).SetAttribute(pNodeName_Count, value)

@@ -14,18 +14,13 @@ Public Class WholePaper
     End Function
     Public Shared Function creatNew(ByVal filename As String) As WholePaper
         Dim dir As String = System.IO.Path.GetDirectoryName(filename)
-        Try
-            If Not System.IO.Directory.Exists(dir) Then System.IO.Directory.CreateDirectory(dir)
+        If Len(dir) > 0 AndAlso Not System.IO.Directory.Exists(dir) Then System.IO.Directory.CreateDirectory(dir)
 
-            Dim doc As System.Xml.XmlDocument = New System.Xml.XmlDocument()
-            doc.LoadXml(String.Format("<?xml version=""1.0"" encoding=""utf-8"" ?><?xml-stylesheet href=""/paperStyle/whole_1.0/standard/test/paper.xslt"" type=""text/xsl""?><{1}><{0}>2.0</{0}><poweredBy url=""http://www.paper-service.example""></poweredBy><{3}>{5}</{3}><{4}>author</{4}><{8} left=""300"" top=""100"">0</{8}><{2}><{6}>{7}</{6}></{2}></{1}>", p_name_ver, p_name_paper, p_name_main, p_name_title, p_name_author, My.Resources.paperTitle, "text", My.Resources.editPaperInHere, p_name_fullScore))
-            doc.Save(filename)
+        Dim doc As System.Xml.XmlDocument = New System.Xml.XmlDocument()
+        doc.LoadXml(String.Format("<?xml version=""1.0"" encoding=""utf-8"" ?><?xml-stylesheet href=""/paperStyle/whole_1.0/standard/test/paper.xslt"" type=""text/xsl""?><{1}><{0}>2.0</{0}><poweredBy url=""http://www.paper-service.example""></poweredBy><{3}>{5}</{3}><{4}>author</{4}><{8} left=""300"" top=""100"">0</{8}><{2}><{6}>{7}</{6}></{2}></{1}>", p_name_ver, p_name_paper, p_name_main, p_name_title, p_name_author, My.Resources.paperTitle, "text", My.Resources.editPaperInHere, p_name_fullScore))
+        doc.Save(filename)
 
-            Return New WholePaper(filename)
-        Catch ex As Exception
-
-        End Try
-        Return Nothing
+        Return New WholePaper(filename)
     End Function
     Private Sub New(ByVal filename As String)
         MyBase.New(filename)
@@ -101,7 +96,7 @@ Public Class WholePaper
         Dim pos As Integer = 0
         Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder()
         'http://www.regexlib.com/REDetails.aspx?regexp_id=591&
-        Dim regexStr As String = "(?i)(?<=<\s*{0}\s{1,}([^\s]{1,}\s{1,})*{1}=[""'](?<path>[,|\-|\s|\w|.|\\|/|:]+)['""](\s{1,}[^<>]{1,})*?\s*>)[\s\S]*<\s*\/{0}\s*>|(?<=<\s*{0}\s{1,}([^\s]{1,}\s{1,})*{1}=['""](?<path>[,|\-|\s|\w|.|\\|/|:]+)['""](\s{1,}[^<>]{1,})*?\s*/\s*>)"
+        Dim regexStr As String = "(?i)(?<=<\s*{0}\s{1,}([^\s]{1,}\s{1,})*{1}=[""'](?<path>[,|\-|\s|\w|.|\\|/|:]+)['""](\s{1,}[^<>]{1,})*?\s*>)[\s\S]*?<\s*\/{0}\s*>|(?<=<\s*{0}\s{1,}([^\s]{1,}\s{1,})*{1}=['""](?<path>[,|\-|\s|\w|.|\\|/|:]+)['""](\s{1,}[^<>]{1,})*?\s*/\s*>)"
         regexStr = regexStr.Replace("{0}", tagName)
         regexStr = regexStr.Replace("{1}", tagAttr)
         Dim mch As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(content, regexStr)
@@ -134,7 +129,7 @@ Public Class WholePaper
             End If
 
             sb.Append(content.Substring(pos, gr.Index - pos))
-            If imgFi IsNot Nothing Then
+            If imgFi IsNot Nothing AndAlso imgFi.Exists Then
                 sb.Append(System.IO.Path.Combine(imgFolderName, imgFi.Name))
             Else
                 sb.Append(gr.Value)
@@ -155,7 +150,7 @@ Public Class WholePaper
         If Len(filePath) > 0 Then
             Dim dir As String = System.IO.Path.GetDirectoryName(filePath)
 
-            If Not System.IO.Directory.Exists(dir) Then
+            If Len(dir) > 0 AndAlso Not System.IO.Directory.Exists(dir) Then
                 Try
                     System.IO.Directory.CreateDirectory(dir)
                 Catch ex As Exception
@@ -168,9 +163,12 @@ Public Class WholePaper
                 Dim sw As System.IO.TextWriter = System.IO.TextWriter.Synchronized(New System.IO.StreamWriter(fs, System.Text.Encoding.UTF8))
                 Dim writer As System.Xml.XmlTextWriter = New System.Xml.XmlTextWriter(sw)
 
-                p_xmlDocument.WriteContentTo(writer)
-                writer.Flush()
-                writer.Close()
+                Try
+                    p_xmlDocument.WriteContentTo(writer)
+                    writer.Flush()
+                Finally
+                    writer.Close()
+                End Try
 
             Catch ex As Exception
                 exMsg = ex.Message

@@ -428,23 +428,18 @@ Namespace TestPaperSystem
             End If
         End Function
         Public Shared Overloads Function creatNew(ByVal filename As String) As TestPaper
-            ' A bare file name gives an empty directory name, and creating it throws. Any failure,
-            ' including that one, returns Nothing without a reason. An existing file is
-            ' overwritten.
+            ' A bare file name is created in the current directory. A failure to create the folder
+            ' or the file reaches the caller with its reason. An existing file is overwritten.
             Dim dirname As String = IO.Path.GetDirectoryName(filename)
-            Try
-                If Not IO.Directory.Exists(dirname) Then
-                    IO.Directory.CreateDirectory(dirname)
-                End If
+            If Len(dirname) > 0 AndAlso Not IO.Directory.Exists(dirname) Then
+                IO.Directory.CreateDirectory(dirname)
+            End If
 
-                Dim doc As New XmlDocument
-                doc.LoadXml(String.Format("<?xml version=""1.0"" encoding=""utf-8"" ?><?xml-stylesheet href=""/paperStyle/3.1/standard/test/paper.xslt"" type=""text/xsl""?><{1}><{0}>3.2</{0}><poweredBy url=""http://www.paperpublisher.example""></poweredBy><{3}>{5}</{3}><{4}>author</{4}><{6}>0</{6}><{2}></{2}></{1}>",
-                                            p_name_ver, p_name_paper, p_name_main, p_name_title, p_name_author, My.Resources.paperTitle, p_name_fullScore))
-                doc.Save(filename)
-                Return New TestPaper(filename)
-            Catch ex As Exception
-                Return Nothing
-            End Try
+            Dim doc As New XmlDocument
+            doc.LoadXml(String.Format("<?xml version=""1.0"" encoding=""utf-8"" ?><?xml-stylesheet href=""/paperStyle/3.1/standard/test/paper.xslt"" type=""text/xsl""?><{1}><{0}>3.2</{0}><poweredBy url=""http://www.paperpublisher.example""></poweredBy><{3}>{5}</{3}><{4}>author</{4}><{6}>0</{6}><{2}></{2}></{1}>",
+                                        p_name_ver, p_name_paper, p_name_main, p_name_title, p_name_author, My.Resources.paperTitle, p_name_fullScore))
+            doc.Save(filename)
+            Return New TestPaper(filename)
         End Function
         Public Sub appendKeys(ByVal keysXml As KeyPaper)
             p_xmlDocument.AppendChild(keysXml.outXmlNode)
@@ -493,8 +488,8 @@ Namespace TestPaperSystem
                     ' source with that name is the one kept.
                     srcFile.CopyTo(destFilename, True)
                     srcFile = Nothing
+                    ionode.SetAttribute("src", IO.Path.Combine(attachDirName, IO.Path.GetFileName(srcPath)))
                 End If
-                ionode.SetAttribute("src", IO.Path.Combine(attachDirName, IO.Path.GetFileName(srcPath)))
             Next
 
             ' This writes the rewritten paths to disk, along with any loaded key and note files.
@@ -534,12 +529,12 @@ Namespace TestPaperSystem
         Private Function getFormatRichText(ByVal content As String, ByVal tagName As String, ByVal tagAttr As String) As String
             Dim pos As Integer = 0
             Dim sb As New StringBuilder
-            ' The first alternative matches a paired tag, "<tag ... attr='path' ...>" through
-            ' "</tag>", and the second matches a self-closing "<tag ... attr='path' ... />". The
-            ' opening tag sits inside a lookbehind, so only the "path" group's Index and Length
+            ' The first alternative matches a paired tag, "<tag ... attr='path' ...>" through the
+            ' nearest "</tag>", and the second matches a self-closing "<tag ... attr='path' ... />".
+            ' The opening tag sits inside a lookbehind, so only the "path" group's Index and Length
             ' locate the attribute value. The match is case-insensitive, and the value may hold
             ' word characters, spaces, commas, dots, hyphens, colons and both kinds of slash.
-            Const pattern As String = "(?i)(?<=<\s*{0}\s{1,}([^\s]{1,}\s{1,})*{1}=[""'](?<path>[,|\-|\s|\w|.|\\|/|:]+)['""](\s{1,}[^<>]{1,})*?\s*>)[\s\S]*<\s*\/{0}\s*>|" &
+            Const pattern As String = "(?i)(?<=<\s*{0}\s{1,}([^\s]{1,}\s{1,})*{1}=[""'](?<path>[,|\-|\s|\w|.|\\|/|:]+)['""](\s{1,}[^<>]{1,})*?\s*>)[\s\S]*?<\s*\/{0}\s*>|" &
             "(?<=<\s*{0}\s{1,}([^\s]{1,}\s{1,})*{1}=['""](?<path>[,|\-|\s|\w|.|\\|/|:]+)['""](\s{1,}[^<>]{1,})*?\s*/\s*>)"
 
             ' The pattern is filled in with Replace rather than String.Format because it contains
@@ -578,9 +573,9 @@ Namespace TestPaperSystem
                     Dim destFilename = IO.Path.Combine(attachDir, srcFile.Name)
                     srcFile.CopyTo(destFilename, True)
                 End If
-                ' The path is rewritten whenever a FileInfo could be built, even if the file does
-                ' not exist. Only a path that FileInfo rejected is kept as it was.
-                If srcFile IsNot Nothing Then
+                ' The path is rewritten only when the file was found and copied. Any other path,
+                ' such as a web address or a missing file, is kept as it was.
+                If srcFile IsNot Nothing AndAlso srcFile.Exists Then
                     ' The text between the previous path and this one is copied first, then the
                     ' replacement path. For content "<img src="C:\p\a.png"/>", the path group has
                     ' Index 10 and Length 10, so the output is "<img src="" + "other\a.png" +
@@ -609,7 +604,7 @@ Namespace TestPaperSystem
             calFullScore()
             If Len(filePath) > 0 Then
                 Dim dirName As String = System.IO.Path.GetDirectoryName(filePath)
-                If Not System.IO.Directory.Exists(dirName) Then
+                If Len(dirName) > 0 AndAlso Not System.IO.Directory.Exists(dirName) Then
                     Try
                         System.IO.Directory.CreateDirectory(dirName)
                     Catch ex As Exception
@@ -621,10 +616,13 @@ Namespace TestPaperSystem
                     ' FileMode.Create truncates an existing file, and FileShare.None blocks other
                     ' readers until Close.
                     Dim writer As New XmlTextWriter(IO.TextWriter.Synchronized(New IO.StreamWriter(New IO.FileStream(filePath, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None), System.Text.Encoding.UTF8)))
-                    p_xmlDocument.WriteContentTo(writer)
+                    Try
+                        p_xmlDocument.WriteContentTo(writer)
 
-                    writer.Flush()
-                    writer.Close()
+                        writer.Flush()
+                    Finally
+                        writer.Close()
+                    End Try
                 Catch ex As Exception
                     exMsg = ex.Message
                     Return False
