@@ -75,7 +75,12 @@ Public Class ExamSchedulePage
             End Try
 
 
-            timelen = CType(TextBoxkssj.Text, Integer)
+            Try
+                timelen = CType(TextBoxkssj.Text, Integer)
+            Catch ex As InvalidCastException
+                Response.Redirect("~/msg.htm?jm=timelengtherror", True)
+                Return
+            End Try
 
             If timelen <= 0 Then
                 Response.Redirect("~/msg.htm?jm=timelengtherror", True)

@@ -31,7 +31,9 @@ Public Class ExamsPagesTests
 
     <Fact>
     Public Sub TeacherCreatesAnExamEditsItAndManagesExaminees()
-        Dim teacher As HttpClient = Nothing, e = NewExam("ec", "2026-01-01", "2099-12-31", teacher), st = Student("es")
+        Dim teacher As HttpClient = Nothing, paperId As Long, e = NewExam("ec", "2026-01-01", "2099-12-31", teacher, paperId), st = Student("es")
+        Dim r = Site.PostForm(teacher, P & "newexam.aspx?paperid=" & paperId, Site.Fields(M, "TextBoxid", "ex" & SubjectsPagesTests.run, "TB_start", "2026-01-01", "TB_end", "2099-12-31", "TextBoxkssj", "abc", "Button1", "建立考试"))
+        Assert.EndsWith("msg.htm?jm=timelengtherror", r.Headers.Location.OriginalString)
         Dim list = Site.Html(Site.PostForm(teacher, P & "kslist.aspx?id=" & e, Site.Fields("", "addUsersBox", st, M & "btnaddUserFromDepart", "加入")))
         Assert.Contains("value=""" & st & """", list)
         Site.PostBack(teacher, P & "kslist.aspx?id=" & e, list, Site.Fields("", "ip1", "10.0.0.1", "ip2", "10.0.0.9", M & "BtnIp", "设置"))

@@ -155,11 +155,6 @@ Public Class UsersPagesTests
     End Sub
 
     <Fact>
-    Public Sub TheResetPageShowsTheLoginIdOfTheLinkAsText()
-        Assert.Contains(">x&lt;1</span>", Site.NewClient().GetStringAsync("secure/restNewPwd.aspx?loginId=x%3C1&checkcode=c").Result)
-    End Sub
-
-    <Fact>
     Public Sub ManagerSetsTheExpiryOfTheListedUsers()
         Dim d = Depart("有效期"), u = User("exp", d)
         Dim client = Site.LoggedOn("system", "system"), url = "department/manage/userLIst.aspx?id=" & d
@@ -195,5 +190,6 @@ Public Class UsersPagesTests
         Site.Sql("UPDATE users SET email = 'a<b@example.org' WHERE userId = @p0", u)
         Assert.Contains(">a&lt;b@example.org<", admin.GetStringAsync("department/userinfo.aspx?userid=" & u).Result)
         Assert.Contains("a&lt;" & run & G.userIsNotExsits, admin.GetStringAsync("secure/edituserinfo.aspx?userid=" & Uri.EscapeDataString("a<" & run)).Result)
+        Assert.Contains(">x&lt;1</span>", Site.NewClient().GetStringAsync("secure/restNewPwd.aspx?loginId=x%3C1&checkcode=c").Result)
     End Sub
 End Class
