@@ -19,7 +19,7 @@ Public Class downmypaper
         End If
         Dim ticket As System.Web.Security.FormsAuthenticationTicket = Nothing
         ticket = System.Web.Security.FormsAuthentication.Decrypt(token)
-        If ticket.Expired = True Then
+        If ticket Is Nothing OrElse ticket.Expired = True Then
             Throw New HttpException(401, "Unauthorized!")
         End If
         Dim username As String = ticket.Name
