@@ -44,7 +44,7 @@ Public Class LogonTests
         Site.Sql("REPLACE INTO users (userId, password) VALUES ('student1', 'pw')")
         ' 密码只从提交的表单中取，网址中的密码不能登录
         Assert.Null(Site.NewClient().GetAsync("secure/logon.aspx?userid=student1&pwd=pw").Result.Headers.Location)
-        Dim r = Site.NewClient().PostAsync("secure/logon.aspx?userid=student1", New FormUrlEncodedContent(New Dictionary(Of String, String) From {{"pwd", "pw"}})).Result
+        Dim r = Site.Logon(Site.NewClient(), "student1", "pw")
         Assert.Equal("/exam/enterexam.aspx", r.Headers.Location.OriginalString)
     End Sub
 

@@ -59,7 +59,7 @@ Public Class PapersPagesTests
     ''' <summary>教师 id 登录所得的票据（WebExamAuth），已为网址编码。</summary>
     Private Shared Function Ticket(ByVal id As String) As String
         Dim jar As New CookieContainer()
-        Site.NewClient(jar).PostAsync("secure/logon.aspx?userid=" & id & SubjectsPagesTests.run, New Http.FormUrlEncodedContent(New Dictionary(Of String, String) From {{"pwd", "pw"}})).Wait()
+        Site.Logon(Site.NewClient(jar), id & SubjectsPagesTests.run, "pw")
         Return Uri.EscapeDataString(jar.GetCookies(New Uri(Site.BaseUrl))("WebExamAuth").Value)
     End Function
 

@@ -19,11 +19,16 @@ Public Module Site
         Return New HttpClient(handler) With {.BaseAddress = New Uri(BaseUrl)}
     End Function
 
-    ''' <summary>以 userId 登录（向 logon.aspx?userid= 提交表单字段 pwd），返回带 Cookie 的客户端。</summary>
+    ''' <summary>用 client 登录：向 logon.aspx?userid= 提交表单字段 pwd，返回回应。</summary>
+    Public Function Logon(ByVal client As HttpClient, ByVal userId As String, ByVal password As String) As HttpResponseMessage
+        Return client.PostAsync("secure/logon.aspx?userid=" & Uri.EscapeDataString(userId), New FormUrlEncodedContent(New Dictionary(Of String, String) From {{"pwd", password}})).Result
+    End Function
+
+    ''' <summary>以 userId 登录（Logon），返回带 Cookie 的客户端。</summary>
     Public Function LoggedOn(ByVal userId As String, ByVal password As String) As HttpClient
         Dim jar As New CookieContainer()
         Dim client As HttpClient = NewClient(jar)
-        client.PostAsync("secure/logon.aspx?userid=" & Uri.EscapeDataString(userId), New FormUrlEncodedContent(New Dictionary(Of String, String) From {{"pwd", password}})).Wait()
+        Logon(client, userId, password)
         ' 学生的 user:roles 是“学生”：HttpClient 不在请求头中发送非 ASCII 字符，故编码后再发
         For Each c As Cookie In jar.GetCookies(New Uri(BaseUrl))
             If c.Value.Any(Function(ch) AscW(ch) > 127) Then c.Value = Uri.EscapeDataString(c.Value)

@@ -26,7 +26,7 @@ Public Class UsersPagesTests
 
     ''' <summary>以 id、password 登录后被送往的页面（学生 exam/，其余 secure/assignment.aspx）。</summary>
     Private Shared Function Landing(ByVal id As String, ByVal password As String) As String
-        Dim r = Site.NewClient().PostAsync("secure/logon.aspx?userid=" & id, New Http.FormUrlEncodedContent(New Dictionary(Of String, String) From {{"pwd", password}})).Result
+        Dim r = Site.Logon(Site.NewClient(), id, password)
         Return If(r.Headers.Location Is Nothing, Nothing, r.Headers.Location.OriginalString)
     End Function
 
