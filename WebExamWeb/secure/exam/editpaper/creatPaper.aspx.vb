@@ -4,9 +4,6 @@ Imports WebExam.BLL
 Partial Class exam_editpaper_creatPaper
    Inherits PageBase
 
-    Private subjectTable As DataTable
-
-    Private editer As String()
     Private Sub tj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tj.Click
         ' Failed validators, a blank title after Trim, or a missing or non-numeric "id" query
         ' value each end the click silently.
@@ -24,15 +21,15 @@ Partial Class exam_editpaper_creatPaper
         End Try
 
         If subid = -1 Then Return
-        Dim uu As WebExam.BLL.User.UserRoleSystem = WebExam.BLL.User.UserRoleSystem.getInstance(userId)
-        If uu Is Nothing Then Return
+        Dim userRole As WebExam.BLL.User.UserRoleSystem = WebExam.BLL.User.UserRoleSystem.getInstance(userId)
+        If userRole Is Nothing Then Return
         Me.L_exmsg.Visible = False
 
         Dim msg As String = Nothing
         ' Type 1 unless R_z is checked, in which case it is 2.
         Dim paperType As Integer = 1
         If Me.R_z.Checked Then paperType = 2
-        Dim p = PaperSystem.addPaper(uu, paperName, subid, paperType, msg)
+        Dim p = PaperSystem.addPaper(userRole, paperName, subid, paperType, msg)
         ' Nothing means failure, and msg holds the reason shown in L_exmsg.
         If p Is Nothing Then
             L_exmsg.Visible = True

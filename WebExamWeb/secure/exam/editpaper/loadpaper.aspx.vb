@@ -25,9 +25,7 @@ Partial Public Class secure_editpaper_loadpaper
                 ' instruction.
                 styleNode = doc.ChildNodes(1)
 
-                Dim nodeValue As String
-                nodeValue = styleNode.Value
-                styleNode.Value = nodeValue.Replace("/test/", "/edit/")
+                styleNode.Value = styleNode.Value.Replace("/test/", "/edit/")
                 ' 编辑页从题库添加试题、随机抽题时用试卷的科目
                 doc.DocumentElement.SetAttribute("subjectId", WebExam.BLL.PaperSystem.getInstance(CLng(paperid)).subjectId)
 

@@ -21,13 +21,13 @@ Partial Public Class paper_listb
         If Page.IsPostBack = False Then
             ' A non-numeric subjectid throws here.
             Dim subjectid As Int64 = CType(Request.QueryString("subjectid"), Int64)
-            Dim uc As WebExam.BLL.SubjectSystem
-            uc = WebExam.BLL.SubjectSystem.getInstance(subjectid)
+            Dim subject As WebExam.BLL.SubjectSystem
+            subject = WebExam.BLL.SubjectSystem.getInstance(subjectid)
             ' An unknown subject leaves the label, keyword list and paper list empty.
-            If uc Is Nothing Then
+            If subject Is Nothing Then
                 Exit Sub
             End If
-            Me.L_subjectName.Text = uc.fullName
+            Me.L_subjectName.Text = subject.fullName
             Dim reader As IDataReader
             reader = WebExam.DAL.TestKeyWordTable.getBySubject(subjectid)
             Dim li As ListItem

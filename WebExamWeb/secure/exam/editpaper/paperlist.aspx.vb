@@ -28,10 +28,10 @@ Partial Class secure_editpaper_paperlist
             Dim LocalPaperScriptPath = Configuration.myPaperScriptPath(Page.User.Identity.Name)
             ' The file is read from <user script path>\<id>\testpaper.xml, for example
             ' ...\42\testpaper.xml for paper 42.
-            Dim url = IO.Path.Combine(LocalPaperScriptPath, CType(id, String))
-            url = IO.Path.Combine(url, "testpaper.xml")
-            If IO.File.Exists(url) Then
-                Dim pp As TestPaper = TestPaper.getInstanc(url)
+            Dim paperFile = IO.Path.Combine(LocalPaperScriptPath, CType(id, String))
+            paperFile = IO.Path.Combine(paperFile, "testpaper.xml")
+            If IO.File.Exists(paperFile) Then
+                Dim pp As TestPaper = TestPaper.getInstanc(paperFile)
                 Dim stream As MemoryStream = pp.getWord2007Stream(Configuration.appRoot & "data\wordModel\Doc1.docx")
                 ' Headers and content are cleared first so the response carries only the .docx
                 ' bytes. The title is URL-encoded before it becomes the file name.

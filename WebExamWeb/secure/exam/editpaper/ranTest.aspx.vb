@@ -6,7 +6,7 @@ Public Class exam_editpaper_ranTest
     ''' Shows how many questions of type tx are available and labels the type; a tx outside the
     ''' listed cases leaves both labels unchanged but still sets Label1.
     ''' </summary>
-    Private Sub boundCound(ByVal subjectId As Int64, ByVal tx As TestClassEnum)
+    Private Sub boundCount(ByVal subjectId As Int64, ByVal tx As TestClassEnum)
         Select Case tx
             Case TestClassEnum.choice
                 ' A "-1" in DDL_d means any difficulty and an empty key point selection means any
@@ -108,11 +108,11 @@ Public Class exam_editpaper_ranTest
         End Select
         ' Label1 shows only when the subject exists and the current user may not use its store; a
         ' missing subject hides it.
-        Dim s1 = BLL.SubjectSystem.getInstance(subjectId)
-        If s1 Is Nothing Then
+        Dim subject = BLL.SubjectSystem.getInstance(subjectId)
+        If subject Is Nothing Then
             Label1.Visible = False
         Else
-            If s1.canUseStore(User.Identity.Name) Then
+            If subject.canUseStore(User.Identity.Name) Then
                 Label1.Visible = False
             Else
                 Label1.Visible = True
@@ -120,20 +120,20 @@ Public Class exam_editpaper_ranTest
         End If
     End Sub
     Private Sub boundKP(ByVal subjectId As Int64)
-        Dim s1 = WebExam.BLL.SubjectSystem.getInstance(subjectId)
+        Dim subject = WebExam.BLL.SubjectSystem.getInstance(subjectId)
         ' An unknown subject leaves the name label and key point list as they were.
-        If s1 Is Nothing Then
+        If subject Is Nothing Then
 
         Else
-            L_selectedSubjectName.Text = s1.fullName
+            L_selectedSubjectName.Text = subject.fullName
             ' Clearing first keeps repeated calls from duplicating key points.
             LB_keyPoint.Items.Clear()
             Dim rd As IDataReader = WebExam.DAL.TestKeyWordTable.getBySubject(subjectId)
             Do While rd.Read
                 ' Column 1 is the display text and column 0 the id, which becomes the item value
                 ' later read back with CLng.
-                Dim n_li As New ListItem(rd.GetString(1), rd.GetInt64(0))
-                LB_keyPoint.Items.Add(n_li)
+                Dim li As New ListItem(rd.GetString(1), rd.GetInt64(0))
+                LB_keyPoint.Items.Add(li)
             Loop
             If rd IsNot Nothing Then rd.Close()
         End If
@@ -145,15 +145,15 @@ Public Class exam_editpaper_ranTest
             Dim ssubjectid = Request.QueryString.Item("subjectid")
             ' Len of a missing parameter is 0, so an absent subjectid binds nothing.
             If Len(ssubjectid) > 0 Then
-                Dim nsb As Int64 = -1
+                Dim subjectId As Int64 = -1
                 Try
-                    nsb = CLng(ssubjectid)
+                    subjectId = CLng(ssubjectid)
                 Catch ex As Exception
 
                 End Try
                 ' A subjectid that fails to parse stays at -1 and, like a negative id, binds
                 ' nothing.
-                If nsb > -1 Then
+                If subjectId > -1 Then
                     Dim tx As TestClassEnum = TestClassEnum.choice
                     Dim stx As String = Request.QueryString.Item("tx")
                     ' Nothing is bound unless tx is present; a tx that is not a number keeps the
@@ -164,7 +164,7 @@ Public Class exam_editpaper_ranTest
                         Catch ex As Exception
 
                         End Try
-                        boundKP(nsb)
+                        boundKP(subjectId)
                         Dim score As String = Request.QueryString.Item("sfe")
                         Dim lv As String = Request.QueryString.Item("level")
 
@@ -184,7 +184,7 @@ Public Class exam_editpaper_ranTest
                             RTB_testTotal.Text = total
                         End If
                         ' Counted once the difficulty and key point from the query string are selected.
-                        boundCound(nsb, tx)
+                        boundCount(subjectId, tx)
                     End If
                 End If
             End If
@@ -193,13 +193,13 @@ Public Class exam_editpaper_ranTest
     Protected Sub DDL_d_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DDL_d.SelectedIndexChanged
         ' The subject and type are read again from the query string on each postback, since these
         ' handlers read them from no control.
-        Dim nsb As Int64 = -1
+        Dim subjectId As Int64 = -1
         Try
-            nsb = CLng(Request.QueryString.Item("subjectid"))
+            subjectId = CLng(Request.QueryString.Item("subjectid"))
         Catch ex As Exception
 
         End Try
-        If nsb > -1 Then
+        If subjectId > -1 Then
             Dim tx As TestClassEnum = TestClassEnum.choice
             Dim stx As String = Request.QueryString.Item("tx")
             If Len(stx) > 0 Then
@@ -208,7 +208,7 @@ Public Class exam_editpaper_ranTest
                 Catch ex As Exception
 
                 End Try
-                boundCound(nsb, tx)
+                boundCount(subjectId, tx)
             End If
         End If
     End Sub
@@ -217,13 +217,13 @@ Public Class exam_editpaper_ranTest
     ''' handler.
     ''' </summary>
     Protected Sub LB_keyPoint_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LB_keyPoint.SelectedIndexChanged
-        Dim nsb As Int64 = -1
+        Dim subjectId As Int64 = -1
         Try
-            nsb = CLng(Request.QueryString.Item("subjectid"))
+            subjectId = CLng(Request.QueryString.Item("subjectid"))
         Catch ex As Exception
 
         End Try
-        If nsb > -1 Then
+        If subjectId > -1 Then
             Dim tx As TestClassEnum = TestClassEnum.choice
             Dim stx As String = Request.QueryString.Item("tx")
             If Len(stx) > 0 Then
@@ -232,7 +232,7 @@ Public Class exam_editpaper_ranTest
                 Catch ex As Exception
 
                 End Try
-                boundCound(nsb, tx)
+                boundCount(subjectId, tx)
             End If
         End If
     End Sub
