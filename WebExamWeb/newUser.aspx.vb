@@ -25,7 +25,7 @@ Partial Public Class newUser
         Dim deptId As String = Request.QueryString("partId")
         Dim deptIdLong As Int64
         If Not Int64.TryParse(deptId, deptIdLong) Then
-            Master.displayMsg(Resources.globalization.dataerror, 2, Nothing, 0)
+            Master.displayMsg(Resources.globalization.dataerror, WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
             Exit Sub
         End If
         If Page.IsValid = False Then
@@ -42,20 +42,20 @@ Partial Public Class newUser
         Dim error_msg As String = Nothing
         Dim Filesize As Integer
         Dim Filename As String
-        Dim p As String
+        Dim ext As String
 
         Dim file As HttpPostedFile = Fpath.PostedFile
         If Not file Is Nothing Then
             Filesize = file.ContentLength
             If Filesize > 0 Then
                 Filename = IO.Path.GetFileName(file.FileName)
-                p = System.IO.Path.GetExtension(Filename)
-                If p.ToLower <> ".jpg" Then
-                    Master.displayMsg(Resources.globalization.photoFormatMsg, 2, Nothing, 0)
+                ext = System.IO.Path.GetExtension(Filename)
+                If ext.ToLower <> ".jpg" Then
+                    Master.displayMsg(Resources.globalization.photoFormatMsg, WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
                     Exit Sub
                 End If
                 If Filesize > 51200 Then '50k
-                    Master.displayMsg(Resources.globalization.photoFormatMsg, 2, Nothing, 0)
+                    Master.displayMsg(Resources.globalization.photoFormatMsg, WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
                     Exit Sub
                 End If
             End If
@@ -93,13 +93,13 @@ Partial Public Class newUser
             If Not userRole Is Nothing Then
                 If UserSystem.AddUser(userRole, deptIdLong, userId, pwd, email, question, answer, userName, birthday, isMan, LifeToDate, error_msg) Then
                     savePhto(userId, file)
-                    Master.displayMsg(String.Format(Resources.globalization.newUserOk, userId), 2, Nothing, 0)
+                    Master.displayMsg(String.Format(Resources.globalization.newUserOk, userId), WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
                     TB_userId.Text = ""
                     TB_email.Value = ""
                     TB_userName.Text = ""
                 Else
                     L_msg.Visible = False
-                    Master.displayMsg(error_msg, 2, Nothing, 0)
+                    Master.displayMsg(error_msg, WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
 
                 End If
             End If
@@ -111,7 +111,7 @@ Partial Public Class newUser
                 Dim ticket As New System.Web.Security.FormsAuthenticationTicket(userId, False, 1)
                 Response.Redirect(String.Format("secure/logon.aspx?t={0}", Server.UrlEncode(System.Web.Security.FormsAuthentication.Encrypt(ticket))))
             Else
-                Master.displayMsg(error_msg, 2, Nothing, 0)
+                Master.displayMsg(error_msg, WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
                 Exit Sub
 
             End If
@@ -148,14 +148,14 @@ Partial Public Class newUser
             Dim deptId As String = Request.QueryString("partId")
             Dim partId As Int64
             If Not Int64.TryParse(deptId, partId) Then
-                Master.displayMsg(Resources.globalization.dataerror, 2, Nothing, 0)
+                Master.displayMsg(Resources.globalization.dataerror, WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
                 Exit Sub
             End If
 
             Dim dept As DepartmentSystem = DepartmentSystem.getInstance(partId)
 
             If dept Is Nothing Then
-                Master.displayMsg(Resources.globalization.departNotExsit, 2, Nothing, 0)
+                Master.displayMsg(Resources.globalization.departNotExsit, WebExam.Web.Page.iconType.err, Nothing, WebExam.Web.Page.buttonType.OKonly)
                 Exit Sub
             End If
             If Request.QueryString("fromadmin") = "1" Then
