@@ -133,8 +133,7 @@ Namespace KeyPaperSystem
                 x = nlst(0)
             End If
             p_keysNode.AppendChild(x)
-            Dim k2 As New Key(x)
-            Return k2
+            Return New Key(x)
         End Function
     End Class
 End Namespace

@@ -37,8 +37,7 @@ Namespace NotePaperSystem
         ''' </summary>
         Public Sub New(ByVal xmlDoc As XmlDocument, ByVal text As String)
             Dim xn As XmlNode = xmlDoc.CreateElement(p_node_name)
-            Dim x As XmlElement = xn
-            x.InnerText = text
+            xn.InnerText = text
             p_XmlNode = xn
         End Sub
         Friend Sub New(ByVal xmlDoc As XmlDocument)

@@ -81,9 +81,9 @@ Namespace NotePaperSystem
                     IO.Directory.CreateDirectory(directory)
                 End If
 
-                Dim sw As New IO.FileStream(filePath, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
-                Dim sw1 As New IO.StreamWriter(sw, System.Text.Encoding.UTF8)
-                Dim tw As IO.TextWriter = IO.TextWriter.Synchronized(sw1)
+                Dim fs As New IO.FileStream(filePath, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
+                Dim sw As New IO.StreamWriter(fs, System.Text.Encoding.UTF8)
+                Dim tw As IO.TextWriter = IO.TextWriter.Synchronized(sw)
 
                 xtw = New XmlTextWriter(tw)
 

@@ -54,8 +54,8 @@ Namespace TestPaperSystem
                 Return Nothing
             End Get
             Set(ByVal value As String)
-                Dim cont As Integer = p_choiceNodeList.Count
-                If index >= 0 AndAlso cont > index Then
+                Dim count As Integer = p_choiceNodeList.Count
+                If index >= 0 AndAlso count > index Then
                     p_choiceNodeList(index).InnerText = value
                 End If
 

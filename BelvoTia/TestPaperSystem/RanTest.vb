@@ -148,9 +148,7 @@ Namespace TestPaperSystem
         End Function
 
         Friend Shared Function creatNewNode(ByVal theme As Theme, ByVal scoreForEach As Decimal, ByVal difficulty As Integer, ByVal kp As Long, ByVal subjectId As Long, ByVal total As Integer) As XmlNode
-            Dim testNode As XmlNode = creatTest(theme, scoreForEach, difficulty, kp, subjectId, total)
-
-            Return testNode
+            Return creatTest(theme, scoreForEach, difficulty, kp, subjectId, total)
         End Function
 
         Friend Shared Function creatTest(ByVal theme As Theme, ByVal scoreForEach As Decimal, ByVal difficulty As Integer, ByVal kp As Long, ByVal subjectId As Long, ByVal total As Integer) As XmlElement

@@ -21,8 +21,8 @@ Public Class Text
         pTextNode = textNode
         pTextValue = pTextNode.InnerText
 
-        If pTextNode.HasAttribute(BelvoTia.TestPaperSystem.Text.p_attr_id) Then
-            pId = CLng(pTextNode.GetAttribute(BelvoTia.TestPaperSystem.Text.p_attr_id))
+        If pTextNode.HasAttribute(p_attr_id) Then
+            pId = CLng(pTextNode.GetAttribute(p_attr_id))
         End If
         If pTextNode.HasAttribute(p_attr_plain) Then
             pPlain = (pTextNode.GetAttribute(p_attr_plain) = "1")
@@ -38,7 +38,7 @@ Public Class Text
             pId = value
             If pTextNode IsNot Nothing Then
                 If value.HasValue Then
-                    pTextNode.SetAttribute(BelvoTia.TestPaperSystem.Text.p_attr_id, value.Value)
+                    pTextNode.SetAttribute(p_attr_id, value.Value)
                 End If
             End If
         End Set

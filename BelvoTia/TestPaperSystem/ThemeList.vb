@@ -12,7 +12,7 @@ Public Class ThemeList
 
     Public Function itemOf(ByVal index As Int32) As Theme
         ' XmlNodeList returns Nothing for an out-of-range index, so itemOf does too.
-        Dim node As XmlNode = CType(pThemeNodeList(index), XmlNode)
+        Dim node As XmlNode = pThemeNodeList(index)
         If Not node Is Nothing Then
             Return New Theme(node)
         End If

@@ -73,9 +73,7 @@ Public Class VRFlowTest
     Private Shared Function creatNewVRNode(ByVal theme As Theme, ByVal score As Single) As XmlNode
         ' Only the base node is created. stepCount, height and width are left for the caller to
         ' set.
-        Dim newNode As XmlNode = SelfJudgeObjectTest.creatNewNode(theme, score)
-
-        Return newNode
+        Return SelfJudgeObjectTest.creatNewNode(theme, score)
     End Function
 
 End Class

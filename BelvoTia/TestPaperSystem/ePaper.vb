@@ -77,10 +77,10 @@ Namespace TestPaperSystem
             End Get
             Set(ByVal value As String)
                 If Len(value) > 0 Then
-                    Dim titleNode As XmlNode = p_xmlDocument.DocumentElement.SelectSingleNode(ePaper.p_name_author)
-                    If Not titleNode Is Nothing Then
+                    Dim authorNode As XmlNode = p_xmlDocument.DocumentElement.SelectSingleNode(ePaper.p_name_author)
+                    If Not authorNode Is Nothing Then
                         p_author = value
-                        titleNode.InnerText = p_author
+                        authorNode.InnerText = p_author
                     End If
                 End If
             End Set
@@ -176,9 +176,9 @@ Namespace TestPaperSystem
 
             Dim processNode As XmlNode = p_xmlDocument.SelectSingleNode("//processing-instruction('xml-stylesheet')")
             If Not processNode Is Nothing Then
-                Dim i As MatchCollection = Regex.Matches(processNode.Value, "href=""([^""]*)""")
+                Dim matches As MatchCollection = Regex.Matches(processNode.Value, "href=""([^""]*)""")
                 Dim xsltFile As String = Nothing
-                For Each tm As Match In i
+                For Each tm As Match In matches
                     Dim g As Group = tm.Groups.Item(1)
                     xsltFile = g.Value
                     Exit For

@@ -669,26 +669,26 @@ Namespace TestPaperSystem
             If currentNode IsNot Nothing Then
                 ' Ids are gathered from the theme's own tests and from its direct sub-themes only.
                 ' Tests nested deeper keep their keys and notes.
-                Dim themeNodes As New List(Of String)
+                Dim testIds As New List(Of String)
                 Dim allTest As TestList = theme.tests
                 For j As Integer = 0 To allTest.count - 1
-                    themeNodes.Add(allTest.itemOf(j).testId)
+                    testIds.Add(allTest.itemOf(j).testId)
                 Next
                 Dim subThemes As ThemeList = theme.themes
                 For i As Integer = 0 To subThemes.count - 1
                     Dim subTheme As Theme = subThemes.itemOf(i)
                     Dim SubAllTest As TestList = subTheme.tests
                     For j As Integer = 0 To SubAllTest.count - 1
-                        themeNodes.Add(SubAllTest.itemOf(j).testId)
+                        testIds.Add(SubAllTest.itemOf(j).testId)
                     Next
                 Next
                 currentNode.ParentNode.RemoveChild(currentNode)
                 Dim paperNotes As Notes = getNotes()
                 Dim paperKeys As Keys = getKeys()
-                For Each testNode As String In themeNodes
-                    paperKeys.removeChild(testNode)
+                For Each testId As String In testIds
+                    paperKeys.removeChild(testId)
                     If paperNotes IsNot Nothing Then
-                        paperNotes.removeChild(testNode)
+                        paperNotes.removeChild(testId)
                     End If
                 Next
                 Return True
@@ -799,9 +799,9 @@ Namespace TestPaperSystem
         End Function
         Public Function getRanTestById(ByVal testId As Long) As RanTest
             Dim xpath As String = String.Format("//{2}[@{0}='{1}']", Test.p_attr_id, testId, "ranTest")
-            Dim curentNode As XmlNode = p_xmlDocument.DocumentElement.SelectSingleNode(xpath)
-            If curentNode IsNot Nothing Then
-                Return New RanTest(curentNode)
+            Dim currentNode As XmlNode = p_xmlDocument.DocumentElement.SelectSingleNode(xpath)
+            If currentNode IsNot Nothing Then
+                Return New RanTest(currentNode)
             Else
                 Return Nothing
             End If

@@ -46,20 +46,20 @@ Public Class Floats
         ' The copy gets a fresh group id built from the group attributes of existing check floats,
         ' with the float node name placed between type letter and number.
         groupId = s_float & Float.NODE_NAME & Text.getNewId(p_floatsNode.SelectNodes(String.Format("{0}[@{1}='{2}']", Float.NODE_NAME, Float.NODE_ATTR_TYPE, s_float)), Float.NODE_ATTR_GROUP, 1)
-        Dim obj As Check
+        Dim copy As Check
         For Each n_float As XmlNode In FloatNodes
             ' Clones are detached, so each one is edited first and then appended. The originals
             ' stay where they are.
-            obj = New Check(CType(n_float.Clone, XmlElement))
-            If Not obj Is Nothing Then
+            copy = New Check(CType(n_float.Clone, XmlElement))
+            If Not copy Is Nothing Then
                 ' Offset 10 right and 30 down so the copy does not cover the original.
-                obj.top += 30
-                obj.left += 10
-                obj.group = groupId
+                copy.top += 30
+                copy.left += 10
+                copy.group = groupId
                 ' Ids are rebuilt from the new group so they stay unique in the group_value form.
-                obj.id = groupId & "_" & obj.value
+                copy.id = groupId & "_" & copy.value
             End If
-            p_floatsNode.AppendChild(obj.outXmlNode)
+            p_floatsNode.AppendChild(copy.outXmlNode)
         Next
     End Sub
     ''' <summary>
@@ -73,16 +73,16 @@ Public Class Floats
         Dim s_float As String = Float.floatTypeEnum.r.ToString
         ' Same steps as copyCheckGroup, applied to radio floats.
         groupId = s_float & Float.NODE_NAME & Text.getNewId(p_floatsNode.SelectNodes(String.Format("{0}[@{1}='{2}']", Float.NODE_NAME, Float.NODE_ATTR_TYPE, s_float)), Float.NODE_ATTR_GROUP, 1)
-        Dim obj As Radio
+        Dim copy As Radio
         For Each n_float As XmlNode In FloatNodes
-            obj = New Radio(CType(n_float.Clone, XmlElement))
-            If Not obj Is Nothing Then
-                obj.top += 30
-                obj.left += 10
-                obj.group = groupId
-                obj.id = groupId & "_" & obj.value
+            copy = New Radio(CType(n_float.Clone, XmlElement))
+            If Not copy Is Nothing Then
+                copy.top += 30
+                copy.left += 10
+                copy.group = groupId
+                copy.id = groupId & "_" & copy.value
             End If
-            p_floatsNode.AppendChild(obj.outXmlNode)
+            p_floatsNode.AppendChild(copy.outXmlNode)
         Next
     End Sub
     Private Function findFloatNodesByGroup(ByVal group As String) As XmlNodeList

@@ -4,7 +4,7 @@ Public Class Radio
     Friend Const NODE_ATTR_VALUE As String = "value"
 
     Friend Sub New(ByVal xmlDoc As System.Xml.XmlDocument, ByVal groupName As String, ByVal value As String, ByVal text As String, ByVal left As Integer, ByVal top As Integer)
-        MyBase.New(xmlDoc.CreateElement("float"))
+        MyBase.New(xmlDoc.CreateElement(Float.NODE_NAME))
         MyBase.group = groupName
 
         MyBase.left = left

@@ -3,7 +3,7 @@ Public Class Textarea
     Inherits Float
 
     Friend Sub New(ByVal xmlDoc As System.Xml.XmlDocument, ByVal id As String, ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer)
-        MyBase.New(xmlDoc.CreateElement("float"))
+        MyBase.New(xmlDoc.CreateElement(Float.NODE_NAME))
         Me.id = id
         MyBase.group = id
         Me.left = left
