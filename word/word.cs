@@ -23,7 +23,7 @@ public class word
         Byte[] docBytes = new Byte[fileall.Length];
         for (long i = 0; i < fileall.Length; ++i)
         {
-            docBytes[i] =(Byte)reader.ReadByte();//将文件数据读入字节数组
+            docBytes[i] = reader.ReadByte();//将文件数据读入字节数组
         }
         bufferStream = new MemoryStream();
         //创建缓冲流对象，将字节数组的内容写入缓冲
@@ -155,13 +155,11 @@ public class word
     }
     private static string GenerateThemeNumber(int number)
     {
-        string result = number.ToString() + ".";
-        return result;
+        return number.ToString() + ".";
     }
     private static string GenerateTestNumber(int number)
     {
-        string result = number.ToString() + ".";
-        return result;
+        return number.ToString() + ".";
     }
 
     /// <summary>
@@ -171,19 +169,19 @@ public class word
     /// </summary>
     private static Paragraph GenerateParagraph(string txt, string fontSize, JustificationValues justification, BooleanValue bold, string fontName,int firstLineChars,int leftChars)
     {
-        Paragraph title = new Paragraph();
-        var titleParagraph = new ParagraphProperties();
+        Paragraph paragraph = new Paragraph();
+        var paragraphProperties = new ParagraphProperties();
 
         Indentation indentation = new Indentation() { FirstLineChars = firstLineChars,LeftChars = leftChars};
                 
-        ParagraphMarkRunProperties titleParagraphMarkRunProperties1 =
+        ParagraphMarkRunProperties paragraphMarkRunProperties =
             new ParagraphMarkRunProperties();
        // Indentation is appended before justification to keep the element order the
        // paragraph-properties schema expects.
        Justification justification1 = new Justification() { Val = justification };
-       titleParagraph.Append(indentation);
-       titleParagraph.Append(justification1);
-        titleParagraph.Append(titleParagraphMarkRunProperties1);
+       paragraphProperties.Append(indentation);
+       paragraphProperties.Append(justification1);
+        paragraphProperties.Append(paragraphMarkRunProperties);
 
         var run = new Run();
         RunProperties runProperties = new RunProperties();
@@ -209,8 +207,8 @@ public class word
         run.Append(runProperties);
         run.Append(text);
 
-        title.Append(titleParagraph);
-        title.Append(run);
-        return title;
+        paragraph.Append(paragraphProperties);
+        paragraph.Append(run);
+        return paragraph;
     }
 }
