@@ -61,25 +61,25 @@ Partial Class cms_admin_checkupCMS
         Else
             Dim username As String = User.Identity.Name
             ' Nothing here means no user matches the signed-in name, so no item is touched.
-            Dim ser As UserRoleSystem = UserRoleSystem.getInstance(username)
-            If ser Is Nothing Then
+            Dim doer As UserRoleSystem = UserRoleSystem.getInstance(username)
+            If doer Is Nothing Then
                 Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.error, Nothing, Frame.buttonType.ok)
             Else
                 ' Ids run in order with no rollback. A non-numeric entry or a failed item stops
                 ' the loop, and the items before it stay changed.
                 For Each s As String In selectlist.Split(",")
-                    Dim log As Long = -1
+                    Dim contentId As Long = -1
                     Try
                         ' CType throws on text that is not numeric or that overflows Long. The
                         ' catch ends the whole batch silently.
-                        log = CType(s, Long)
+                        contentId = CType(s, Long)
                     Catch ex As Exception
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(contentId, errMsg)
                     If Not con Is Nothing Then
-                        If con.delete(ser, errMsg) Then
+                        If con.delete(doer, errMsg) Then
                             ' The grid is rebound on the current page after every successful item,
                             ' so a batch of n ids rebinds n times.
                             bound(PageNumbersPager1.CurrentPageNumber)
@@ -104,21 +104,21 @@ Partial Class cms_admin_checkupCMS
             Exit Sub
         Else
             Dim username As String = User.Identity.Name
-            Dim ser As UserRoleSystem = UserRoleSystem.getInstance(username)
-            If ser Is Nothing Then
+            Dim doer As UserRoleSystem = UserRoleSystem.getInstance(username)
+            If doer Is Nothing Then
                 Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.error, Nothing, Frame.buttonType.ok)
             Else
                 For Each s As String In selectlist.Split(",")
-                    Dim log As Long = -1
+                    Dim contentId As Long = -1
                     Try
-                        log = CType(s, Long)
+                        contentId = CType(s, Long)
                     Catch ex As Exception
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(contentId, errMsg)
                     If Not con Is Nothing Then
-                        If con.setStatus(ser, WebExam.DAL.ContentTable.statusEnum.denied, errMsg) Then
+                        If con.setStatus(doer, WebExam.DAL.ContentTable.statusEnum.denied, errMsg) Then
                             bound(PageNumbersPager1.CurrentPageNumber)
                         Else
                             Master.displayMsg(errMsg, Frame.iconType.error, Nothing, Frame.buttonType.ok)
@@ -142,21 +142,21 @@ Partial Class cms_admin_checkupCMS
             Exit Sub
         Else
             Dim username As String = User.Identity.Name
-            Dim ser As UserRoleSystem = UserRoleSystem.getInstance(username)
-            If ser Is Nothing Then
+            Dim doer As UserRoleSystem = UserRoleSystem.getInstance(username)
+            If doer Is Nothing Then
                 Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.error, Nothing, Frame.buttonType.ok)
             Else
                 For Each s As String In selectlist.Split(",")
-                    Dim log As Long = -1
+                    Dim contentId As Long = -1
                     Try
-                        log = CType(s, Long)
+                        contentId = CType(s, Long)
                     Catch ex As Exception
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(contentId, errMsg)
                     If Not con Is Nothing Then
-                        If con.setStatus(ser, WebExam.DAL.ContentTable.statusEnum.allowed, errMsg) Then
+                        If con.setStatus(doer, WebExam.DAL.ContentTable.statusEnum.allowed, errMsg) Then
                             bound(PageNumbersPager1.CurrentPageNumber)
                         Else
                             Master.displayMsg(errMsg, Frame.iconType.error, Nothing, Frame.buttonType.ok)

@@ -48,8 +48,8 @@ Partial Public Class cms_admin_myArticle
 
         ' The deleting user is looked up by sign-in name; an unknown user stops before anything is
         ' deleted.
-        Dim subjectId As String = User.Identity.Name
-        Dim myUser As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(subjectId)
+        Dim userName As String = User.Identity.Name
+        Dim myUser As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(userName)
         If myUser Is Nothing Then
             Master.displayMsg(Resources.globalization.userIsNotExsits, WebExam.Web.Page.iconType.inofrmation, Nothing, WebExam.Web.Page.buttonType.ok)
             Return
@@ -58,15 +58,15 @@ Partial Public Class cms_admin_myArticle
         ' The first non-numeric id, missing item or failed delete stops the loop; items deleted
         ' before it stay deleted.
         For Each id As String In selected.Split(","c)
-            Dim classId As Long = -1
+            Dim contentId As Long = -1
             Try
-                classId = id
+                contentId = id
             Catch ex As Exception
                 Exit For
             End Try
 
             Dim outMsg As String = Nothing
-            Dim myContent As BLL.Content = BLL.Content.getInstance(classId, outMsg)
+            Dim myContent As BLL.Content = BLL.Content.getInstance(contentId, outMsg)
 
             If myContent Is Nothing Then
                 Master.displayMsg(Resources.globalization.objnotexist, WebExam.Web.Page.iconType.inofrmation, Nothing, WebExam.Web.Page.buttonType.ok)

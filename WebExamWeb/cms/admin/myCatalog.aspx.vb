@@ -6,11 +6,11 @@ Public Class cms_admin_myCatalog
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        Dim subjectid As String = Me.User.Identity.Name
-        If String.IsNullOrEmpty(subjectid) = False Then
+        Dim userName As String = Me.User.Identity.Name
+        If String.IsNullOrEmpty(userName) = False Then
             ' Sends the catalog file of the signed-in user; anonymous requests get an empty
             ' response.
-            Response.WriteFile(MyCatalog.getCatalogFile(subjectid))
+            Response.WriteFile(MyCatalog.getCatalogFile(userName))
         Else
             Return
         End If

@@ -40,8 +40,8 @@ Partial Class cms_admin_myExercise
             Exit Sub
         Else
             Dim username As String = User.Identity.Name
-            Dim ser As UserRoleSystem = UserRoleSystem.getInstance(username)
-            If ser Is Nothing Then
+            Dim doer As UserRoleSystem = UserRoleSystem.getInstance(username)
+            If doer Is Nothing Then
                 ' Master is typed as Web.Page here, so the icon and button enums are qualified
                 ' through that type.
                 Master.displayMsg(Resources.globalization.userIsNotExsits, Global.WebExam.Web.Page.iconType.error, Nothing, Global.WebExam.Web.Page.buttonType.ok)
@@ -49,16 +49,16 @@ Partial Class cms_admin_myExercise
                 ' Ids are processed in order with no rollback. The first non-numeric id, missing
                 ' item or failed delete stops the loop, and earlier deletions remain.
                 For Each s As String In selectlist.Split(",")
-                    Dim log As Long = -1
+                    Dim contentId As Long = -1
                     Try
-                        log = CType(s, Long)
+                        contentId = CType(s, Long)
                     Catch ex As Exception
                         Exit For
                     End Try
                     Dim errMsg As String = Nothing
-                    Dim con As BLL.Content = BLL.Content.getInstance(log, errMsg)
+                    Dim con As BLL.Content = BLL.Content.getInstance(contentId, errMsg)
                     If Not con Is Nothing Then
-                        If con.delete(ser, errMsg) Then
+                        If con.delete(doer, errMsg) Then
                             ' After each successful delete the grid is rebound to the current
                             ' page, restricted to myExercise content.
                             bound(PageNumbersPager1.CurrentPageNumber, BLL.Content.contentEnum.myExercise)
