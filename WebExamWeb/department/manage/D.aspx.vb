@@ -8,15 +8,15 @@ Partial Public Class department_manage_D
     ''' they were before the change. The handlers bind again once they are done.
     ''' </summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim str As String = Request.QueryString("id")
-        If String.IsNullOrEmpty(str) Then
+        Dim idStr As String = Request.QueryString("id")
+        If String.IsNullOrEmpty(idStr) Then
             Return
         End If
         Dim id As Long = -1
         ' A non-numeric id fails the conversion and the exception is swallowed, so -1 stands for
         ' both a missing id and a malformed one.
         Try
-            id = str
+            id = idStr
         Catch ex As Exception
         End Try
         If id = -1 Then Return
@@ -32,14 +32,14 @@ Partial Public Class department_manage_D
     End Sub
 
     Protected Sub Btn_addUsers_Click(sender As Object, e As EventArgs) Handles Btn_addUsers.Click
-        Dim str As String = TB_user.Text
-        If String.IsNullOrEmpty(str) Then
+        Dim names As String = TB_user.Text
+        If String.IsNullOrEmpty(names) Then
             Return
         End If
 
         ' Names are not trimmed, so "a, b" looks up " b". Empty entries from ",," or a trailing
         ' comma are looked up as empty names.
-        Dim New_userList As String() = str.Split(","c)
+        Dim New_userList As String() = names.Split(","c)
         Dim idStr As String = Request.QueryString("id")
         If String.IsNullOrEmpty(idStr) Then
             Return
@@ -136,12 +136,12 @@ Partial Public Class department_manage_D
     Protected Sub btn_del_Click(sender As Object, e As EventArgs) Handles btn_del.Click
         ' This is read from the raw form post rather than a server control, so it holds whatever
         ' comma-separated names the client sent.
-        Dim str As String = Request.Form("tb_selectUser")
-        If String.IsNullOrEmpty(str) Then
+        Dim names As String = Request.Form("tb_selectUser")
+        If String.IsNullOrEmpty(names) Then
             Return
         End If
 
-        Dim New_userList As String() = str.Split(","c)
+        Dim New_userList As String() = names.Split(","c)
         Dim idStr As String = Request.QueryString("id")
         If String.IsNullOrEmpty(idStr) Then
             Return

@@ -104,8 +104,7 @@ Partial Public Class DepartmentManagePage
 
             For i As Integer = 0 To data.Count - 1
                 Dim dd As DAL.DepartTable.DepartData = data.Item(i)
-                Dim dpId As Long = dd.id
-                addNode(node, dpId, dd.departName)
+                addNode(node, dd.id, dd.departName)
 
             Next
         End If

@@ -49,21 +49,21 @@ Partial Public Class newUsers
             lifeDate = Date.Now.AddDays(daysCount.Value)
         End If
 
-        Dim poplist As List(Of String) = New List(Of String)
-        Dim pop As String
+        Dim addedUsers As List(Of String) = New List(Of String)
+        Dim addedUser As String
 
-        Dim iOur As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(loginId)
-        If IsNothing(iOur) Then
+        Dim doer As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(loginId)
+        If IsNothing(doer) Then
             Exit Sub
         End If
-        If BLL.User.UserSystem.addUsers(iOur, partIdLong, userId, CInt(TB_start.Text), CInt(TB_end.Text), _
-                                      password, isGenderMale, lifeDate, poplist, msg) = False Then
+        If BLL.User.UserSystem.addUsers(doer, partIdLong, userId, CInt(TB_start.Text), CInt(TB_end.Text), _
+                                      password, isGenderMale, lifeDate, addedUsers, msg) = False Then
             webMsg1.displayMsg(msg, WebControls.WebMsg.iconType.critical, Nothing, WebControls.WebMsg.buttonType.ok)
         End If
         ' The list is filled even when addUsers returns False.
         TextBox1.Text = ""
-        For Each pop In poplist
-            Me.TextBox1.Text &= pop & " "
+        For Each addedUser In addedUsers
+            Me.TextBox1.Text &= addedUser & " "
         Next
 
     End Sub

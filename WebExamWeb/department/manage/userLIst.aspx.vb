@@ -49,15 +49,15 @@ Partial Public Class department_manage_userLIst
         msg = Nothing
         userSum = 0
         Dim i As Integer
-        Dim targetuserrole As BLL.User.UserSystem
+        Dim targetUser As BLL.User.UserSystem
         For i = 0 To userarray.Length - 1
-            targetuserrole = BLL.User.UserSystem.getInstance(userarray(i))
-            If targetuserrole Is Nothing Then
+            targetUser = BLL.User.UserSystem.getInstance(userarray(i))
+            If targetUser Is Nothing Then
                 Continue For
             End If
             ' One msg variable is shared by every user, so it only holds the last error; failed
             ' users are skipped silently.
-            If targetuserrole.updatePartId(doerrole, partid, msg) Then
+            If targetUser.updatePartId(doerrole, partid, msg) Then
                 userSum = userSum + 1
             End If
         Next
@@ -152,9 +152,9 @@ Partial Public Class department_manage_userLIst
 
         For i = 0 To userarray.Length - 1
             Dim currentUserId As String = userarray(i)
-            Dim targetuserrole As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(currentUserId)
+            Dim targetUser As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(currentUserId)
             '重置用户密码，并将成功的用户加入到resetedUserList中
-            If targetuserrole IsNot Nothing AndAlso targetuserrole.resetPassword(doerrole, newPwd, msg) Then
+            If targetUser IsNot Nothing AndAlso targetUser.resetPassword(doerrole, newPwd, msg) Then
                 resetedUserList.Add(currentUserId)
             End If
         Next
@@ -199,11 +199,11 @@ Partial Public Class department_manage_userLIst
         userSum = 0
         Dim i As Integer
         For i = 0 To userarray.Length - 1
-            Dim targetuserrole As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(userarray(i))
-            If targetuserrole Is Nothing Then
+            Dim targetUser As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(userarray(i))
+            If targetUser Is Nothing Then
                 Continue For
             End If
-            If targetuserrole.UnlockUser(doerrole, msg) Then
+            If targetUser.UnlockUser(doerrole, msg) Then
                 userSum = userSum + 1
             End If
         Next
@@ -270,13 +270,13 @@ Partial Public Class department_manage_userLIst
         End If
         Dim msg As String = Nothing    '用来封装错误消息
         For Each userid As String In userArray
-            Dim targetuserrole As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(userid)
-            If targetuserrole Is Nothing Then
+            Dim targetUser As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(userid)
+            If targetUser Is Nothing Then
                 Master.displayMsg(Resources.globalization.userIsNotExsits, Frame.iconType.alert)
                 Continue For
             End If
             ' A failed update shows its message; the input box keeps every id.
-            If Not targetuserrole.upExpiredDate(doerrole, isLong, expiredDate, msg) Then
+            If Not targetUser.upExpiredDate(doerrole, isLong, expiredDate, msg) Then
                 Master.displayMsg(msg, Frame.iconType.alert)
             End If
         Next
