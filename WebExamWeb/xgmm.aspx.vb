@@ -88,10 +88,10 @@ Public Class xgmm
         End If
 
         Dim errmsg As String = Nothing
-        Dim u As Membership = New Membership(userid)
+        Dim member As Membership = New Membership(userid)
 
         ' On failure errmsg holds the text shown in L_msg.
-        If u.ChangePassword(oldPwd, newPwd, errmsg) Then
+        If member.ChangePassword(oldPwd, newPwd, errmsg) Then
             Me.L_msg.Visible = True
             Me.L_msg.Text = Resources.globalization.success
         Else
@@ -118,13 +118,13 @@ Public Class xgmm
             Exit Sub
         End If
 
-        Dim u As Membership = New Membership(userid)
+        Dim member As Membership = New Membership(userid)
 
         Dim errmsg As String = Nothing
         ' The label is made visible before the call so that both success and failure are shown.
         Me.L_msg2.Visible = True
 
-        If (u.ChangePasswordQuestionAndAnswer(pwd2, question, answer, errmsg)) Then
+        If (member.ChangePasswordQuestionAndAnswer(pwd2, question, answer, errmsg)) Then
             Me.L_msg2.Text = Resources.globalization.success
         Else
             Me.L_msg2.Text = errmsg

@@ -7,21 +7,21 @@ Partial Class RecoverPasswd1
 
         If Not Page.IsPostBack Then
             Dim userId As String
-            Dim m As WebExam.BLL.User.Membership
+            Dim member As WebExam.BLL.User.Membership
 
             userId = Request.QueryString("userid")
             If (userId = "") Then
                 Response.Redirect("RecoverPasswd.aspx")
             End If
 
-            m = New WebExam.BLL.User.Membership(userId)
-            If (m Is Nothing) Then
+            member = New WebExam.BLL.User.Membership(userId)
+            If (member Is Nothing) Then
                 Response.Write(Resources.globalization.userIsNotExsits)
                 Response.End()
             End If
 
             Dim strError As String = Nothing
-            Dim strQuestion As String = m.getPwdQuestion(strError)
+            Dim strQuestion As String = member.getPwdQuestion(strError)
             If Len(strQuestion) = 0 Then
                 Response.Write(strError)
                 Response.End()
@@ -40,12 +40,12 @@ Partial Class RecoverPasswd1
 
         Dim userId As String
         userId = Request.QueryString("userid")
-        Dim m As WebExam.BLL.User.Membership = New WebExam.BLL.User.Membership(userId)
+        Dim member As WebExam.BLL.User.Membership = New WebExam.BLL.User.Membership(userId)
         Dim sAnswer As String = Me.TB_answer.Value
         Dim sPass As String = Nothing
         Dim strError As String = Nothing
 
-        If (m.findPasswordByAnswer(sAnswer, sPass, strError)) Then
+        If (member.findPasswordByAnswer(sAnswer, sPass, strError)) Then
             Me.Master.displayMsg(String.Format(Resources.globalization.passwordFound, sPass), WebExam.Web.Page.iconType.success, Nothing, WebExam.Web.Page.buttonType.ok)
             TB_answer.Value = ""
         Else

@@ -43,9 +43,9 @@ Public Class secure_RecoverPasswd2
             If userid = "" Then
                 Response.Redirect("RecoverPasswd.aspx")
             End If
-            Dim u As Membership = New Membership(userid)
+            Dim member As Membership = New Membership(userid)
 
-            If u Is Nothing Then
+            If member Is Nothing Then
                 Response.Write(Resources.globalization.userIsNotExsits)
                 Response.End()
                 Exit Sub

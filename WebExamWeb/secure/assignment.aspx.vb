@@ -36,14 +36,14 @@ Public Class assignment
         '//如果有已经开始的作业，就把检查作业情况的列表显示出来，否则隐藏起来
         Dim usys As UserSystem = UserSystem.getInstance(getUserId())
         If Not (usys Is Nothing) AndAlso Not usys.lockedExamState Then
-            Dim rs2 As MySqlDataReader
-            rs2 = usys.myCheckTask()
-            Repeater_check.DataSource = rs2
+            Dim taskReader As MySqlDataReader
+            taskReader = usys.myCheckTask()
+            Repeater_check.DataSource = taskReader
             Repeater_check.DataBind()
 
             ' DataBind has already read every row, so the reader is closed only after binding,
             ' never before; a null reader is skipped.
-            If Not (rs2 Is Nothing) Then rs2.Close()
+            If Not (taskReader Is Nothing) Then taskReader.Close()
 
             ' An empty task list is hidden rather than shown as an empty table.
             If Me.Repeater_check.Items.Count = 0 Then

@@ -39,12 +39,12 @@ Partial Class logon
 
             StrUserID = ticket.Name
 
-            Dim r As UserRoleSystem
-            r = UserRoleSystem.getInstance(StrUserID)
-            If r Is Nothing Then Return
+            Dim userRole As UserRoleSystem
+            userRole = UserRoleSystem.getInstance(StrUserID)
+            If userRole Is Nothing Then Return
 
             Dim newTicket As FormsAuthenticationTicket
-            Dim RoleStr As String = r.getRolesStrForUser()
+            Dim RoleStr As String = userRole.getRolesStrForUser()
             Dim cStartTime As DateTime = DateTime.Now
             Dim cEndTime As DateTime = cStartTime.AddMinutes(15)
             Dim strCreatedCookie As String
@@ -101,10 +101,10 @@ Partial Class logon
         If member.ValidateUser(pwd, ip, strMsg) Then
 
 
-            Dim r As UserRoleSystem
-            r = UserRoleSystem.getInstance(userid)
-            If r Is Nothing Then Return
-            Dim RoleStr As String = r.getRolesStrForUser()
+            Dim userRole As UserRoleSystem
+            userRole = UserRoleSystem.getInstance(userid)
+            If userRole Is Nothing Then Return
+            Dim RoleStr As String = userRole.getRolesStrForUser()
 
             Dim newTicket As FormsAuthenticationTicket
             Dim cStartTime As DateTime = DateTime.Now

@@ -22,14 +22,14 @@ Partial Class secure_restNewPwd
 
         Dim newPwd As String = Me.TB_password.Text
 
-        Dim o As WebExam.BLL.User.UserSystem = WebExam.BLL.User.UserSystem.getInstance(userid)
+        Dim targetUser As WebExam.BLL.User.UserSystem = WebExam.BLL.User.UserSystem.getInstance(userid)
 
-        If (o Is Nothing) Then
+        If (targetUser Is Nothing) Then
             Me.Master.displayMsg(Resources.globalization.userIsNotExsits, WebExam.Web.Page.iconType.error, Nothing, WebExam.Web.Page.buttonType.ok)
             Btn_save.Enabled = False
         Else
             Dim strMsg As String = Nothing
-            If (o.resetPasswordByMailCode(newPwd, checkcode, strMsg)) Then
+            If (targetUser.resetPasswordByMailCode(newPwd, checkcode, strMsg)) Then
                 Me.Master.displayMsg(Resources.globalization.success, WebExam.Web.Page.iconType.success, "logon.aspx", WebExam.Web.Page.buttonType.ok)
             Else
                 Me.Master.displayMsg(strMsg, WebExam.Web.Page.iconType.error, Nothing, WebExam.Web.Page.buttonType.ok)
