@@ -11,13 +11,13 @@ Partial Public Class secure_editselfinfo
             Dim userid As String = User.Identity.Name
             If userid = "" Then
             Else
-                Dim User As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(userid)
-                If Not User Is Nothing Then
+                Dim sysUser As BLL.User.UserSystem = BLL.User.UserSystem.getInstance(userid)
+                If Not sysUser Is Nothing Then
                     L_userId.Text = userid
-                    TB_userName.Text = User.userName '显示
-                    TB_birthday.Text = User.userBirthday.ToShortDateString()
-                    TB_email.Value = User.userEmail
-                    If User.userIsMan Then
+                    TB_userName.Text = sysUser.userName '显示
+                    TB_birthday.Text = sysUser.userBirthday.ToShortDateString()
+                    TB_email.Value = sysUser.userEmail
+                    If sysUser.userIsMan Then
                         gender.SelectedValue = "1"
                     Else
                         gender.SelectedValue = "0"

@@ -48,8 +48,8 @@ Partial Class secure_edituserinfo
             Response.Write(globalization.userIsNotExsits)
             Response.End()
         Else
-            Dim ds As List(Of WebExam.DAL.UserRolesTable.UserRoleData) = sysUserRole.GetRolesForUser()
-            Me.GV_roles.DataSource = ds
+            Dim roles As List(Of WebExam.DAL.UserRolesTable.UserRoleData) = sysUserRole.GetRolesForUser()
+            Me.GV_roles.DataSource = roles
             Me.GV_roles.DataBind()
         End If
     End Sub
@@ -90,17 +90,17 @@ Partial Class secure_edituserinfo
                     Case UserRolesTable.RoleEnumData.testManager.ToString
                         L_rolename.Text = globalization.testManager
 
-                        Dim Sub1 As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
-                        If Not Sub1 Is Nothing Then
-                            L_range.Text = Sub1.fullName
+                        Dim subject As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
+                        If Not subject Is Nothing Then
+                            L_range.Text = subject.fullName
                         Else
                             L_range.Text = "unKown"
                         End If
                     Case UserRolesTable.RoleEnumData.cmsManager.ToString
                         L_rolename.Text = globalization.cmsManager
-                        Dim Sub1 As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
-                        If Not Sub1 Is Nothing Then
-                            L_range.Text = Sub1.fullName
+                        Dim subject As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
+                        If Not subject Is Nothing Then
+                            L_range.Text = subject.fullName
                         Else
                             L_range.Text = "unKown"
                         End If

@@ -16,8 +16,8 @@ Public Partial Class manageUserRole
             Me.Response.Write(globalization.userIsNotExsits)
             Me.Response.End()
         Else
-            Dim ds As List(Of WebExam.DAL.UserRolesTable.UserRoleData) = sysUserRole.GetRolesForUser()
-            Me.GV_roles.DataSource = ds
+            Dim roles As List(Of WebExam.DAL.UserRolesTable.UserRoleData) = sysUserRole.GetRolesForUser()
+            Me.GV_roles.DataSource = roles
             Me.GV_roles.DataBind()
         End If
     End Sub
@@ -83,17 +83,17 @@ Public Partial Class manageUserRole
                     Case UserRolesTable.RoleEnumData.testManager.ToString
                         L_rolename.Text = globalization.testManager
 
-                        Dim Sub1 As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
-                        If Not Sub1 Is Nothing Then
-                            L_range.Text = Sub1.fullName
+                        Dim subject As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
+                        If Not subject Is Nothing Then
+                            L_range.Text = subject.fullName
                         Else
                             L_range.Text = "unKown"
                         End If
                     Case UserRolesTable.RoleEnumData.cmsManager.ToString
                         L_rolename.Text = globalization.cmsManager
-                        Dim Sub1 As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
-                        If Not Sub1 Is Nothing Then
-                            L_range.Text = Sub1.fullName
+                        Dim subject As WebExam.BLL.SubjectSystem = WebExam.BLL.SubjectSystem.getInstance(L_range_value.Text)
+                        If Not subject Is Nothing Then
+                            L_range.Text = subject.fullName
                         Else
                             L_range.Text = "unKown"
                         End If
