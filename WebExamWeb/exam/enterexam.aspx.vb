@@ -81,13 +81,13 @@ Partial Class enterExam
         Select Case e.Item.ItemType
 
             Case ListItemType.Item, ListItemType.AlternatingItem, ListItemType.EditItem
-                Dim hellcell6 As TableCell = e.Item.Cells(11)
-                Dim [try] As String = hellcell6.Text
+                Dim useLevelCell As TableCell = e.Item.Cells(11)
+                Dim useLevel As String = useLevelCell.Text
 
-                If (Not String.IsNullOrEmpty([try])) AndAlso [try].ToLower() = "true" Then
-                    Dim titlename As String = e.Item.Cells(1).Text
-                    Dim hellmark As String = e.Item.Cells(8).Text
-                    e.Item.Cells(8).Text = BLL.Exam.Grade.getLevel(titlename, hellmark)
+                If (Not String.IsNullOrEmpty(useLevel)) AndAlso useLevel.ToLower() = "true" Then
+                    Dim examId As String = e.Item.Cells(1).Text
+                    Dim score As String = e.Item.Cells(8).Text
+                    e.Item.Cells(8).Text = BLL.Exam.Grade.getLevel(examId, score)
                 End If
 
         End Select

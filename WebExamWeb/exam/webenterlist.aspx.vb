@@ -18,30 +18,30 @@ Partial Class webenterlist
         Select Case e.CommandName
             Case "Select"
             Dim index As Integer = e.Item.ItemIndex
-            Dim holderstate As Label = CType(DataGrid1.Items(index).Cells(0).Controls(1), Label)
-            Dim examId As String = holderstate.Text
+            Dim examIdLabel As Label = CType(DataGrid1.Items(index).Cells(0).Controls(1), Label)
+            Dim examId As String = examIdLabel.Text
 
             Dim ei As ExamSystem = ExamSystem.getExamSystem(examId)
             If ei Is Nothing Then
                 message = Resources.globalization.objnotexist
                 Exit Select
             End If
-            Dim ei_el As ExamineeListSystem = ei.ExamineeList
-            If ei_el Is Nothing Then
+            Dim examineeList As ExamineeListSystem = ei.ExamineeList
+            If examineeList Is Nothing Then
                 message = Resources.globalization.objnotexist
                 Exit Select
             End If
 
-            Dim user_ex As WebExam.BLL.User.UserSystem = WebExam.BLL.User.UserSystem.getInstance(userName)
-            If user_ex Is Nothing Then
+            Dim sysUser As WebExam.BLL.User.UserSystem = WebExam.BLL.User.UserSystem.getInstance(userName)
+            If sysUser Is Nothing Then
                 Exit Sub
             End If
-            Dim departmentid As Long = user_ex.userDepartmentId
-            Dim department_dp As DepartmentSystem = DepartmentSystem.getInstance(departmentid)
-            If department_dp Is Nothing Then
+            Dim departmentid As Long = sysUser.userDepartmentId
+            Dim department As DepartmentSystem = DepartmentSystem.getInstance(departmentid)
+            If department Is Nothing Then
                 Exit Sub
             Else
-                Dim level As String = department_dp.level
+                Dim level As String = department.level
                 Dim i As Integer = level.LastIndexOf(",")
                 If i = -1 Then
                     level = ""

@@ -49,11 +49,11 @@ Partial Class secure_exam_examInfo
 
                 ' Any value other than 0, 1 or 2 leaves every score option unchecked.
                 Select Case (si.displayScore)
-                    Case 2
+                    Case WebExam.DAL.ExamTable.examData.ScorePublicDegree.publicAll
                         scoreList2.Checked = True
-                    Case 1
+                    Case WebExam.DAL.ExamTable.examData.ScorePublicDegree.dontPublicAnswer
                         scoreList1.Checked = True
-                    Case 0
+                    Case WebExam.DAL.ExamTable.examData.ScorePublicDegree.dontpublic
                         scoreList0.Checked = True
                 End Select
 
