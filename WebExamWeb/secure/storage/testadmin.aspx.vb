@@ -50,7 +50,7 @@ Partial Class secure_storage_testadmin
         If e.Row.RowType = DataControlRowType.DataRow Then
             ' The cast expects the delete link to be the first control in the third column.
             ' Reordering the columns breaks it.
-            Dim column As TableCell = CType(e.Row.Cells(2), TableCell)
+            Dim column As TableCell = e.Row.Cells(2)
             Dim btn As LinkButton = CType(column.Controls(0), LinkButton)
             UI.Utilities.ClientAPI.AddButtonConfirm(btn, Resources.globalization.confirmDelete)
         End If
