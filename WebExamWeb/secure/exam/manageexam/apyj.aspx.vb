@@ -13,12 +13,12 @@ Partial Class apyj
         Dim keyCount As Int16 = Request.Form.Count - 1
         Dim examId As String = Request.QueryString("id")
         If examId Is Nothing Then Return
-        Dim student As String = getUserId
+        Dim userId As String = getUserId
         Dim es As ExamSystem = ExamSystem.getExamSystem(examId)
         If es Is Nothing Then Return
         Dim random As Boolean = es.random
         Dim administrator As String = es.administrator
-        If student <> administrator Then Return
+        If userId <> administrator Then Return
         '记录选择后的数据以备回滚
         Dim keyList As Queue = New Queue()
         Dim managerDataList As List(Of CheckerGroupTable.CheckerGroupData) = New List(Of CheckerGroupTable.CheckerGroupData)
@@ -85,7 +85,7 @@ Partial Class apyj
                 CheckerGroupTable.addCheckerGroup(manageData.examId, manageData.checker, manageData.groupNo, errorInfo)
             Next
             ' If assignment fails, the marker groups written above stay in place.
-            If Not es.assignCheckGroup(student, keyList, errorInfo) Then
+            If Not es.assignCheckGroup(userId, keyList, errorInfo) Then
                 If String.IsNullOrEmpty(errorInfo) Then errorInfo = Resources.globalization.fail
                 Response.Write("<script language='javascript'>alert('" + errorInfo + "')</script>")
                 Return

@@ -120,13 +120,13 @@ Partial Public Class editexam
         Else
             printscore = ExamTable.examData.ScorePublicDegree.dontpublic
         End If
-        Dim raty As ExamTable.examData.testRandOrder
+        Dim testOrder As ExamTable.examData.testRandOrder
         If CB_ran0.Checked Then
-            raty = ExamTable.examData.testRandOrder.keepOrder
+            testOrder = ExamTable.examData.testRandOrder.keepOrder
         ElseIf CB_ran1.Checked Then
-            raty = ExamTable.examData.testRandOrder.randOrder
+            testOrder = ExamTable.examData.testRandOrder.randOrder
         Else
-            raty = ExamTable.examData.testRandOrder.RanForPages
+            testOrder = ExamTable.examData.testRandOrder.RanForPages
         End If
         ' Load the exam again on save, so an exam deleted since the page was shown is reported as
         ' missing.
@@ -136,7 +136,7 @@ Partial Public Class editexam
             Exit Sub
         End If
         Dim errormsg As String = Nothing
-        If Not ex.UpdateExamInfo(Me.getUserId, printscore, raty, t1, t2, timelen, _
+        If Not ex.UpdateExamInfo(Me.getUserId, printscore, testOrder, t1, t2, timelen, _
                webEnter.Checked, R_page.Checked, CB_lockPage.Checked, DDL_el.SelectedValue, RB_level.Checked, errormsg) Then
             WebMsg1.displayMsg(errormsg, WebControls.WebMsg.iconType.error, Nothing, WebControls.WebMsg.buttonType.cancel)
             Exit Sub

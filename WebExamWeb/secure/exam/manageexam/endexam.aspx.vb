@@ -15,25 +15,23 @@ Partial Class jsks
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' The grid is bound only on first load. Postbacks rely on each handler rebinding it.
         If Not IsPostBack Then
-            Dim bll As New DAL.exam_dal
-            Dim us As String = getUserId
-            Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(us)
+            Dim userId As String = getUserId
+            Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(userId)
             GridView1.DataSource = GridViewSource
             GridView1.DataBind()
         End If
     End Sub
 
     Protected Sub GridView1_PageIndexChanging(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewPageEventArgs) Handles GridView1.PageIndexChanging
-        Dim bll As New DAL.exam_dal
-        Dim us As String = getUserId
-        Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(us)
+        Dim userId As String = getUserId
+        Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(userId)
         GridView1.PageIndex = e.NewPageIndex
         GridView1.DataSource = GridViewSource
         GridView1.DataBind()
     End Sub
 
     Protected Sub GridView1_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles GridView1.RowCommand
-        Dim us As String = getUserId
+        Dim userId As String = getUserId
         Select Case e.CommandName
             Case "staticExam"
                 ' CommandArgument is the row index within the current page. Cell 0 holds the exam
@@ -42,7 +40,7 @@ Partial Class jsks
                 Dim es As ExamSystem = ExamSystem.getExamSystem(examId)
                 If es Is Nothing Then Return
                 Dim errorInfo As String = Nothing
-                If Not es.changeToStaticExam(us, errorInfo) Then
+                If Not es.changeToStaticExam(userId, errorInfo) Then
                     Master.displayMsg(errorInfo, Global.WebExam.Web.Page.iconType.Error, Nothing, Global.WebExam.Web.Page.buttonType.OK)
                 Else
                     ' Redirect ends the request, so the rebinding below runs only when conversion
@@ -51,8 +49,7 @@ Partial Class jsks
                 End If
         End Select
         ' This runs for every row command, including Delete, which fires before RowDeleting.
-        Dim bll As New DAL.exam_dal
-        Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(us)
+        Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(userId)
         GridView1.DataSource = GridViewSource
         GridView1.DataBind()
     End Sub
@@ -107,10 +104,9 @@ Partial Class jsks
     Protected Sub GridView1_RowDeleting(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewDeleteEventArgs) Handles GridView1.RowDeleting
         If GridView1.Rows.Count >= 1 Then
             Dim id As String = GridView1.Rows(e.RowIndex).Cells(0).Text
-            Dim bll As New DAL.exam_dal
-            Dim us As String = getUserId
-            ExamSystem.delExam(id, us, "")
-            Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(us)
+            Dim userId As String = getUserId
+            ExamSystem.delExam(id, userId, "")
+            Dim GridViewSource As DataSet = DAL.exam_dal.myTimeEndExamDS(userId)
             GridView1.DataSource = GridViewSource
             ' The row count changed, so the grid returns to the first page.
             GridView1.PageIndex = 0

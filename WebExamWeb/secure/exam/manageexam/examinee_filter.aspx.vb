@@ -6,7 +6,6 @@ Partial Class examinee_filter
 
 
         If Not IsPostBack Then
-            Dim DAL As New exam_dal
             Dim userId As String = getUserId
             ' The grid lists the finished tests of the current user.
             Dim ds As DataSet = exam_dal.myEndExamDS(userId)
@@ -20,7 +19,6 @@ Partial Class examinee_filter
         If Me.DataGrid1.CurrentPageIndex >= 0 And Me.DataGrid1.CurrentPageIndex < Me.DataGrid1.PageCount Then
             ' The grid shows the new page only after it is rebound with the data.
             Me.DataGrid1.CurrentPageIndex = e.NewPageIndex
-            Dim DAL As New exam_dal
             Dim userId As String = getUserId
             Dim ds As DataSet = exam_dal.myEndExamDS(userId)
             Me.DataGrid1.DataSource = ds
@@ -29,7 +27,7 @@ Partial Class examinee_filter
     End Sub
 
     Private Sub Button_ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_ok.Click
-        Dim len As Integer
+        Dim result As Integer
         ' The selection comes from a plain form field, not a server control, so it is read from
         ' Request.Form.
         Dim RadioName As String = Request.Form("RadioName")
@@ -61,10 +59,10 @@ Partial Class examinee_filter
                 ' CSng follows the current culture and throws on text that is not a number.
                 Dim ptnum As Single = CSng(point)
                 Dim userId As String = getUserId
-                len = exam_dal.addExamee_filter(userId, toexam, RadioName, operator_condition, ptnum)
+                result = exam_dal.addExamee_filter(userId, toexam, RadioName, operator_condition, ptnum)
                 ' A count of zero or more means success. The codes -1, -2 and -3 each write a
                 ' message and end the response.
-                Select Case len
+                Select Case result
                     Case Is >= 0
                         ' On success the popup reloads the window that opened it and then closes
                         ' itself.

@@ -11,11 +11,11 @@ Partial Class grade
     Protected Sub LinkButton_del_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim id As String = Request.QueryString("id")
         If id = "" Or id Is Nothing Then Return
-        Dim student As String = getUserId
+        Dim userId As String = getUserId
         Dim es As ExamSystem = ExamSystem.getExamSystem(id)
         If es Is Nothing Then Return
-        Dim flag As Boolean = es.deleteGrade(student, "")
-        If flag Then
+        Dim deleted As Boolean = es.deleteGrade(userId, "")
+        If deleted Then
             If Not Page.ClientScript.IsClientScriptBlockRegistered("a") Then
                 Dim sc As String = "alert('" & GetGlobalResourceObject("globalization", "success") & "')"
                 Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "a", sc, True)
@@ -35,7 +35,7 @@ Partial Class grade
     Protected Sub Butn_save_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Butn_save.Click
         Dim id As String = Request.QueryString("id")
         If id = "" Or id Is Nothing Then Return
-        Dim student As String = getUserId
+        Dim userId As String = getUserId
         Dim gradeValueList As Dictionary(Of String, Decimal) = New Dictionary(Of String, Decimal)
         For i As Short = 1 To 5
             Dim grade As String = ""
@@ -54,8 +54,8 @@ Partial Class grade
         Next
         Dim es As ExamSystem = ExamSystem.getExamSystem(id)
         If es Is Nothing Then Return
-        Dim flag As Boolean = es.insertGrade(gradeValueList, student, "")
-        If flag Then
+        Dim saved As Boolean = es.insertGrade(gradeValueList, userId, "")
+        If saved Then
             ' Without a "from" parameter the page stays and shows an alert. Otherwise it returns
             ' to kslist.aspx for the same exam.
             If Request.QueryString("from") = "" Then

@@ -20,10 +20,10 @@ Partial Class groupassign
         Else
             Dim groupassign As XmlDocument
             groupassign = examsystem.overGroupAssignToTestXML()
-            Dim objectOuter As String = groupassign.OuterXml
+            Dim xml As String = groupassign.OuterXml
             Response.ContentType = "text/xml"
             Response.Charset = "utf-8"
-            Response.Write(objectOuter)
+            Response.Write(xml)
             ' Response.End stops the page here, so none of the page's own markup is appended after
             ' the XML.
             Response.End()

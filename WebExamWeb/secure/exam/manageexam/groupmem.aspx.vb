@@ -27,18 +27,18 @@ Public Class groupmem
             Exit Sub
         End If
         Dim CheckerGroup As CheckGroupData
-        Dim sStr As String
+        Dim groupsXml As String
         Dim sMsg As String = ""
         CheckerGroup = DAQ.CheckerGroupTable.getGroupsByExamId(sExamid, sMsg)
-        sStr = ""
+        groupsXml = ""
         If Not CheckerGroup Is Nothing Then
-            sStr = CheckerGroup.GetXml
+            groupsXml = CheckerGroup.GetXml
         End If
 
         Response.ContentType = "text/xml"
         Response.Charset = "utf-8"
         Response.ContentEncoding = System.Text.Encoding.GetEncoding("utf-8")
-        Response.Write("<?xml version=""1.0"" encoding=""utf-8""?>" & sStr)
+        Response.Write("<?xml version=""1.0"" encoding=""utf-8""?>" & groupsXml)
         Response.End()
     End Sub
 End Class

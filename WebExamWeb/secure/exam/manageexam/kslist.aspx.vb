@@ -94,11 +94,11 @@ Partial Class examuserlist
         Dim ip2Sect As String() = ip2.Split(".".ToCharArray)
         Dim i As Integer
         For i = 0 To ip1Sect.Length - 1
-            Dim num1 As Integer = CInt(ip1Sect(i))
-            Dim num2 As Integer = CInt(ip2Sect(i))
-            If num1 < num2 Then
+            Dim part1 As Integer = CInt(ip1Sect(i))
+            Dim part2 As Integer = CInt(ip2Sect(i))
+            If part1 < part2 Then
                 Return True
-            ElseIf num1 > num2 Then
+            ElseIf part1 > part2 Then
                 Return False
             End If
         Next
@@ -277,15 +277,15 @@ Partial Class examuserlist
         If examList Is Nothing Then
             Exit Sub
         End If
-        Dim sTmp As String = Nothing
-        If (examList.deleteExaminee(getUserId, users, sTmp)) Then
+        Dim msg As String = Nothing
+        If (examList.deleteExaminee(getUserId, users, msg)) Then
             refreshPage()
 
             Response.Write("<script language=javascript>")
             Response.Write("alert('" & GetGlobalResourceObject("globalization", "success") & "')")
             Response.Write("</script>")
         Else
-            Master.displayMsg(sTmp, WebExam.Web.Page.iconType.IconError)
+            Master.displayMsg(msg, WebExam.Web.Page.iconType.IconError)
         End If
     End Sub
 
@@ -308,11 +308,11 @@ Partial Class examuserlist
         If exam Is Nothing Then
             Exit Sub
         End If
-        Dim sTmp As String = Nothing
-        If (exam.reEnterExam(getUserId, users, sTmp)) Then
+        Dim msg As String = Nothing
+        If (exam.reEnterExam(getUserId, users, msg)) Then
             refreshPage()
         Else
-            Master.displayMsg(sTmp, WebExam.Web.Page.iconType.IconError)
+            Master.displayMsg(msg, WebExam.Web.Page.iconType.IconError)
         End If
     End Sub
 

@@ -96,24 +96,24 @@ Public Class ExamSchedulePage
             End If
 
             ' This stays 0 unless scoreList1 or scoreList2 is checked.
-            Dim score_pub_mode As ScorePublicDegree = 0
+            Dim score_pub_mode As ScorePublicDegree = ScorePublicDegree.dontpublic
 
             If Me.scoreList2.Checked Then
-                score_pub_mode = 2
+                score_pub_mode = ScorePublicDegree.publicAll
             ElseIf Me.scoreList1.Checked Then
-                score_pub_mode = 1
+                score_pub_mode = ScorePublicDegree.dontPublicAnswer
             End If
 
-            Dim testrand As testRandOrder = 0
+            Dim testrand As testRandOrder = testRandOrder.keepOrder
 
 
             If Me.CB_ran1.Checked Then
-                testrand = 1
+                testrand = testRandOrder.randOrder
             End If
 
             ' This is checked after CB_ran1, so level 2 wins if both are set.
             If Me.CB_ran2.Checked Then
-                testrand = 2
+                testrand = testRandOrder.RanForPages
             End If
 
 
@@ -148,11 +148,11 @@ Public Class ExamSchedulePage
     ByVal enterLimitation As Integer, _
     ByVal useLevelForResult As Boolean)
 
-        Dim ruser_name As String = Me.getUserId
+        Dim userId As String = Me.getUserId
 
         Dim msg As String = Nothing
 
-        Dim ur As UserRoleSystem = UserRoleSystem.getInstance(ruser_name)
+        Dim ur As UserRoleSystem = UserRoleSystem.getInstance(userId)
 
         ' The method returns with no message shown.
         If ur Is Nothing Then
