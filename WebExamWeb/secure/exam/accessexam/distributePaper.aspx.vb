@@ -28,8 +28,8 @@ Partial Public Class submit
 
         Dim xmlDoc As New XmlDocument
         xmlDoc.XmlResolver = Nothing
-        Dim rex = System.Text.Encoding.GetEncoding("utf-8").GetString(bytes, 0, dataLen)
-        xmlDoc.LoadXml(rex)
+        Dim xmlText = System.Text.Encoding.GetEncoding("utf-8").GetString(bytes, 0, dataLen)
+        xmlDoc.LoadXml(xmlText)
 
         Dim exam As ExamSystem = ExamSystem.getExamSystem(eId)
 
@@ -63,11 +63,11 @@ Partial Public Class submit
                     Exit Sub
                 End If
                 '交卷，结束考试记录考试状态
-                Dim str As String = Nothing
+                Dim message As String = Nothing
                 If exam.displayScore <> ExamTable.examData.ScorePublicDegree.paperNot Then
-                    str = Resources.globalization.scoreis + "&nbsp;&nbsp;&nbsp;<b>" + strScore + "</b>"
+                    message = Resources.globalization.scoreis + "&nbsp;&nbsp;&nbsp;<b>" + strScore + "</b>"
                 Else
-                    str = Resources.globalization.handPaperOk
+                    message = Resources.globalization.handPaperOk
                 End If
 
 
@@ -80,9 +80,9 @@ Partial Public Class submit
                 System.Web.Security.FormsAuthentication.SignOut()
 
 
-                Dim coll As System.Web.HttpCookieCollection = System.Web.HttpContext.Current.Request.Cookies
-                For i = 0 To coll.Count - 1
-                    Dim cookie As System.Web.HttpCookie = coll(i)
+                Dim cookies As System.Web.HttpCookieCollection = System.Web.HttpContext.Current.Request.Cookies
+                For i = 0 To cookies.Count - 1
+                    Dim cookie As System.Web.HttpCookie = cookies(i)
                     If cookie.Name <> "client:myId" Then
                         cookie.Expires = DateTime.Today.AddYears(-100)
                         System.Web.HttpContext.Current.Response.Cookies.Add(cookie)
@@ -91,7 +91,7 @@ Partial Public Class submit
                 Next
 
 
-                Dim jsstr = "<script language='javascript'>top.location.href='../../../msg.htm?m=" + Server.UrlEncode(str) + "&r=secure/logon.aspx'</script>"
+                Dim jsstr = "<script language='javascript'>top.location.href='../../../msg.htm?m=" + Server.UrlEncode(message) + "&r=secure/logon.aspx'</script>"
                 Response.Write(jsstr)
                 Response.End()
 

@@ -5,26 +5,25 @@ Partial Public Class secure_exam_accessexam_upload
     Implements System.Web.SessionState.IRequiresSessionState
 
     Protected Sub Btn_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_OK.Click
-        Dim hfpostfilepath As System.Web.HttpPostedFile = Nothing
+        Dim postedFile As System.Web.HttpPostedFile = Nothing
         Dim sl_from As String = Request.Form("sl_from")
-        Dim filter As FileInfo = Nothing
         Dim ctrlId As String = Request("test")
         Dim examId As String = Request("exam")
         Dim userId = getUserId
-        hfpostfilepath = Fpath.PostedFile
-        Dim fileLen As Integer = hfpostfilepath.ContentLength
+        postedFile = Fpath.PostedFile
+        Dim fileLen As Integer = postedFile.ContentLength
 
         Dim msg As String
         If fileLen = 0 Then
             msg = Resources.globalization.fileLenZero
         Else
-            Dim fn = System.IO.Path.GetFileName(hfpostfilepath.FileName)
+            Dim fileName = System.IO.Path.GetFileName(postedFile.FileName)
             Dim uploadPath As String = Common.Configuration.getExamineeUploadPath(examId, userId, ctrlId)
 
             If Not Directory.Exists(uploadPath) Then Directory.CreateDirectory(uploadPath)
-            hfpostfilepath.SaveAs(System.IO.Path.Combine(uploadPath, fn))
+            postedFile.SaveAs(System.IO.Path.Combine(uploadPath, fileName))
 
-            msg = fn
+            msg = fileName
         End If
 
         Response.Write(String.Format("<script type='text/javascript'>opener.uploadStatu('{0}',2,'{1}');self.close();</script>", HttpUtility.JavaScriptStringEncode(ctrlId), HttpUtility.JavaScriptStringEncode(msg)))
