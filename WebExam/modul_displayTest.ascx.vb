@@ -1,5 +1,4 @@
 Imports System.Web.UI.WebControls
-Imports WebExam.Web.copyright
 
 
 Public Class modul_displayTest
@@ -71,19 +70,19 @@ Public Class modul_displayTest
             Exit Sub
         End If
 
-        Dim obj As Label
-        obj = New Label
+        Dim lbl As Label
+        lbl = New Label
         If plain Then
             '純文字
-            obj.Text = Me.HtmlEntitiesEncode(text)
+            lbl.Text = Me.HtmlEntitiesEncode(text)
         Else
-            obj.Text = text
+            lbl.Text = text
         End If
-        obj.CssClass = If(plain, plainCss, richCss)
+        lbl.CssClass = If(plain, plainCss, richCss)
 
         ' Added at PreRender, so values of text and plain set any time before then still take
         ' effect.
-        Me.Controls.Add(obj)
+        Me.Controls.Add(lbl)
     End Sub
 #End Region
 
