@@ -26,31 +26,31 @@ Partial Class secure_editAnswertest
         ' A missing testid converts to 0 and takes the new-question branch below.
         Dim testid As Long = CLng(st)
         If testid > 0 Then
-            Dim tsql As String = Nothing
+            Dim errMsg As String = Nothing
             Dim ts As New BLL.AnswerTestStore(subjectid)
             Dim userAccount As String = User.Identity.Name
             If Len(userAccount) = 0 Then
                 WebMsg1.displayMsg(Resources.globalization.timeOut)
                 Exit Sub
             End If
-            Dim userc As BLL.User.UserRoleSystem
+            Dim roleUser As BLL.User.UserRoleSystem
             If Not User.Identity.IsAuthenticated Then
                 WebMsg1.displayMsg(Resources.globalization.timeOut)
                 Exit Sub
             End If
-            userc = getInstance(userAccount)
-            If userc Is Nothing Then
+            roleUser = getInstance(userAccount)
+            If roleUser Is Nothing Then
                 WebMsg1.displayMsg(Resources.globalization.timeOut)
                 Exit Sub
             End If
             Dim ds As DAQ.TableData.T4Data = Nothing
             Dim kp As Dictionary(Of Long, String) = Nothing
-            ' On failure getByTestId leaves its message in tsql, which is shown as is.
-            If ts.getByTestId(userc, testid, ds, kp, tsql) Then
-                Dim rows As DataRowCollection = CType(ds, DataSet).Tables("t4").Rows
+            ' On failure getByTestId leaves its message in errMsg, which is shown as is.
+            If ts.getByTestId(roleUser, testid, ds, kp, errMsg) Then
+                Dim rows As DataRowCollection = ds.Tables("t4").Rows
                 If rows.Count = 0 Then
-                    tsql = Resources.globalization.testNotExists
-                    WebMsg1.displayMsg(tsql)
+                    errMsg = Resources.globalization.testNotExists
+                    WebMsg1.displayMsg(errMsg)
                 ElseIf Not ClientScript.IsClientScriptBlockRegistered("test") Then
                     Dim js As New StringBuilder '--绑定数据
                     js.Append("var _test=new Array();")
@@ -84,7 +84,7 @@ Partial Class secure_editAnswertest
                     ClientScript.RegisterClientScriptBlock(Me.GetType, "test", js.ToString, True)
                 End If
             Else
-                WebMsg1.displayMsg(tsql)
+                WebMsg1.displayMsg(errMsg)
             End If
         Else
             ' The same "test" key as above, so only one block is ever registered.

@@ -31,7 +31,7 @@ Partial Class secure_editJudgetest
             ' question.
             If testId > 0 Then '编辑待修改的试题
                 Dim errMsg As String = Nothing
-                Dim tms As New BLL.JudgeTestStore(subject_Id)
+                Dim testStore As New BLL.JudgeTestStore(subject_Id)
                 Dim uid As String = HttpContext.Current.User.Identity.Name '当前用户，这里一定是合法用户（由前一个页面的访问过程保证）
                 If Len(uid) = 0 Then
                     WebMsg1.displayMsg(Resources.globalization.timeOut)
@@ -40,16 +40,16 @@ Partial Class secure_editJudgetest
                     WebMsg1.displayMsg(Resources.globalization.timeOut)
                     Return
                 End If
-                Dim uids As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(uid)
+                Dim roleUser As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(uid)
                 ' The time-out message is shown without a Return; the loading code sits in the
                 ' Else branch.
-                If uids Is Nothing Then
+                If roleUser Is Nothing Then
                     WebMsg1.displayMsg(Resources.globalization.timeOut)
                 Else
                     Dim t As DAQ.TableData.T3Data = Nothing
                     Dim kpDic As Dictionary(Of Int64, String) = Nothing
                     ' t and kpDic are read only after getByTestId returns True.
-                    If tms.getByTestId(uids, testId, t, kpDic, errMsg) Then
+                    If testStore.getByTestId(roleUser, testId, t, kpDic, errMsg) Then
                         Dim tRows As DataRowCollection = t.Tables("t3").Rows
                         If tRows.Count = 0 Then
                             errMsg = Resources.globalization.testNotExists

@@ -106,14 +106,14 @@ Partial Class secure_editfilltest
             If sbKey.Length > 0 Then
                 strKey = sbKey.ToString().Substring(0, sbKey.Length - 1)
             End If
-            Dim di As String = "''"
+            Dim explain As String = "''"
             ' A null column 8 becomes the empty script string ''.
-            If Not row.IsNull(8) Then di = "'" + ClientAPI.GetSafeJSString(CStr(row.Item(8))) + "'"
+            If Not row.IsNull(8) Then explain = "'" + ClientAPI.GetSafeJSString(CStr(row.Item(8))) + "'"
             strScript.Append(String.Format("var _kpIdStr=""{0}"";", strKey))
             ' CByte throws if column 4 falls outside 0 to 255.
             strScript.Append(String.Format("var _degree=""{0}"";", CByte(row.Item(4))))
             ' The editor reads _para by position, so the index order must stay as it is.
-            strScript.Append("_para=new Array();_para[0]=parent.window.frames[1];_para[1]=_degree;_para[2]=_kpIdStr;_para[3]=_test;_para[4]=_keyArr;_para[5]=1;_para[6]=" + di + ";")
+            strScript.Append("_para=new Array();_para[0]=parent.window.frames[1];_para[1]=_degree;_para[2]=_kpIdStr;_para[3]=_test;_para[4]=_keyArr;_para[5]=1;_para[6]=" + explain + ";")
 
             ClientScript.RegisterClientScriptBlock(Page.GetType(), "test", strScript.ToString(), True)
         End If

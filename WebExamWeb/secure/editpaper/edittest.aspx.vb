@@ -33,7 +33,7 @@ Partial Class secure_editpaper_edittest
             ' anything else goes to the new-question branch.
             If testId > 0 Then '编辑待修改的试题
                 Dim errMsg As String = Nothing
-                Dim tms As New BLL.SingleTestStore(subject_Id)
+                Dim testStore As New BLL.SingleTestStore(subject_Id)
                 Dim uid As String = HttpContext.Current.User.Identity.Name '当前用户，这里一定是合法用户（由前一个页面的访问过程保证）
                 ' An empty name and an unauthenticated identity both show the time-out message and
                 ' stop before any data is read.
@@ -44,17 +44,17 @@ Partial Class secure_editpaper_edittest
                     WebMsg1.displayMsg(Resources.globalization.timeOut)
                     Return
                 End If
-                Dim uids As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(uid)
+                Dim roleUser As BLL.User.UserRoleSystem = BLL.User.UserRoleSystem.getInstance(uid)
                 ' Here the time-out message is shown without a Return; nothing else runs because
                 ' the rest sits in the Else branch.
-                If uids Is Nothing Then
+                If roleUser Is Nothing Then
                     WebMsg1.displayMsg(Resources.globalization.timeOut)
                 Else
                     Dim t As DAQ.TableData.T0Data = Nothing
                     Dim kpDic As Dictionary(Of Int64, String) = Nothing
                     ' t and kpDic start as Nothing and are read only after getByTestId returns
                     ' True; on False, errMsg is shown.
-                    If tms.getByTestId(uids, testId, t, kpDic, errMsg) Then
+                    If testStore.getByTestId(roleUser, testId, t, kpDic, errMsg) Then
                         Dim tRows As DataRowCollection = t.Tables("t0").Rows
                         If tRows.Count = 0 Then
                             errMsg = Resources.globalization.testNotExists
