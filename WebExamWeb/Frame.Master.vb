@@ -3,8 +3,6 @@ Imports System.Text
 Partial Public Class Frame
     Inherits System.Web.UI.MasterPage
 
-    Dim pHTML As New StringBuilder()
-
     ''' <summary>
     ''' Shows text in a client-side message box once the page is ready. If gotoUrl is set, closing
     ''' the box navigates there.

@@ -30,13 +30,13 @@ Public Class previewmypaper
         If Not IsInsideFolder(paperRoot, sourceDir) Then
             Throw New HttpException(404, "file is not found!")
         End If
-        Dim obj As String = Path.Combine(sourceDir, "testpaper.xml")
+        Dim xmlFile As String = Path.Combine(sourceDir, "testpaper.xml")
 
 
-        If Not File.Exists(obj) Then
+        If Not File.Exists(xmlFile) Then
             Throw New HttpException(404, "file is not found!")
         End If
-        Response.WriteFile(obj)
+        Response.WriteFile(xmlFile)
     End Sub
 
     ''' <summary>

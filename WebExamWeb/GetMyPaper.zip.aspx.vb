@@ -26,16 +26,16 @@ Public Class downmypaper
 
         Dim paperRoot As String = WebExam.Common.Configuration.myPaperScriptPath(username)
         Dim sourceDir As String = Path.Combine(paperRoot, paper)
-        Dim obj As String
+        Dim zipFile As String
 
         ' The folder must resolve under the user's root and exist before it is zipped.
         If Not IsInsideFolder(paperRoot, sourceDir) OrElse Not Directory.Exists(sourceDir) Then
             Throw New HttpException(404, "file is not found!")
         End If
 
-        obj = Path.Combine(sourceDir, "testpaper.zip")
+        zipFile = Path.Combine(sourceDir, "testpaper.zip")
         Dim fileName As String = "testpaper.zip"
-        If Not File.Exists(obj) Then
+        If Not File.Exists(zipFile) Then
             ' The archive is built in the temp path, since zipping inside sourceDir could include
             ' itself. It gets a random name and is moved into place only when complete.
             Dim zippedFileName As String = Path.Combine(WebExam.Common.Configuration.myTempPath(username), Path.GetRandomFileName & ".zip")
@@ -43,15 +43,15 @@ Public Class downmypaper
             Try
                 ' True includes subfolders recursively.
                 fz.CreateZip(zippedFileName, sourceDir, True, Nothing)
-                File.Move(zippedFileName, obj)
-            Catch ex As IOException When File.Exists(obj)
+                File.Move(zippedFileName, zipFile)
+            Catch ex As IOException When File.Exists(zipFile)
                 ' A request at the same time moved its archive into place first; that one is sent.
             Finally
                 File.Delete(zippedFileName)
             End Try
         End If
 
-        Dim fi As New FileInfo(obj)
+        Dim fi As New FileInfo(zipFile)
         If fi.Exists Then
             Response.Clear()
             Response.ClearHeaders()
@@ -64,7 +64,7 @@ Public Class downmypaper
             Response.AddHeader("Content-Disposition", "attachment;filename=" + HttpUtility.UrlEncode(System.Text.Encoding.UTF8.GetBytes(fileName)))
             Response.AddHeader("Content-Length", fi.Length.ToString())
             Response.ContentType = "application/octet-stream"
-            Response.WriteFile(obj)
+            Response.WriteFile(zipFile)
             Response.Flush()
         Else
             Throw New HttpException(404, "file is not found!")

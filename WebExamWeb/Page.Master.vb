@@ -3,8 +3,6 @@ Imports System.Text
 Partial Public Class Page
     Inherits System.Web.UI.MasterPage
 
-    Private pHTML As New StringBuilder
-
     ''' <summary>
     ''' Renders text as a client-side message once the page is ready. With gotoUrl set, closing it
     ''' navigates there.
