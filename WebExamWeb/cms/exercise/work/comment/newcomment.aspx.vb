@@ -56,9 +56,6 @@ Partial Public Class newcomment
         If answer Is Nothing Then
             Response.End()
         Else
-            Dim UserId As String
-            UserId = Me.getUserId()
-
             Response.End()
         End If
     End Sub
