@@ -10,18 +10,18 @@ Public Class ExamEndDatePage
     Protected WithEvents DataGrid2 As DataGrid
     Protected WithEvents BtnQ As Button
 
-    Protected WithEvents SqlContenet As MySqlConnection
+    Protected WithEvents sqlConnection As MySqlConnection
     Protected WithEvents cmd As MySqlCommand
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        SqlContenet = New MySqlConnection()
+        sqlConnection = New MySqlConnection()
 
         cmd = New MySqlCommand()
 
         'cmd
         cmd.CommandText = "sl_exam_finish"
         cmd.CommandType = System.Data.CommandType.StoredProcedure
-        cmd.Connection = SqlContenet
+        cmd.Connection = sqlConnection
         cmd.Parameters.Add(New MySqlParameter("@endTime", MySqlDbType.DateTime))
 
     End Sub
@@ -38,7 +38,7 @@ Public Class ExamEndDatePage
 
         Dim currentDataReader As MySqlDataReader
 
-        SqlContenet.Open()
+        sqlConnection.Open()
         Try
             currentDataReader = currentSqlCommand.ExecuteReader()
 
@@ -46,7 +46,7 @@ Public Class ExamEndDatePage
             DataGrid2.DataBind()
             currentDataReader.Close()
         Finally
-            SqlContenet.Close()
+            sqlConnection.Close()
         End Try
 
     End Sub
@@ -56,7 +56,7 @@ Public Class ExamEndDatePage
     ''' </summary>
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
-        SqlContenet.ConnectionString = Common.Configuration.ConnectionString
+        sqlConnection.ConnectionString = Common.Configuration.ConnectionString
         ' On first load the list covers exams finished up to the current moment.
         If Not Page.IsPostBack Then
             Dim endTime As DateTime = Now()
@@ -95,8 +95,7 @@ Public Class ExamEndDatePage
     ''' The client check() runs first; when it returns false the postback is cancelled.
     ''' </summary>
     Protected Sub BtnQ_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnQ.PreRender
-        Dim js_event As String = "return check();"
-        BtnQ.Attributes.Add("onclick", js_event)
+        BtnQ.Attributes.Add("onclick", "return check();")
 
     End Sub
 End Class

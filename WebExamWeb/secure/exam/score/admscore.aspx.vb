@@ -11,13 +11,12 @@ Public Class exam_score_admscore
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not IsPostBack Then
 
-            Dim ss = Me.User.Identity.Name
+            Dim userName = Me.User.Identity.Name
             ' A request with no identity name goes to the logon page.
-            If Len(ss) = 0 Then
+            If Len(userName) = 0 Then
                 Me.Response.Redirect("~/secure/logon.aspx")
             Else
                 Dim userid As String
-                Dim oDm As New exam_dal
                 userid = getUserId
                 Dim ds As Data.DataSet = exam_dal.myEndExamDS(userid)
                 DataGrid2.DataSource = ds
@@ -30,7 +29,6 @@ Public Class exam_score_admscore
         ' The full list is reloaded each time and the grid shows only the requested page of it.
         If DataGrid2.CurrentPageIndex >= 0 And DataGrid2.CurrentPageIndex < DataGrid2.PageCount Then
             Dim userid As String
-            Dim oDm As New exam_dal
             userid = getUserId
             Dim ds As Data.DataSet = exam_dal.myEndExamDS(userid)
             DataGrid2.DataSource = ds
@@ -48,7 +46,6 @@ Public Class exam_score_admscore
 
 
             Dim userid As String
-            Dim oDm As New exam_dal
             userid = getUserId
             Dim ds As Data.DataSet = exam_dal.myEndExamDS(userid)
             DataGrid2.DataSource = ds
