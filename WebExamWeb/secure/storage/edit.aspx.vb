@@ -6,8 +6,8 @@ Partial Class storage_edit
         ' Pane setup runs only on the first request, not on postbacks.
         If Not Page.IsPostBack Then
             Dim subjectid As String = Request.QueryString("subjectId")
-            Dim clasea As String = Request.QueryString("class")
-            Select Case clasea
+            Dim testClass As String = Request.QueryString("class")
+            Select Case testClass
                 Case "a"
                     testsPane.ContentUrl = "lista.aspx?subjectid=" & subjectid
                 Case "b"

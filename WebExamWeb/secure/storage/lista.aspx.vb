@@ -73,7 +73,6 @@ Partial Class secure_storage_lista
         Dim sF As Decimal = CDec(Request.Form("T_sf"))
         Dim levle As Byte = CByte(Request.Form("T_levle"))
         Dim keyPoints1 As String = Request.Form("T_kp1")
-        Dim keyPoints2 As String = Request.Form("T_kp2")
 
         ' At least one of the six options must carry a non-zero score, and negative scores count
         ' too. Scores 0, 0, 3, 0, 0, 0 give choice = 1 and pass. All zeros throw instead of
@@ -118,11 +117,9 @@ Partial Class secure_storage_lista
         ' Empty entries are skipped, so "3,,5," yields 3 and 5. A non-numeric entry makes CLng
         ' throw.
         Dim pk() As String = keyPoints1.Split(","c)
-        Dim pk2 As Long
         For i As Integer = 0 To pk.Length - 1
             If pk(i) <> "" Then
-                pk2 = CLng(pk(i))
-                kp.Add(pk2)
+                kp.Add(CLng(pk(i)))
             End If
 
         Next
@@ -136,12 +133,12 @@ Partial Class secure_storage_lista
 
         ' T_insert = "1" appends a new question and returns its id in testId. Any other value
         ' updates the question whose id is posted in T_testId.
-        Dim edit As Boolean = Request.Form("T_insert") = "1"
+        Dim isInsert As Boolean = Request.Form("T_insert") = "1"
         Dim msg As String
         msg = Nothing
         Dim testId As Long
 
-        If edit Then
+        If isInsert Then
             If Not SingleTestStore.append(note, subjectId, userRole, anwserIsPlain, levle, testCont, xxA, xxB, xxC, xxD, xxE, xxF, sA, sB, sC, sD, sE, sF, kp, testId, msg) Then
                 displayMsg(msg)
                 Return

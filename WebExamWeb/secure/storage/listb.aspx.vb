@@ -17,13 +17,13 @@ Partial Public Class storage_listb
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Me.Page.IsPostBack = False Then
             ' A non-numeric subjectid throws InvalidCastException.
-            Dim idx As Long = Request.QueryString("subjectid")
+            Dim subjectId As Long = Request.QueryString("subjectid")
 
-            Dim subject As SubjectSystem = SubjectSystem.getInstance(idx)
+            Dim subject As SubjectSystem = SubjectSystem.getInstance(subjectId)
             If subject Is Nothing = False Then
                 Me.L_subjectName.Text = subject.fullName
                 'keyPoint list
-                Dim dr As IDataReader = TestKeyWordTable.getBySubject(idx)
+                Dim dr As IDataReader = TestKeyWordTable.getBySubject(subjectId)
                 Dim lst As ListItem
                 While dr.Read
                     ' Column 0 is the Int64 key point id and column 1 is its name. The id is
@@ -59,11 +59,11 @@ Partial Public Class storage_listb
 
         Dim usr As WebExam.BLL.User.UserRoleSystem = WebExam.BLL.User.UserRoleSystem.getInstance(User.Identity.Name)
         If usr Is Nothing = False Then
-            Dim idx As Long = Request.QueryString("subjectid")
-            Dim e1 As String = Nothing
-            ' On failure, delete returns False and puts the message in e1.
-            If Not WebExam.BLL.MulTestStore.delete(idx, usr, idlst, e1) Then
-                displayMsg(e1)
+            Dim subjectId As Long = Request.QueryString("subjectid")
+            Dim msg As String = Nothing
+            ' On failure, delete returns False and puts the message in msg.
+            If Not WebExam.BLL.MulTestStore.delete(subjectId, usr, idlst, msg) Then
+                displayMsg(msg)
 
 
             End If
@@ -137,24 +137,22 @@ Partial Public Class storage_listb
 
         Dim kp1 As String = Request.Form("T_kp1")
 
-        Dim kp2 As String = Request.Form("T_kp2")
-
         ' Counts the answer keys that are not blank. VB treats Nothing = "" as True, so a key
         ' missing from the form counts as blank. At least one key is required.
-        Dim k_i As Integer = 0
+        Dim keyCount As Integer = 0
         If ka <> "" Then
-            k_i = k_i + 1
+            keyCount = keyCount + 1
         End If
         If kb <> "" Then
-            k_i = k_i + 1
+            keyCount = keyCount + 1
         End If
         If kc <> "" Then
-            k_i = k_i + 1
+            keyCount = keyCount + 1
         End If
         If kd <> "" Then
-            k_i = k_i + 1
+            keyCount = keyCount + 1
         End If
-        If k_i = 0 Then
+        If keyCount = 0 Then
             Throw New Exception("data error")
 
         End If
@@ -170,7 +168,7 @@ Partial Public Class storage_listb
         End If
 
         Dim username As String = User.Identity.Name
-        Dim idx As Long = Request.QueryString("subjectid")
+        Dim subjectId As Long = Request.QueryString("subjectid")
 
         Dim keypointidlst As List(Of Long) = New List(Of Long)
         ' T_kp1 is a comma-separated list of key point ids, and blank entries are skipped, so
@@ -195,13 +193,13 @@ Partial Public Class storage_listb
 
         ' T_insert = "1" appends a new question. Any other value updates the question given by
         ' T_testId.
-        Dim bo_insert As Boolean = Request.Form("T_insert") = "1"
+        Dim isInsert As Boolean = Request.Form("T_insert") = "1"
         Dim errorstr As String = Nothing
-        If bo_insert Then
+        If isInsert Then
 
 
             Dim id As Long
-            If WebExam.BLL.MulTestStore.append(note, idx, usr, _plain, level, test, xxa, xxb, xxc, xxd, xxe, xxf,
+            If WebExam.BLL.MulTestStore.append(note, subjectId, usr, _plain, level, test, xxa, xxb, xxc, xxd, xxe, xxf,
                                                ka, kb, kc, kd, sa_s, sb_s, sc_s, sd_s, so_s, keypointidlst, id, errorstr) Then
 
 
@@ -215,7 +213,7 @@ Partial Public Class storage_listb
 
             Dim id As Long = Request.Form("T_testId")
 
-            If WebExam.BLL.MulTestStore.update(note, idx, usr, id, _plain, level, test, xxa, xxb, xxc, xxd, xxe, xxf,
+            If WebExam.BLL.MulTestStore.update(note, subjectId, usr, id, _plain, level, test, xxa, xxb, xxc, xxd, xxe, xxf,
                                                ka, kb, kc, kd, sa_s, sb_s, sc_s, sd_s, so_s, keypointidlst, errorstr) Then
 
             Else

@@ -77,8 +77,7 @@ Partial Public Class storage_listc
     End Sub
 
     Protected Sub PageNumbersPager1_PageNumberChanged(ByVal sender As Object, ByVal e As WebExam.WebControls.Pagers.PageNumberChangedEventArgs) Handles PageNumbersPager1.PageNumberChanged
-        Dim tmp = Me.PageNumbersPager1
-        Me.bound(tmp.CurrentPageNumber)
+        Me.bound(Me.PageNumbersPager1.CurrentPageNumber)
     End Sub
 
 
@@ -153,8 +152,8 @@ Partial Public Class storage_listc
 
     Protected Sub Btn_edit_Click(sender As Object, e As EventArgs) Handles Btn_edit.Click
 
-        Dim pointId As Int64
-        Dim plainText As String = Me.Request.Form("T_note")
+        Dim testId As Int64
+        Dim note As String = Me.Request.Form("T_note")
         Dim score As Decimal = CDec(Me.Request.Form("T_score"))
         Dim objective As Boolean = (Me.Request.Form("T_plain") = "1")
         Dim subId As Int64 = CLng(Me.Request.QueryString("subjectid"))
@@ -165,7 +164,6 @@ Partial Public Class storage_listc
         Dim key2 = Me.Request.Form("T_k2")
         Dim level As Byte = CByte(Me.Request.Form("T_levle"))
         Dim kp1 = Me.Request.Form("T_kp1")
-        Dim kp2 = Me.Request.Form("T_kp2")
         If key0 = "" Then
             Throw New System.Exception("data error")
         End If
@@ -183,15 +181,14 @@ Partial Public Class storage_listc
         ' Each space-separated token of key0 is one blank. For example, score 2 with "a @0 b"
         ' gives 3 blanks and a full score of 6.
         Dim keyss = key0.Split(" "c)
-        Dim scoreRatg As Int32 = keyss.Length
-        Dim keyxml As String = saveFillKey(score * scoreRatg, key0, key1, key2)
+        Dim blankCount As Int32 = keyss.Length
+        Dim keyxml As String = saveFillKey(score * blankCount, key0, key1, key2)
 
         Dim keyPri As New List(Of Int64)
 
         For Each ss In kp1.Split(","c)
             If Not ss = "" Then
-                Dim tmp = CLng(ss)
-                keyPri.Add(tmp)
+                keyPri.Add(CLng(ss))
             End If
         Next
 
@@ -201,19 +198,19 @@ Partial Public Class storage_listc
             Return
         End If
 
-        ' For an insert, append returns the new id in pointId. For an update, the id comes from
+        ' For an insert, append returns the new id in testId. For an update, the id comes from
         ' T_testId.
         Dim isInsert As Boolean = (Me.Request.Form("T_insert") = "1")
         Dim msg As String = Nothing
         If isInsert Then
-            If Not BLL.FillTestStore.append(plainText, _
-                                            subId, user, objective, level, testText, keyxml, keyPri, pointId, msg) Then
+            If Not BLL.FillTestStore.append(note, _
+                                            subId, user, objective, level, testText, keyxml, keyPri, testId, msg) Then
                 displayMsg(msg)
                 Return
             End If
         Else
-            pointId = CLng(Me.Request.Form("T_testId"))
-            If Not BLL.FillTestStore.update(plainText, subId, user, pointId, objective, level, testText, keyxml, keyPri, msg) Then
+            testId = CLng(Me.Request.Form("T_testId"))
+            If Not BLL.FillTestStore.update(note, subId, user, testId, objective, level, testText, keyxml, keyPri, msg) Then
                 displayMsg(msg)
                 Return
             End If
@@ -231,16 +228,14 @@ Partial Public Class storage_listc
         mykey.score = fullscore
 
         Dim keyss = key0.Split(" "c)
-        Dim scoreRatg As Int32 = keyss.Length
+        Dim blankCount As Int32 = keyss.Length
         ' Each blank is worth fullscore divided by the blank count, so 6 / 3 gives 2 per blank.
-        creatFillKey(keyss, key1, key2, mykey, fullscore / scoreRatg, True)
-        Dim xmlsk As String = mykey.outXmlNode.OuterXml
-
-        Return xmlsk
+        creatFillKey(keyss, key1, key2, mykey, fullscore / blankCount, True)
+        Return mykey.outXmlNode.OuterXml
     End Function
 
     Private Shared Sub creatFillKey(ByVal keyArr As String(),
-                                    ByVal key0 As String, ByVal key1 As String,
+                                    ByVal group0 As String, ByVal group1 As String,
                                     ByRef mykey As Key,
                                     ByVal score As Decimal, ByVal first As Boolean)
         Dim keys0 As New List(Of Integer)
@@ -275,7 +270,7 @@ Partial Public Class storage_listc
             If first Then
                 subkey.forKey = keys0
             End If
-            creatFillKey(key0.Split(" "c), key0, key1, subkey, score, False)
+            creatFillKey(group0.Split(" "c), group0, group1, subkey, score, False)
         End If
 
         If keys1.Count > 0 Then
@@ -284,7 +279,7 @@ Partial Public Class storage_listc
             If first Then
                 subkey.forKey = keys1
             End If
-            creatFillKey(key1.Split(" "c), key0, key1, subkey, score, False)
+            creatFillKey(group1.Split(" "c), group0, group1, subkey, score, False)
         End If
 
     End Sub

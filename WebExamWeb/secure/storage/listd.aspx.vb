@@ -81,7 +81,6 @@ Partial Class storage_listd
         ' Converting to Byte throws on a non-numeric value or one outside 0..255.
         Dim levle As Byte = Request.Form("T_levle")
         Dim kp1 As String = Request.Form("T_kp1")
-        Dim kp2 As String = Request.Form("T_kp2")
         Dim note As String = Request.Form("T_note")
         Dim score As Decimal = Request.Form("T_score")
         Dim plain As Boolean = (Request.Form("T_plain") = "1")
@@ -139,9 +138,9 @@ Partial Class storage_listd
         Dim tid As Long
         ' A "1" adds a new question and returns its id in tid. Any other value updates the
         ' question posted in T_testId.
-        Dim judegeIsAppend As Boolean = Request.Form("T_insert") = "1"
+        Dim isInsert As Boolean = Request.Form("T_insert") = "1"
         Dim errStr As String = Nothing
-        If judegeIsAppend Then
+        If isInsert Then
 
             '添加题库
             If BLL.JudgeTestStore.append(note, subjectid, userRole, plain, levle, test, scoreY, scoreN, kp1List, tid, errStr) Then

@@ -75,7 +75,6 @@ Partial Class storage_liste
         ' conversion to Byte.
         Dim level As Byte = Request.Form.Item("T_levle")
         Dim k1 As String = Request.Form.Item("T_kp1")
-        Dim k2 As String = Request.Form.Item("T_kp2")
 
         ' Comparing with "" and using Len also catch a missing field, since VB treats Nothing as
         ' an empty string here.
@@ -93,11 +92,9 @@ Partial Class storage_liste
         ' T_kp1 is a comma-separated id list. Empty entries are skipped, so "3,,7," yields 3 and
         ' 7. A non-numeric entry throws.
         Dim strkp1() As String = k1.Split(",")
-        Dim s As Long
         For i As Integer = 0 To strkp1.Length - 1
             If strkp1(i) <> "" Then
-                s = CLng(strkp1(i))
-                kp.Add(s)
+                kp.Add(CLng(strkp1(i)))
             End If
         Next
 

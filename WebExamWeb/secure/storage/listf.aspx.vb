@@ -97,7 +97,6 @@ Partial Class storage_listf
         Dim sD As Decimal = CDec(Request.Form("T_sd"))
         Dim levle As Byte = CByte(Request.Form("T_levle"))
         Dim keyPoints1 As String = Request.Form("T_kp1")
-        Dim keyPoints2 As String = Request.Form("T_kp2")
 
         ' At least one option must carry a non-zero score, and negative scores count too. Scores
         ' 0, 2, 0, 0 give choice = 1 and pass. All zeros throw instead of showing a message.
@@ -131,11 +130,9 @@ Partial Class storage_listf
         ' Empty entries are skipped, so "3,,5," yields 3 and 5. A non-numeric entry makes CLng
         ' throw.
         Dim pk() As String = keyPoints1.Split(","c)
-        Dim pk2 As Long
         For i As Integer = 0 To pk.Length - 1
             If pk(i) <> "" Then
-                pk2 = CLng(pk(i))
-                kp.Add(pk2)
+                kp.Add(CLng(pk(i)))
             End If
 
         Next
@@ -149,11 +146,11 @@ Partial Class storage_listf
 
         ' T_insert = "1" appends a new question and returns its id in testId. Any other value
         ' updates the question whose id is posted in T_testId.
-        Dim edit As Boolean = Request.Form("T_insert") = "1"
+        Dim isInsert As Boolean = Request.Form("T_insert") = "1"
         Dim msg As String
         msg = Nothing
         Dim testId As Long
-        If edit Then
+        If isInsert Then
             If Not ChoiceTestStore.append(note, subjectId, userRole, anwserIsPlain, levle, xxA, xxB, xxC, xxD, sA, sB, sC, sD, kp, testId, msg) Then
                 displayMsg(msg)
                 Return
