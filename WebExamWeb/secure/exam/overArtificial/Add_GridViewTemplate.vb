@@ -7,7 +7,7 @@ Imports AjaxControlToolkit
 ''' </summary>
 Public Class Add_GridViewTemplate
     Implements ITemplate
-    Private u_Type As DataControlRowType
+    Private rowType As DataControlRowType
     Dim column_title As String
     Dim pDataItem As String
     Dim pIsKeyCloumn As Boolean
@@ -15,7 +15,7 @@ Public Class Add_GridViewTemplate
 
     Public Sub New(ByVal isKeyCloumn As Boolean, ByVal r_type As DataControlRowType, ByVal col_name As String, _
     ByVal dataItem As String, ByVal maxScore As Decimal)
-        u_Type = r_type
+        rowType = r_type
         column_title = col_name
         pDataItem = dataItem
         pIsKeyCloumn = isKeyCloumn
@@ -29,7 +29,7 @@ Public Class Add_GridViewTemplate
 
     Public Sub InstantiateIn(ByVal container As Control) Implements ITemplate.InstantiateIn
         ' Row types other than Header and DataRow, such as footer or pager, get no controls.
-        Select Case u_Type
+        Select Case rowType
             Case DataControlRowType.Header
                 Dim l As New Literal
                 l.Text = column_title

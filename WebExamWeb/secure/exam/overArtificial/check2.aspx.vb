@@ -27,16 +27,14 @@ Partial Public Class exam_overArtificial_check2
             Exit Sub
         End Try
         Dim userId As String = User.Identity.Name
-        Dim checkerGroup As Int32
-        Dim checkerGroup_o As Int32?
+        Dim checkerGroup As Int32?
         Dim code As String = ""
 
         ' Only users who have a checker group for this exam get the list.
-        checkerGroup_o = CheckerGroupTable.getCheckerGroup(examId, userId, code)
-        If checkerGroup_o.HasValue = False Then
+        checkerGroup = CheckerGroupTable.getCheckerGroup(examId, userId, code)
+        If checkerGroup.HasValue = False Then
             Exit Sub
         End If
-        checkerGroup = checkerGroup_o.Value
         bound(examId, userId, examTestId)
 
     End Sub
@@ -47,8 +45,8 @@ Partial Public Class exam_overArtificial_check2
     Private Sub bound(ByVal examId As String, ByVal userId As String, ByVal examTestId As Int64)
         Dim examineeId As String = ""
         Dim ds_examineeKey = examineeKeyT2Table.getCheckKeys(examId, userId)
-        Dim boolx As Boolean
-        boolx = True
+        Dim oddRow As Boolean
+        oddRow = True
         For Each dr As DataRow In ds_examineeKey.Tables("examinee_key_t2").Rows
             Dim content, answer As String
             Dim keyType As Short
@@ -148,12 +146,12 @@ Partial Public Class exam_overArtificial_check2
                 tableRow.Cells.Add(tableCell_6)
 
                 '添加显示数据部分
-                If boolx Then
+                If oddRow Then
                     tableRow.Style.Value = "color:#333333;background-color:#F7E6F3;"
-                    boolx = False
+                    oddRow = False
                 Else
                     tableRow.Style.Value = "color:#333333;background-color:#F7F6F3;"
-                    boolx = True
+                    oddRow = True
                 End If
                 Me.Table1.Rows.Add(tableRow)
             End If

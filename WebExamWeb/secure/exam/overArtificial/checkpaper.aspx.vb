@@ -15,7 +15,6 @@ Partial Class checkpaper
         If es Is Nothing Then
             Exit Sub
         End If
-        Dim wepapername As String = Nothing
         Dim pfile As String = es.getExamPaperFile(examinee)
 
         TB_test.Text = ""

@@ -25,7 +25,7 @@ Public Class examineeScore
         Dim scoresStr As String
         Dim scores As String()
         Dim scoreStr As String
-        Dim tmpint As Int32
+        Dim ampIndex As Int32
         Dim keyAddr As Int32
         Dim score As Decimal
 
@@ -36,11 +36,11 @@ Public Class examineeScore
         For Each scoreStr In scores
             ' Every segment needs '&', otherwise Substring(0, -1) throws; an empty tail after '='
             ' counts. A repeated address makes Add throw.
-            tmpint = scoreStr.IndexOf("&")
-            keyAddr = CInt(scoreStr.Substring(0, tmpint))
+            ampIndex = scoreStr.IndexOf("&")
+            keyAddr = CInt(scoreStr.Substring(0, ampIndex))
             ' CDec here and CStr in setScore both follow the current culture, so the string must
             ' be read and written under the same one.
-            score = CDec(scoreStr.Substring(tmpint + 1))
+            score = CDec(scoreStr.Substring(ampIndex + 1))
             ret.Add(keyAddr, score)
         Next
         Return ret
@@ -99,8 +99,6 @@ Public Class examineeScore
     ''' Returns the packed string with any edits made by setScore.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Dim str As String
-        str = pExamineeScoreStr
-        Return str
+        Return pExamineeScoreStr
     End Function
 End Class
