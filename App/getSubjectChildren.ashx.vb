@@ -1,7 +1,5 @@
 Imports System.Web
-Imports System.Web.Services
 Imports System
-Imports MySqlConnector
 
 Imports WebExam
 

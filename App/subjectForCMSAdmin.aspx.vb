@@ -48,7 +48,6 @@ Public Class secure_subjectTree_subjectForCMSAdmin
                 root.AppendChild(newItem)
             Next
         End If
-        Dim xmlStr As String = xmlDoc.OuterXml
-        Response.Write(xmlStr)
+        Response.Write(xmlDoc.OuterXml)
     End Sub
 End Class
