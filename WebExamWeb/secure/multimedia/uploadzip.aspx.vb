@@ -6,11 +6,8 @@ Partial Public Class secure_multimedia_uploadzip
     Implements System.Web.SessionState.IRequiresSessionState
 
     Protected Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim file As HttpPostedFile = Nothing
-        file = Fpath.PostedFile
+        Dim file As HttpPostedFile = Fpath.PostedFile
 
-        Dim FileLen As Integer = file.ContentLength
-        Dim filedata(FileLen) As Byte
         Dim tstream As Stream = file.InputStream
 
         Dim zip As New ICSharpCode.SharpZipLib.Zip.myUnZipClass

@@ -29,8 +29,8 @@ Partial Public Class secure_serverFiles_getFiles
 
                     Dim ff As New List(Of String)
                     Dim fs As FileInfo() = di.GetFiles()
-                    For Each fileName As FileInfo In fs
-                        ff.Add(fileName.Name)
+                    For Each info As FileInfo In fs
+                        ff.Add(info.Name)
                     Next
                     Me.Repeater1.DataSource = ff
                     Me.Repeater1.DataBind()
@@ -117,8 +117,7 @@ Partial Public Class secure_serverFiles_getFiles
                 Dim pDir As String = WebExam.Common.Configuration.myPublicPath(User.Identity.Name)
                 Dim dirs As String = Path.Combine(pDir, qPath.Substring(1))
 
-                Dim postedFile As HttpPostedFile = Nothing
-                postedFile = Me.FileUpload1.PostedFile
+                Dim postedFile As HttpPostedFile = Me.FileUpload1.PostedFile
                 Dim fileName As String
                 If Me.TB_upFileName.Text = "" Then
                     fileName = Path.GetFileName(postedFile.FileName)

@@ -10,39 +10,38 @@ Partial Public Class secure_serverFiles_getFolderChildren
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         pRoot = WebExam.Common.Configuration.myPublicPath(User.Identity.Name)
 
-        Dim tXddid As String
+        Dim folderId As String
         Dim xdoc As New XmlDocument
         xdoc.LoadXml("<?xml version='1.0' ?><tree id=""0""></tree>")
         Dim RootNode As XmlElement = xdoc.DocumentElement
 
-        tXddid = Request.QueryString("id")
-        If Not String.IsNullOrEmpty(tXddid) Then
-            RootNode.SetAttribute("id", tXddid)
+        folderId = Request.QueryString("id")
+        If Not String.IsNullOrEmpty(folderId) Then
+            RootNode.SetAttribute("id", folderId)
         End If
         If User.Identity.IsAuthenticated Then
             If Not System.IO.Directory.Exists(pRoot) Then
                 System.IO.Directory.CreateDirectory(pRoot)
             End If
-            If tXddid = "1" Then tXddid = ""
-            RootNode.InnerXml = getsubdir(pRoot, Server.UrlDecode(tXddid))
+            If folderId = "1" Then folderId = ""
+            RootNode.InnerXml = getsubdir(pRoot, Server.UrlDecode(folderId))
         End If
 
-        Dim xmlStr As String = xdoc.OuterXml
-        Response.Write(xmlStr)
+        Response.Write(xdoc.OuterXml)
 
     End Sub
     Private Function getsubdir(root As String, xdPath1 As String) As String
         Dim dir As New DirectoryInfo(root + xdPath1)
         If dir.Exists AndAlso isUnder(root, dir.FullName) Then
             Dim sb As New StringBuilder
-            Dim txchild As String
+            Dim hasChild As String
             For Each info As DirectoryInfo In dir.GetDirectories
                 Dim pa As String = Server.UrlEncode(info.FullName.Substring(root.Length))
-                txchild = "0"
+                hasChild = "0"
                 If info.GetDirectories.Length > 0 Then
-                    txchild = "1"
+                    hasChild = "1"
                 End If
-                sb.Append(String.Format("<item id='%5c{0}' text='{1}' child='{2}' im0='folderClosed.gif' im1='folderOpen.gif' im2='folderClosed.gif'>", pa, Server.HtmlEncode(info.Name), txchild))
+                sb.Append(String.Format("<item id='%5c{0}' text='{1}' child='{2}' im0='folderClosed.gif' im1='folderOpen.gif' im2='folderClosed.gif'>", pa, Server.HtmlEncode(info.Name), hasChild))
                 sb.Append("</item>")
             Next
             Return sb.ToString
