@@ -43,16 +43,16 @@ Partial Public Class secure_departTree_partForExaminer
             '将这些院系，作为可部分管理的院系
             '这些院系的子院系中，只获取有权限管理的部分
             For Each depart As DepartData In departList
-                Dim teacherCount As Integer
+                Dim childCount As Integer
                 Dim children As List(Of DepartData) = getChildrenDepart(depart.id, "")
-                teacherCount = 0
+                childCount = 0
                 If children IsNot Nothing Then
-                    teacherCount = children.Count
+                    childCount = children.Count
                 End If
                 Dim xmlChild As Xml.XmlElement = xmlDoc.CreateElement("item")
                 xmlChild.SetAttribute("id", depart.id)
                 xmlChild.SetAttribute("text", depart.departName)
-                xmlChild.SetAttribute("child", teacherCount)
+                xmlChild.SetAttribute("child", childCount)
 
                 xmlRoot.AppendChild(xmlChild)
             Next
