@@ -17,25 +17,25 @@ Partial Class addnews
     End Sub
 
     Public Function getText() As String
-        Dim len As String = Request.QueryString("id")
+        Dim strId As String = Request.QueryString("id")
         Dim id As Long = -1
         Try
             ' A missing or non-numeric id makes CLng throw; id then stays -1, which means add mode
             ' with empty fields.
-            id = CLng(len)
+            id = CLng(strId)
         Catch ex As Exception
         End Try
         If id = -1 Then
             Return Nothing
         End If
-        Dim _question As News = News.getInstance(id)
-        If _question Is Nothing Then
+        Dim _news As News = News.getInstance(id)
+        If _news Is Nothing Then
             Return Nothing
         End If
 
-        Me.newstitle.Text = _question.subject
+        Me.newstitle.Text = _news.subject
 
-        Dim content As String = _question.content
+        Dim content As String = _news.content
         newscontent.Text = content
         ' The text boxes get the raw content; only the returned copy is escaped for use inside a
         ' JavaScript string.

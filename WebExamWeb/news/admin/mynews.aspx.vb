@@ -50,7 +50,7 @@ Partial Class news_admin_mynews
         Dim _news As News = News.getInstance(pk_id)
         ' An item that no longer exists is skipped without a message.
         If _news IsNot Nothing Then
-            If CType(_news, BLL.Content).delete(_user, msg) = True Then
+            If _news.delete(_user, msg) = True Then
                 bound(PageNumbersPager1.CurrentPageNumber)
             Else
                 Master.displayMsg(msg, Global.WebExam.Web.Page.iconType.alert, Nothing, Global.WebExam.Web.Page.buttonType.none)
