@@ -15,7 +15,7 @@
             <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="pwd" ErrorMessage="请输入密码" /></p>
         <p><input id="ck_remember" type="checkbox" runat="server" /> 记住我</p>
         <p><asp:ImageButton ID="btn_logon" runat="server" ImageUrl="~/images/logon.gif" AlternateText="登录" />
-            <asp:Button ID="reset" runat="server" Text="重填" CausesValidation="false" OnClientClick="this.form.reset();return false;" /></p>
+            <asp:Button ID="reset" runat="server" Text="重填" CausesValidation="false" OnClientClick="HTMLFormElement.prototype.reset.call(this.form);return false;" /></p>
         <p><asp:Label ID="MismatchLabel" runat="server" Visible="false" ForeColor="Red" /></p>
         <p><a href="RecoverPasswd.aspx">忘记密码</a></p>
         <asp:DataGrid ID="DataGrid1" runat="server" Visible="false" />
