@@ -381,28 +381,28 @@ Public Class checkScore
     Public Sub setExaminee(ByVal examneeId As String, ByVal keyAddr As Integer, ByVal score As Decimal)
         pMC = Nothing
         Dim et As examineeScore = getExamineeById(examneeId)
-        Dim str1 As String
-        Dim str2 As String
+        Dim newEntry As String
+        Dim oldEntry As String
         If et Is Nothing Then
 
-            str2 = String.Format("{0}=1&0", examneeId)
-            et = New examineeScore(str2)
+            oldEntry = String.Format("{0}=1&0", examneeId)
+            et = New examineeScore(oldEntry)
 
             If Len(pCheckScoreStr) = 0 Then
-                pCheckScoreStr = str2
+                pCheckScoreStr = oldEntry
             Else
-                pCheckScoreStr &= ("," & str2)
+                pCheckScoreStr &= ("," & oldEntry)
             End If
 
 
         End If
-        str2 = et.ToString
+        oldEntry = et.ToString
         et.setScore(keyAddr, score)
-        str1 = et.ToString
-        If pCheckScoreStr.StartsWith(str2) Then
-            pCheckScoreStr = str1 & pCheckScoreStr.Substring(str2.Length)
+        newEntry = et.ToString
+        If pCheckScoreStr.StartsWith(oldEntry) Then
+            pCheckScoreStr = newEntry & pCheckScoreStr.Substring(oldEntry.Length)
         Else
-            pCheckScoreStr = pCheckScoreStr.Replace("," & str2, "," & str1)
+            pCheckScoreStr = pCheckScoreStr.Replace("," & oldEntry, "," & newEntry)
         End If
 
     End Sub
